@@ -244,5 +244,7 @@ Public Enum Action
     ''' leave all existing values unchanged.
     ''' </summary>
     BunkScoreSort                                   'Bunk Score sort utilizing Central Server
+    BatchRec = ShowBatchIngredientSelector          'Selector icon 4 on the batch recipe list
+    BatchIng = ShowBatchRecipeSelector              'Selector icon 4 on the batch ingredient list
 
 End Enum
