@@ -87,7 +87,7 @@ Public Class ActiveOperation
 
         Dim Data As ActiveLoadData
 
-        Data = XmlDeserializeObjectFromFile(GetType(ActiveLoadData), "\AWTX_DRV3\DRANOVEX\FWData\CurrentLoad.xml")
+        Data = XmlDeserializeObjectFromFile(GetType(ActiveLoadData), Database.DatabasePath & "\CurrentLoad.xml")
 
         If Data IsNot Nothing Then
 
@@ -115,7 +115,7 @@ Public Class ActiveOperation
         Data.CurrentDrops = Database.LoadDropList
         Data.CurrentPenList = Database.PenLoadList
 
-        XmlSerializeObjectToFile(Data, GetType(ActiveLoadData), "\AWTX_DRV3\DRANOVEX\FWData\CurrentLoad.xml")
+        XmlSerializeObjectToFile(Data, GetType(ActiveLoadData), Database.DatabasePath & "\CurrentLoad.xml")
 
     End Sub
 

@@ -153,8 +153,8 @@ Public Class Employee
             Dim EmployeeRecord As Employee
 
 
-            If (File.Exists("\AWTX_DRV3\VAS\FWData\EmployeeFile.db")) Then
-                ReadWriteFile = New StreamReader("\AWTX_DRV3\VAS\FWData\EmployeeFile.db")
+            If (File.Exists(Database.DatabasePath & "\" & Database.EmployeeTableFileName)) Then
+                ReadWriteFile = New StreamReader(Database.DatabasePath & "\" & Database.EmployeeTableFileName)
                 Database.EmployeeTable.Clear()
                 Do While (ReadWriteFile.Peek <> -1)
                     EmployeeRecord = New Employee
@@ -201,7 +201,7 @@ Public Class Employee
         Dim ReadWriteFile As StreamWriter
         Dim Employee As New Employee
 
-        ReadWriteFile = New StreamWriter("\AWTX_DRV3\VAS\FWData\EmployeeFile.db")
+        ReadWriteFile = New StreamWriter(Database.DatabasePath & "\" & Database.EmployeeTableFileName)
 
         For i = 0 To Database.EmployeeTable.Count - 1
             Employee = CType(Database.EmployeeTable.Item(i), Employee)

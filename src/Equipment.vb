@@ -173,8 +173,8 @@ Public Class Equipment
             Dim ReadWriteFile As StreamReader
             Dim EquipmentRecord As Equipment
 
-            If (File.Exists("\AWTX_DRV3\VAS\FWData\EquipmentFile.db")) Then
-                ReadWriteFile = New StreamReader("\AWTX_DRV3\VAS\FWData\EquipmentFile.db")
+            If (File.Exists(Database.DatabasePath & "\" & Database.EquipmentTableFileName)) Then
+                ReadWriteFile = New StreamReader(Database.DatabasePath & "\" & Database.EquipmentTableFileName)
                 Database.EquipmentTable.Clear()
                 Do While (ReadWriteFile.Peek <> -1)
                     EquipmentRecord = New Equipment
@@ -221,7 +221,7 @@ Public Class Equipment
         Dim ReadWriteFile As StreamWriter
         Dim Equipment As New Equipment
 
-        ReadWriteFile = New StreamWriter("\AWTX_DRV3\VAS\FWData\EquipmentFile.db")
+        ReadWriteFile = New StreamWriter(Database.DatabasePath & "\" & Database.EquipmentTableFileName)
 
         For i = 0 To Database.EquipmentTable.Count - 1
             Equipment = CType(Database.EquipmentTable.Item(i), Equipment)

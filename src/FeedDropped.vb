@@ -234,8 +234,8 @@ Public Class FeedDropped
             Dim ReadWriteFile As StreamReader
             Dim FeedDroppedRecord As FeedDropped
 
-            If (File.Exists("\AWTX_DRV3\VAS\FWData\FeedDroppedFile.db")) Then
-                ReadWriteFile = New StreamReader("\AWTX_DRV3\VAS\FWData\FeedDroppedFile.db")
+            If (File.Exists(Database.DatabasePath & "\" & Database.FeedDroppedTableFileName)) Then
+                ReadWriteFile = New StreamReader(Database.DatabasePath & "\" & Database.FeedDroppedTableFileName)
                 Database.FeedDroppedTable.Clear()
                 Do While (ReadWriteFile.Peek <> -1)
                     FeedDroppedRecord = New FeedDropped
@@ -262,7 +262,7 @@ Public Class FeedDropped
         Dim ReadWriteFile As StreamWriter
         Dim FeedDropped As New FeedDropped
 
-        ReadWriteFile = New StreamWriter("\AWTX_DRV3\VAS\FWData\FeedDroppedFile.db")
+        ReadWriteFile = New StreamWriter(Database.DatabasePath & "\" & Database.FeedDroppedTableFileName)
 
         For i = 0 To Database.FeedDroppedTable.Count - 1
             FeedDropped = CType(Database.FeedDroppedTable.Item(i), FeedDropped)

@@ -70,7 +70,7 @@ Public Class FeedForemanData
                 If Not System.IO.Directory.Exists("\Hard Disk") Then
                     SystemRecord.ModifyThumbDriveStatus(SystemRecord.ThumbDriveStatus.NoDrive)
                 Else
-                    Dim objDir As New DirectoryInfo("\AWTX_DRV3\VAS\FWHistory")
+                    Dim objDir As New DirectoryInfo(Database.HistoryPath)
 
                     If objDir.GetFiles("*.xml").Length > 0 OrElse File.Exists("\Hard Disk" & strFileName) Then
                         SystemRecord.ModifyThumbDriveStatus(SystemRecord.ThumbDriveStatus.DriveBusy)
@@ -200,7 +200,7 @@ Public Class FeedForemanData
                         End If
                     End If
 
-                    Dim dirInfo As New DirectoryInfo("\AWTX_DRV3\VAS\FWHistory")
+                    Dim dirInfo As New DirectoryInfo(Database.HistoryPath)
                     If Not Directory.Exists("\Hard Disk\FWHistory") Then
                         Directory.CreateDirectory("\Hard Disk\FWHistory")
                     End If

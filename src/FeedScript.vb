@@ -135,8 +135,8 @@ Public Class FeedScript
     ''' </summary>
     Public Shared Sub ReadTable()
         SyncLock FeedScriptTable.SyncRoot
-            If IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\FeedScriptFile.db") Then
-                Dim S As New IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\FeedScriptFile.db")
+            If IO.File.Exists(Database.DatabasePath & "\" & Database.FeedScriptTableFileName) Then
+                Dim S As New IO.StreamReader(Database.DatabasePath & "\" & Database.FeedScriptTableFileName)
                 FeedScriptTable.Clear()
                 Dim A As New FeedScript
                 Dim xtime As String
@@ -173,7 +173,7 @@ Public Class FeedScript
     ''' </summary>
     Public Shared Sub WriteTable()
         Dim A As New FeedScript
-        Dim S As New IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\FeedScriptFile.db")
+        Dim S As New IO.StreamWriter(Database.DatabasePath & "\" & Database.FeedScriptTableFileName)
         Dim X As Integer
         For X = 0 To FeedScriptTable.Count - 1
             A = FeedScriptTable.Item(X)

@@ -222,8 +222,8 @@ Public Class Ingredient
     ''' </summary>
     Public Shared Sub ReadTable()
         SyncLock IngredientTable.SyncRoot
-            If IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\IngredientFile.db") Then
-                Dim S As New IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\IngredientFile.db")
+            If IO.File.Exists(Database.DatabasePath & "\" & Database.IngredientTableFileName) Then
+                Dim S As New IO.StreamReader(Database.DatabasePath & "\" & Database.IngredientTableFileName)
                 IngredientTable.Clear()
                 Dim A As New Ingredient
                 Try
@@ -255,7 +255,7 @@ Public Class Ingredient
     ''' </summary>
     Public Shared Sub WriteTable()
         Dim I As New Ingredient
-        Dim S As New IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\IngredientFile.db")
+        Dim S As New IO.StreamWriter(Database.DatabasePath & "\" & Database.IngredientTableFileName)
         Dim X As Integer
         For X = 0 To IngredientTable.Count - 1
             I = IngredientTable.Item(X)

@@ -73,8 +73,8 @@ Public Class Language
     ''' </summary>
     Public Shared Sub ReadTable()
         SyncLock LanguageTable.SyncRoot
-            If IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\LanguageFile.db") Then
-                Dim S As New IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\LanguageFile.db")
+            If IO.File.Exists(Database.DatabasePath & "\" & Database.LanguageTableFileName) Then
+                Dim S As New IO.StreamReader(Database.DatabasePath & "\" & Database.LanguageTableFileName)
                 LanguageTable.Clear()
                 Dim A As New Language
                 While S.Peek <> -1
@@ -92,7 +92,7 @@ Public Class Language
     ''' </summary>
     Public Shared Sub WriteTable()
         Dim A As New Language
-        Dim S As New IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\LanguageFile.db")
+        Dim S As New IO.StreamWriter(Database.DatabasePath & "\" & Database.LanguageTableFileName)
         Dim X As Integer
         For X = 0 To LanguageTable.Count - 1
             A = LanguageTable.Item(X)

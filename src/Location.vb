@@ -91,8 +91,8 @@ Public Class Location
     Public Shared Sub ReadTable()
         SyncLock LocationTable.SyncRoot
             'Reads entire table into memory from mass storage
-            If IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\LocationFile.db") Then
-                Dim S As New IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\LocationFile.db")
+            If IO.File.Exists(Database.DatabasePath & "\" & Database.LocationTableFileName) Then
+                Dim S As New IO.StreamReader(Database.DatabasePath & "\" & Database.LocationTableFileName)
                 LocationTable.Clear()
                 Dim A As New Location
                 While S.Peek <> -1
@@ -113,7 +113,7 @@ Public Class Location
     ''' </summary>
     Public Shared Sub WriteTable()
         Dim A As New Location
-        Dim S As New IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\LocationFile.db")
+        Dim S As New IO.StreamWriter(Database.DatabasePath & "\" & Database.LocationTableFileName)
 
         Dim X As Integer
         For X = 0 To LocationTable.Count - 1

@@ -132,8 +132,8 @@ DonPutOnTable:
         SyncLock (Database.MessageTable.SyncRoot)
             ' With no file the table is left as it is. It is cleared only when a file is there to
             ' replace it.
-            If System.IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\MessageFile.db") = True Then
-                Dim TextReader As New System.IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\MessageFile.db")
+            If System.IO.File.Exists(Database.DatabasePath & "\" & Database.MessageTableFileName) = True Then
+                Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.MessageTableFileName)
                 Database.MessageTable.Clear()
                 Dim MessageRecord As New Message 'Messages 
                 Do While TextReader.Peek <> -1
@@ -160,7 +160,7 @@ DonPutOnTable:
         Dim Index As Integer
         Dim MessageRecord As Message 'Messages            
         MessageRecord = New Message 'Messages
-        Dim TextWriter As New System.IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\MessageFile.db")
+        Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.MessageTableFileName)
 
         Do While Index <= Database.MessageTable.Count - 1
             MessageRecord = CType(Database.MessageTable.Item(Index), Message) 'Messages

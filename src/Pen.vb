@@ -210,8 +210,8 @@ Public Class Pen
 
     Public Shared Sub ReadTable()
         SyncLock (Database.PenTable.SyncRoot)
-            If System.IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\PenFile.db") = True Then
-                Dim TextReader As New System.IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\PenFile.db")
+            If System.IO.File.Exists(Database.DatabasePath & "\" & Database.PenTableFileName) = True Then
+                Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.PenTableFileName)
                 Database.PenTable.Clear()
                 Dim PenRecord As New Pen() 'Pens
                 Do While TextReader.Peek <> -1
@@ -249,7 +249,7 @@ Public Class Pen
         Dim Index As Integer
 
         Dim PenRecord As New Pen 'Pens
-        Dim TextWriter As New System.IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\PenFile.db")
+        Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.PenTableFileName)
 
         Do While Index <= Database.PenTable.Count - 1
             PenRecord = CType(Database.PenTable.Item(Index), Pen) 'Pens

@@ -59,8 +59,8 @@ Public Class PenCountHistory
     Public Shared Sub ReadTable()
         SyncLock (Database.PenCountHistoryTable.SyncRoot)
             ' A missing file leaves the table as it is.
-            If System.IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\PenCountHistoryFile.db") = True Then
-                Dim TextReader As New System.IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\PenCountHistoryFile.db")
+            If System.IO.File.Exists(Database.DatabasePath & "\" & Database.PenCountHistoryTableFileName) = True Then
+                Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.PenCountHistoryTableFileName)
                 Database.PenCountHistoryTable.Clear()
                 Dim PenCountHistoryRecord As New PenCountHistory 'PenCountHistorys PenCountHistory 
                 Do While TextReader.Peek <> -1
@@ -82,7 +82,7 @@ Public Class PenCountHistory
     Public Shared Sub WriteTable()
         Dim Index As Integer
         Dim PenCountHistoryRecord As New PenCountHistory 'PenCountHistory
-        Dim TextWriter As New System.IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\PenCountHistoryFile.db")
+        Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.PenCountHistoryTableFileName)
 
         Do While Index <= Database.PenCountHistoryTable.Count - 1
             PenCountHistoryRecord = CType(Database.PenCountHistoryTable.Item(Index), PenCountHistory) 'PenCountHistory

@@ -68,8 +68,8 @@ Public Class PenDailyHistory
     Public Shared Sub ReadTable()
         SyncLock (Database.PenDailyHistoryTable.SyncRoot)
             ' Clears the table only when the file exists, so a missing file keeps what is loaded.
-            If System.IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\PenDailyHistoryFile.db") = True Then
-                Dim TextReader As New System.IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\PenDailyHistoryFile.db")
+            If System.IO.File.Exists(Database.DatabasePath & "\" & Database.PenDailyHistoryTableFileName) = True Then
+                Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.PenDailyHistoryTableFileName)
                 Database.PenDailyHistoryTable.Clear()
                 Dim PenDailyHistoryRecord As New PenDailyHistory 'PenDailyHistorys PenDailyHistory 
                 Do While TextReader.Peek <> -1
@@ -93,7 +93,7 @@ Public Class PenDailyHistory
     Public Shared Sub WriteTable()
         Dim Index As Integer
         Dim PenDailyHistoryRecord As New PenDailyHistory 'PenDailyHistory
-        Dim TextWriter As New System.IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\PenDailyHistoryFile.db")
+        Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.PenDailyHistoryTableFileName)
 
         Do While Index <= Database.PenDailyHistoryTable.Count - 1
             PenDailyHistoryRecord = CType(Database.PenDailyHistoryTable.Item(Index), PenDailyHistory) 'PenDailyHistory

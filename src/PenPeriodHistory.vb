@@ -67,8 +67,8 @@ Public Class PenPeriodHistory
     Public Shared Sub ReadTable()
         SyncLock (Database.PenPeriodHistoryTable.SyncRoot)
             ' A missing file leaves the table unchanged.
-            If System.IO.File.Exists("\AWTX_DRV3\DRANOVEX\FWData\PenPeriodHistoryFile.db") = True Then
-                Dim TextReader As New System.IO.StreamReader("\AWTX_DRV3\DRANOVEX\FWData\PenPeriodHistoryFile.db")
+            If System.IO.File.Exists(Database.DatabasePath & "\" & Database.PenPeriodHistoryTableFileName) = True Then
+                Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.PenPeriodHistoryTableFileName)
                 Database.PenPeriodHistoryTable.Clear()
                 Dim PenPeriodHistoryRecord As New PenPeriodHistory 'PenPeriodHistorys PenPeriodHistory 
                 Do While TextReader.Peek <> -1
@@ -93,7 +93,7 @@ Public Class PenPeriodHistory
     Public Shared Sub WriteTable()
         Dim Index As Integer
         Dim PenPeriodHistoryRecord As New PenPeriodHistory 'PenPeriodHistory
-        Dim TextWriter As New System.IO.StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\PenPeriodHistoryFile.db")
+        Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.PenPeriodHistoryTableFileName)
 
         Do While Index <= Database.PenPeriodHistoryTable.Count - 1
             PenPeriodHistoryRecord = CType(Database.PenPeriodHistoryTable.Item(Index), PenPeriodHistory) 'PenPeriodHistory

@@ -267,8 +267,8 @@ Public Class RecipeIngredient
         Dim Reader As StreamReader
         Dim R As RecipeIngredient
         SyncLock Database.RecipeIngredientTable.SyncRoot
-            If File.Exists("\AWTX_DRV3\VAS\FWData\" & "RecipeIngredientFile.db") = True Then
-                Reader = New StreamReader("\AWTX_DRV3\VAS\FWData\" & "RecipeIngredientFile.db")
+            If File.Exists(Database.DatabasePath & "\" & Database.RecipeIngredientTableFileName) = True Then
+                Reader = New StreamReader(Database.DatabasePath & "\" & Database.RecipeIngredientTableFileName)
                 Database.RecipeIngredientTable.Clear()
                 ' Each record is ten lines, in the same order WriteTable writes them. Values are
                 ' parsed with the current culture, matching the ToString calls used when writing.
@@ -317,7 +317,7 @@ Public Class RecipeIngredient
         Dim Temp As New RecipeIngredient
         Dim E As Integer
         Dim Writer As StreamWriter
-        Writer = New StreamWriter("\AWTX_DRV3\VAS\FWData\" & "RecipeIngredientFile.db")
+        Writer = New StreamWriter(Database.DatabasePath & "\" & Database.RecipeIngredientTableFileName)
         For E = 0 To Database.RecipeIngredientTable.Count - 1
             Temp = Database.RecipeIngredientTable(E)
             With Writer

@@ -65,7 +65,7 @@ Public Class Selector4Form
         End If
         ' For as long as this file exists, the logout timer is reset on every tick, which holds
         ' off logout.
-        If IO.File.Exists("\AWTX_DRV3\VAS\FWData\CurrentLoad.xml") Then Database.LogOutTimer = 900
+        If IO.File.Exists(Database.DatabasePath & "\CurrentLoad.xml") Then Database.LogOutTimer = 900
     End Sub
 
     Private Sub Selector4Form_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

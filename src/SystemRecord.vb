@@ -416,7 +416,7 @@ Public Class SystemRecord
     ''' </summary>
     Public Shared Sub WriteTable()
 
-        Dim SW As New StreamWriter("\AWTX_DRV3\DRANOVEX\FWData\SystemFile.db")
+        Dim SW As New StreamWriter(Database.DatabasePath & "\" & Database.SystemTableFileName)
 
         SW.WriteLine(Database.SystemTable.BaseEquipmentKey.ToString)
         SW.WriteLine(Database.SystemTable.BaseEquipmentType.ToString)
@@ -455,9 +455,9 @@ Public Class SystemRecord
 
         SyncLock Database.SystemTable
 
-            If File.Exists("\AWTX_DRV3\DRANOVEX\FWData\SystemFile.db") Then
+            If File.Exists(Database.DatabasePath & "\" & Database.SystemTableFileName) Then
 
-                SR = New StreamReader("\AWTX_DRV3\DRANOVEX\FWData\SystemFile.db")
+                SR = New StreamReader(Database.DatabasePath & "\" & Database.SystemTableFileName)
 
                 SystemRec = New SystemRecord
 

@@ -92,8 +92,8 @@ Public Class Period
         Dim PeriodRecord As New Period
 
         SyncLock Database.PeriodTable.SyncRoot
-            If IO.File.Exists("\AWTX_DRV3\VAS\FWData\PeriodFile.db") = True Then
-                tr = New IO.StreamReader("\AWTX_DRV3\VAS\FWData\PeriodFile.db")
+            If IO.File.Exists(Database.DatabasePath & "\" & Database.PeriodTableFileName) = True Then
+                tr = New IO.StreamReader(Database.DatabasePath & "\" & Database.PeriodTableFileName)
                 ' The table is cleared only after the file has opened, so a missing file leaves
                 ' the current list as it is.
                 Database.PeriodTable.Clear()
@@ -120,7 +120,7 @@ Public Class Period
 
         ' The file is rewritten from scratch each time, and the line order must match ReadTable.
         ' An empty table writes an empty file, which ReadTable later turns into an empty list.
-        Dim tw As New IO.StreamWriter("\AWTX_DRV3\VAS\FWData\PeriodFile.db")
+        Dim tw As New IO.StreamWriter(Database.DatabasePath & "\" & Database.PeriodTableFileName)
         For Index = 0 To Database.PeriodTable.Count - 1
             PeriodRecord = CType(Database.PeriodTable(Index), Period)
             tw.WriteLine(PeriodRecord.Key.ToString())

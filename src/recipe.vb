@@ -148,8 +148,8 @@ Public Class Recipe
         Dim RecipeRecord As New Recipe
 
         SyncLock Database.RecipeTable.SyncRoot
-            If IO.File.Exists("\AWTX_DRV3\VAS\FWData\RecipeFile.db") = True Then
-                tr = New IO.StreamReader("\AWTX_DRV3\VAS\FWData\RecipeFile.db")
+            If IO.File.Exists(Database.DatabasePath & "\" & Database.RecipeTableFileName) = True Then
+                tr = New IO.StreamReader(Database.DatabasePath & "\" & Database.RecipeTableFileName)
                 Database.RecipeTable.Clear()
                 Do While tr.Peek <> -1
                     RecipeRecord.Key = CType(tr.ReadLine(), Integer)
@@ -178,7 +178,7 @@ Public Class Recipe
 
         ' The whole file is overwritten each time. The line order must match ReadTable, seven
         ' lines per record.
-        Dim tw As New IO.StreamWriter("\AWTX_DRV3\VAS\FWData\RecipeFile.db")
+        Dim tw As New IO.StreamWriter(Database.DatabasePath & "\" & Database.RecipeTableFileName)
         For Index = 0 To Database.RecipeTable.Count - 1
             RecipeRecord = CType(Database.RecipeTable(Index), Recipe)
             tw.WriteLine(RecipeRecord.Key.ToString())

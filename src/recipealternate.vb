@@ -115,8 +115,8 @@ Public Class RecipeAlternate
 		Dim RecipeAlternateRecord As New RecipeAlternate
 
 		SyncLock Database.RecipeAlternateTable.SyncRoot
-			If IO.File.Exists("\AWTX_DRV3\VAS\FWData\RecipeAlternateFile.db") = True Then
-				tr = New IO.StreamReader("\AWTX_DRV3\VAS\FWData\RecipeAlternateFile.db")
+			If IO.File.Exists(Database.DatabasePath & "\" & Database.RecipeAlternateTableFileName) = True Then
+				tr = New IO.StreamReader(Database.DatabasePath & "\" & Database.RecipeAlternateTableFileName)
                 ' The list is cleared only after the file has opened, so a missing file keeps the
                 ' current entries.
                 Database.RecipeAlternateTable.Clear()
@@ -140,7 +140,7 @@ Public Class RecipeAlternate
 
         ' The whole file is rewritten each time, three lines per record in the order ReadTable
         ' expects.
-        Dim tw As New IO.StreamWriter("\AWTX_DRV3\VAS\FWData\RecipeAlternateFile.db")
+        Dim tw As New IO.StreamWriter(Database.DatabasePath & "\" & Database.RecipeAlternateTableFileName)
         For Index = 0 To Database.RecipeAlternateTable.Count - 1
             RecipeAlternateRecord = CType(Database.RecipeAlternateTable(Index), RecipeAlternate)
             tw.WriteLine(RecipeAlternateRecord.Key.ToString())
