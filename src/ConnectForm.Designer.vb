@@ -62,9 +62,9 @@ Partial Class ConnectForm
         '
         'FormLabel
         '
-        Me.FormLabel.Font = New System.Drawing.Font("Arial", 18.0!, System.Drawing.FontStyle.Bold)
+        Me.FormLabel.Font = New System.Drawing.Font("Arial", 16.0!, System.Drawing.FontStyle.Bold)
         Me.FormLabel.Location = New System.Drawing.Point(238, 2)
-        Me.FormLabel.Size = New System.Drawing.Size(324, 24)
+        Me.FormLabel.Size = New System.Drawing.Size(323, 27)
         Me.FormLabel.Text = "Load Data Request"
         Me.FormLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.FormLabel.Name = "FormLabel"

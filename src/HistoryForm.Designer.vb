@@ -71,9 +71,9 @@ Partial Class HistoryForm
         '
         'FormLabel
         '
-        Me.FormLabel.Font = New System.Drawing.Font("Arial", 18.0!, System.Drawing.FontStyle.Bold)
+        Me.FormLabel.Font = New System.Drawing.Font("Arial", 16.0!, System.Drawing.FontStyle.Bold)
         Me.FormLabel.Location = New System.Drawing.Point(238, 2)
-        Me.FormLabel.Size = New System.Drawing.Size(324, 24)
+        Me.FormLabel.Size = New System.Drawing.Size(323, 27)
         Me.FormLabel.Text = "History"
         Me.FormLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.FormLabel.Name = "FormLabel"
@@ -229,8 +229,6 @@ Partial Class HistoryForm
         Me.Controls.Add(Me.InfoLabel)
         Me.Controls.Add(Me.TopPanel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
-        Me.Location = New System.Drawing.Point(0, 0)
         Me.Name = "HistoryForm"
         Me.Text = "History"
         Me.TopPanel.ResumeLayout(False)

@@ -78,9 +78,9 @@ Partial Class HomeForm
         '
         'FormLabel
         '
-        Me.FormLabel.Font = New System.Drawing.Font("Arial", 18.0!, System.Drawing.FontStyle.Bold)
+        Me.FormLabel.Font = New System.Drawing.Font("Arial", 16.0!, System.Drawing.FontStyle.Bold)
         Me.FormLabel.Location = New System.Drawing.Point(238, 2)
-        Me.FormLabel.Size = New System.Drawing.Size(324, 24)
+        Me.FormLabel.Size = New System.Drawing.Size(323, 27)
         Me.FormLabel.Text = "Home"
         Me.FormLabel.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.FormLabel.Name = "FormLabel"
@@ -132,9 +132,9 @@ Partial Class HomeForm
         '
         'PanelLabel1
         '
-        Me.PanelLabel1.Font = New System.Drawing.Font("Arial", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.PanelLabel1.Location = New System.Drawing.Point(70, 335)
-        Me.PanelLabel1.Size = New System.Drawing.Size(130, 28)
+        Me.PanelLabel1.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.PanelLabel1.Location = New System.Drawing.Point(55, 335)
+        Me.PanelLabel1.Size = New System.Drawing.Size(160, 48)
         Me.PanelLabel1.Text = ""
         Me.PanelLabel1.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.PanelLabel1.Name = "PanelLabel1"
@@ -156,9 +156,9 @@ Partial Class HomeForm
         '
         'PanelLabel2
         '
-        Me.PanelLabel2.Font = New System.Drawing.Font("Arial", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.PanelLabel2.Location = New System.Drawing.Point(240, 335)
-        Me.PanelLabel2.Size = New System.Drawing.Size(130, 28)
+        Me.PanelLabel2.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.PanelLabel2.Location = New System.Drawing.Point(225, 335)
+        Me.PanelLabel2.Size = New System.Drawing.Size(160, 48)
         Me.PanelLabel2.Text = ""
         Me.PanelLabel2.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.PanelLabel2.Name = "PanelLabel2"
@@ -180,9 +180,9 @@ Partial Class HomeForm
         '
         'PanelLabel3
         '
-        Me.PanelLabel3.Font = New System.Drawing.Font("Arial", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.PanelLabel3.Location = New System.Drawing.Point(410, 335)
-        Me.PanelLabel3.Size = New System.Drawing.Size(130, 28)
+        Me.PanelLabel3.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.PanelLabel3.Location = New System.Drawing.Point(395, 335)
+        Me.PanelLabel3.Size = New System.Drawing.Size(160, 48)
         Me.PanelLabel3.Text = ""
         Me.PanelLabel3.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.PanelLabel3.Name = "PanelLabel3"
@@ -204,9 +204,9 @@ Partial Class HomeForm
         '
         'PanelLabel4
         '
-        Me.PanelLabel4.Font = New System.Drawing.Font("Arial", 14.0!, System.Drawing.FontStyle.Bold)
-        Me.PanelLabel4.Location = New System.Drawing.Point(580, 335)
-        Me.PanelLabel4.Size = New System.Drawing.Size(130, 28)
+        Me.PanelLabel4.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.PanelLabel4.Location = New System.Drawing.Point(565, 335)
+        Me.PanelLabel4.Size = New System.Drawing.Size(160, 48)
         Me.PanelLabel4.Text = ""
         Me.PanelLabel4.TextAlign = System.Drawing.ContentAlignment.TopCenter
         Me.PanelLabel4.Name = "PanelLabel4"
