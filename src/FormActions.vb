@@ -64,6 +64,7 @@ Module FormActions
 
             Case Action.ShowStartMenu
                 StartMenuForm.Show()
+                StartMenuForm.BringToFront()
 
             Case Action.ShowUserSelector
                 AllEmployees(False)
@@ -1403,6 +1404,7 @@ Module FormActions
                     ActiveLoad.MixOperation = MixOperationType.Dropping
                 End If
                 LoadForm.Show()
+                LoadForm.BringToFront()
 
             Case Action.StartScriptedCleanupRecipe
                 MyActionCode = Action.StartCleanupIngredientLoad
@@ -1448,6 +1450,7 @@ Module FormActions
 
             Case Action.MixStartFormReshow
                 MixStartForm.Show()
+                MixStartForm.BringToFront()
 
             Case Action.ShowLoadIngredientPreview
                 LoadIngredientPreview()

@@ -525,5 +525,6 @@ Public Class MenuForm
         ' Refresh runs first so the new labels and images are drawn by the time the form is shown.
         Refresh()
         Show()
+        BringToFront()
     End Sub
 End Class

@@ -85,6 +85,7 @@ Public Class ScaleOnlyForm
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         StartMenuForm.Show()
+        StartMenuForm.BringToFront()
         Me.Hide()
     End Sub
     Private Sub ShowThumbDriveIcon()

@@ -509,6 +509,7 @@ Public Class Selector4Form
         ShowSelections()
         Refresh()
         Show()
+        BringToFront()
     End Sub
 
     Public Sub SearchRefresh(ByVal Index As Integer, ByVal Highlight As Integer)
@@ -533,11 +534,13 @@ Public Class Selector4Form
                 Panel13.Refresh()
         End Select
         Show()
+        BringToFront()
     End Sub
 
     Public Sub UpdateRefresh()
         ShowSelections()
         Show()
+        BringToFront()
     End Sub
 
     Public Sub HideNavIcons()

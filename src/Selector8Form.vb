@@ -531,6 +531,7 @@ Public Class Selector8Form
                 Panel7.Refresh()
         End Select
         Me.Show()
+        Me.BringToFront()
     End Sub
 
     Public Sub ShowSelector(ByVal Page1 As Boolean)
@@ -581,6 +582,7 @@ Public Class Selector8Form
 
         Me.Refresh()
         Me.Show()
+        Me.BringToFront()
     End Sub
 
     Public Sub HideNavIcons()

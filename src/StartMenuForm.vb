@@ -162,6 +162,7 @@ Public Class StartMenuForm
                 If LogOutTimer = 0 Then
                     Comm.LedComm.ClearDisplay()
                     Show()
+                    BringToFront()
                 End If
             End If
         End If

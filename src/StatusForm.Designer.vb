@@ -86,7 +86,7 @@ Partial Class StatusForm
         '
         'NameLabel
         '
-        Me.NameLabel.Font = New System.Drawing.Font("Arial", 14.0!, System.Drawing.FontStyle.Bold)
+        Me.NameLabel.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Bold)
         Me.NameLabel.Location = New System.Drawing.Point(20, 70)
         Me.NameLabel.Size = New System.Drawing.Size(380, 350)
         Me.NameLabel.Text = ""
@@ -95,7 +95,7 @@ Partial Class StatusForm
         '
         'ValueLabel
         '
-        Me.ValueLabel.Font = New System.Drawing.Font("Arial", 14.0!, System.Drawing.FontStyle.Regular)
+        Me.ValueLabel.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular)
         Me.ValueLabel.Location = New System.Drawing.Point(400, 70)
         Me.ValueLabel.Size = New System.Drawing.Size(380, 350)
         Me.ValueLabel.Text = ""
