@@ -62,7 +62,7 @@ Public Class DBQueries
         Selector4Form.ClearSelectorLists()
         For InLoop = 0 To PenTable.Count - 1
             HoldPen = Pen.ReadRecordByIndex(InLoop)
-            If HoldPen.CompanyKey = 0 OrElse (HoldPen.CompanyKey = LoggedInCompany.Key AndAlso HoldPen.Enabled = False) Then
+            If (HoldPen.CompanyKey = 0 OrElse HoldPen.CompanyKey = LoggedInCompany.Key) AndAlso HoldPen.Enabled = False Then
                 Selector4Form.Col1List.Add(HoldPen.Name)
                 Selector4Form.Col3List.Add(HoldPen.Number.ToString)
                 Selector4Form.Col5List.Add(DBUtilities.YorN(HoldPen.Enabled))
@@ -72,7 +72,7 @@ Public Class DBQueries
         Next
         For InLoop = 0 To PenTable.Count - 1
             HoldPen = Pen.ReadRecordByIndex(InLoop)
-            If HoldPen.CompanyKey = 0 OrElse (HoldPen.CompanyKey = LoggedInCompany.Key AndAlso HoldPen.Enabled = True) Then
+            If (HoldPen.CompanyKey = 0 OrElse HoldPen.CompanyKey = LoggedInCompany.Key) AndAlso HoldPen.Enabled = True Then
                 Selector4Form.Col1List.Add(HoldPen.Name)
                 Selector4Form.Col3List.Add(HoldPen.Number.ToString)
                 Selector4Form.Col5List.Add(DBUtilities.YorN(HoldPen.Enabled))

@@ -85,7 +85,6 @@ Public Class DailyReset
                 ' than replaced.
                 MyLastResetIndex = -1
                 Do While MyDailyResetIndex < DailyResetTable.Count
-                    LastResetDay = 0
                     MyDailyReset = CType(DailyResetTable.Item(MyDailyResetIndex), DailyReset)
                     If MyDailyReset.CompanyKey = MyCompany.Key Then
                         LastResetDay = MyDailyReset.LastResetDay

@@ -1440,7 +1440,7 @@ Module FormActions
                 Else
                     ActiveLoad.SingleDropLocation = True
                     Selector8Form.ListIndex = 0
-                    ProcessAction(Action.SetPremixDropLocation)
+                    ProcessAction(Action.SetCleanupDropLocation)
                 End If
 
             Case Action.SetCleanupDropLocation

@@ -398,6 +398,13 @@ Public Class MenuForm
     ''' </summary>
     Public Sub ShowMenu(ByVal Type As Integer)
         MenuType = Type
+        ' Each showing starts with every tile shown and enabled; the branches below grey and
+        ' disable what this menu and user do not use.
+        For Each Tile As PictureBox In New PictureBox() {PictureBox11, PictureBox12, PictureBox13, PictureBox14, PictureBox21, PictureBox22, PictureBox23, PictureBox24, PictureBox31, PictureBox32}
+            Tile.Enabled = True
+        Next
+        Panel31.Show()
+        PictureBox31.Show()
         ' InfoText is kept so MouseUp can restore this F1/F2 hint after a tile's description was
         ' shown during the press.
         InfoText = "F1= " & MyLanguageRecord.GetTerm(4, "User Status") & " · F2= " & MyLanguageRecord.GetTerm(5, "Equipment Status")

@@ -131,9 +131,9 @@ Public Class PacketParser
         ' TargetTime arrives as an HHMM word, not as a full date.
         Dim wTmpTargetTime As UInt16 = DataParser.ParseHourData
         Dim dtTmpDateToAdd As New DateTime
-        ' The HHMM word is split into hours and minutes; for example, 830 gives a span of 8 hours
-        ' and 30 minutes.
-        Dim tsTmpTimeToAdd As New TimeSpan(CInt(wTmpTargetTime / 100), wTmpTargetTime Mod 100, 0)
+        ' The HHMM word is split into hours and minutes; for example, 750 gives a span of 7 hours
+        ' and 50 minutes.
+        Dim tsTmpTimeToAdd As New TimeSpan(wTmpTargetTime \ 100, wTmpTargetTime Mod 100, 0)
         ' New DateTime is the minimum date, so TargetTime carries only a time of day, and
         ' comparisons should use its time part.
         CommFeedScript.TargetTime = dtTmpDateToAdd.Add(tsTmpTimeToAdd)

@@ -189,10 +189,10 @@ Public Class RfComm
         RxPacketReceived = False
 
         InitRfPort()
-        TnxFileList.Sort()
         For Each TnxFile In TnxFiles
             TnxFileList.Add(TnxFile)
         Next
+        TnxFileList.Sort()
 
         Do While Database.SystemRunning = True
             Try
