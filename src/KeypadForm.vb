@@ -8,7 +8,8 @@ Public Class KeypadForm
     ''' <summary>
     ''' Each showing starts empty. KeypadString holds the reset value until the entry ends.
     ''' </summary>
-    Private Sub KeypadForm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub KeypadForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Not Visible Then Exit Sub
         VersionLabel.Text = DBUtilities.FWVersion
         DateTimeLabel.Text = SystemRecord.SystemDateTimeWithoutMessaging(Now)
         InfoLabel.Text = ""

@@ -1,0 +1,38 @@
+''' <summary>
+''' Job 1 and 33: the database arrives on the thumb drive, and the next start loads it back.
+''' </summary>
+Public Class StartTests
+
+    <Fact>
+    Public Sub ThumbDriveImportFillsAndWritesTheTables()
+        ImportSampleDatabase()
+        Assert.Equal(3, EmployeeTable.Count)
+        Assert.Equal(4, IngredientTable.Count)
+        Assert.Equal(5, BaseEquipment.Key)
+        Assert.True(File.Exists(DatabasePath & "\" & EmployeeTableFileName))
+        Assert.True(File.Exists(DatabasePath & "\" & RecipeIngredientTableFileName))
+        Assert.True(DBVersionFileMatch())
+    End Sub
+
+    <Fact>
+    Public Sub LoadDatabaseReadsTheTablesBackAtTheNextStart()
+        ImportSampleDatabase()
+        EmployeeTable.Clear()
+        RecipeIngredientTable.Clear()
+        BaseEquipment = New Equipment
+        LoadDatabase()
+        Assert.Equal(3, EmployeeTable.Count)
+        Assert.Equal(5, RecipeIngredientTable.Count)
+        Assert.Equal("Truck 5", BaseEquipment.Name)
+    End Sub
+
+    <Fact>
+    Public Sub LoadDatabaseRejectsADatabaseOfAnotherVersion()
+        ImportSampleDatabase()
+        File.WriteAllText(DatabasePath & "\" & DBVersionFileName, "v0.99" & vbCrLf)
+        LoadDatabase()
+        Assert.Equal(0, EmployeeTable.Count)
+        Assert.False(File.Exists(DatabasePath & "\" & EmployeeTableFileName))
+    End Sub
+
+End Class
