@@ -144,4 +144,74 @@ Module Fixture
                End Sub
     End Function
 
+    ''' <summary>
+    ''' Runs an action as a touch on the row of the four- or eight-row list that holds the key.
+    ''' </summary>
+    Sub Choose4(ByVal Key As Integer, ByVal Then_ As SmartDeviceProject1.Action)
+        SmartDeviceProject1.Selector4Form.ListIndex = SmartDeviceProject1.Selector4Form.KeyList.IndexOf(Key)
+        Assert.True(SmartDeviceProject1.Selector4Form.ListIndex >= 0, "key not listed")
+        ProcessAction(Then_)
+    End Sub
+
+    Sub Choose8(ByVal Key As Integer, ByVal Then_ As SmartDeviceProject1.Action)
+        SmartDeviceProject1.Selector8Form.ListIndex = SmartDeviceProject1.Selector8Form.KeyList.IndexOf(Key)
+        Assert.True(SmartDeviceProject1.Selector8Form.ListIndex >= 0, "key not listed")
+        ProcessAction(Then_)
+    End Sub
+
+    ''' <summary>
+    ''' Hands a packet from the office to the program's packet processor, as RfComm does once a
+    ''' frame has passed its checksum: type 4 adds, type 8 modifies.
+    ''' </summary>
+    Sub Receive(ByVal PacketType As Byte, ByVal ID As Byte, ByVal ParamArray Fields() As Object)
+        Dim Bytes() As Byte = Frame(PacketType, ID, Fields)
+        Array.Copy(Bytes, 0, Comm.RxBuffer, 1, Bytes.Length)
+        Comm.RxTNX = PacketType
+        Comm.RxID = ID
+        Comm.RxIndex = 5
+        If PacketType = 4 Then PacketProcessor.ProcessPacketAdd() Else PacketProcessor.ProcessPacketModify()
+    End Sub
+
+    ''' <summary>
+    ''' A framed packet: type, ID, total length (high, low), the fields and the checksum. Integers
+    ''' go as 4 bytes, UShorts as 2, Bytes and Booleans as 1, Singles and Strings as text ended by a
+    ''' NUL, and Char arrays (times, HHMM) as their digits alone.
+    ''' </summary>
+    Function Frame(ByVal PacketType As Byte, ByVal ID As Byte, ByVal ParamArray Fields() As Object) As Byte()
+        Dim Bytes As New List(Of Byte) From {PacketType, ID, 0, 0}
+        For Each Field As Object In Fields
+            If TypeOf Field Is Integer Then
+                Bytes.AddRange(BitConverter.GetBytes(CInt(Field)).Reverse())
+            ElseIf TypeOf Field Is UShort Then
+                Bytes.AddRange(BitConverter.GetBytes(CUShort(Field)).Reverse())
+            ElseIf TypeOf Field Is Byte OrElse TypeOf Field Is Boolean Then
+                Bytes.Add(CByte(If(TypeOf Field Is Boolean, If(CBool(Field), 1, 0), Field)))
+            ElseIf TypeOf Field Is Char() Then
+                Bytes.AddRange(Text.Encoding.ASCII.GetBytes(CType(Field, Char())))
+            Else
+                Bytes.AddRange(Text.Encoding.ASCII.GetBytes(String.Format(Globalization.CultureInfo.InvariantCulture, "{0}", Field)))
+                Bytes.Add(0)
+            End If
+        Next
+        Dim Length As Integer = Bytes.Count + 1
+        Bytes(2) = CByte(Length \ 256)
+        Bytes(3) = CByte(Length Mod 256)
+        Bytes.Add(CByte(Bytes.Sum(Function(B) CInt(B)) Mod 256))
+        Return Bytes.ToArray
+    End Function
+
+    ''' <summary>
+    ''' The scripted side of the sample database, as the office sends it over the radio: scripting
+    ''' on, the morning period 05:00-11:00 and one feeding of Finisher for each pen at 07:30 on the
+    ''' truck, 20 lb a head.
+    ''' </summary>
+    Sub ReceiveScripts()
+        Receive(8, 22, 0, False, False, False, 0, False, Database.US_DATE, "lb", False, False, 0)
+        Receive(4, 3, 1, "Morning", 1, "0500".ToCharArray, "1100".ToCharArray)
+        Receive(4, 15, 1, 1, 1, 1, 17.0!, 20.0!, 0, "0730".ToCharArray, 5, False, 0.0!, 0)
+        Receive(4, 15, 2, 1, 2, 1, 17.0!, 20.0!, 0, "0730".ToCharArray, 5, False, 0.0!, 0)
+        SetAliasEquipmentKey(5)
+        SetAliasEquipmentType(Database.MOBILE)
+    End Sub
+
 End Module

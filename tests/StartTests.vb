@@ -7,7 +7,7 @@ Public Class StartTests
     Public Sub ThumbDriveImportFillsAndWritesTheTables()
         ImportSampleDatabase()
         Assert.Equal(3, EmployeeTable.Count)
-        Assert.Equal(4, IngredientTable.Count)
+        Assert.Equal(5, IngredientTable.Count)
         Assert.Equal(5, BaseEquipment.Key)
         Assert.True(File.Exists(DatabasePath & "\" & EmployeeTableFileName))
         Assert.True(File.Exists(DatabasePath & "\" & RecipeIngredientTableFileName))
