@@ -72,7 +72,9 @@ Module Fixture
     End Sub
 
     Function HistoryFiles(ByVal RecordType As String) As String()
-        Return Directory.GetFiles(HistoryPath, "*_" & RecordType & ".xml")
+        Dim Names() As String = Directory.GetFiles(HistoryPath, "*_" & RecordType & ".xml")
+        Array.Sort(Names)
+        Return Names
     End Function
 
     Function ReadHistory(Of T)(ByVal FileName As String) As T

@@ -1,0 +1,107 @@
+Imports Act = SmartDeviceProject1.Action
+
+''' <summary>
+''' Jobs 18 to 26: loads started on the start page, weighed in on the load screen ingredient by
+''' ingredient and dropped, with their history files and feed credits.
+''' </summary>
+Public Class LoadTests
+
+    Public Sub New()
+        ImportSampleDatabase()
+        LogIn(1)
+        SetAliasEquipmentKey(5)
+        SetAliasEquipmentType(Database.MOBILE)
+        SetWeight(1000)
+    End Sub
+
+    Private Shared Sub Advance(ByVal Gross As Integer, ByVal ParamArray Answers() As System.Action)
+        SetWeight(Gross)
+        WithDialogs(Sub() Forms.LoadForm.AdvanceLoad(), Answers)
+    End Sub
+
+    <Fact>
+    Public Sub ABatchRecipeLoadIsWeighedInAndDroppedIntoAPen()
+        ProcessAction(Act.ShowBatchRecipeSelector)
+        Choose8(2, Act.ShowBatchRecipeStartPage)
+        Assert.Equal("8000", Forms.MixStartForm.Label2.Text)
+        ProcessAction(Act.StartBatchRecipeLoad)
+        Assert.Equal("Hay", Forms.LoadForm.ItemLabel.Text)
+        Advance(5000)
+        Assert.Equal("Silage", Forms.LoadForm.ItemLabel.Text)
+        Advance(9010)
+        Choose8(20, Act.SetPenDropLocation)
+        Assert.Equal("Pen 101", Forms.LoadForm.ItemLabel.Text)
+        Advance(1000)
+        Dim Load As LoadHistoryTNX = ReadHistory(Of LoadHistoryTNX)(HistoryFiles("LoadHistoryTNX").Single)
+        Assert.Equal({8000, 8010, 2}, {Load.TargetAmountAF, Load.ActualAmountAF, Load.RecipeKey})
+        Assert.True(Load.BatchLoad)
+        Assert.Equal({4000, 4010}, HistoryFiles("LoadIngredientHistoryTNX").Select(Function(Name) ReadHistory(Of LoadIngredientHistoryTNX)(Name).ActualAmountAF))
+        Dim Drop As DropHistoryTNX = ReadHistory(Of DropHistoryTNX)(HistoryFiles("DropHistoryTNX").Single)
+        Assert.Equal({1, 8010, 1}, {Drop.PenKey, Drop.ActualAmountAF, Drop.DropSequenceNumber})
+        Assert.Equal(Load.LoadKey, Drop.LoadKey)
+        Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))
+        Assert.Equal(MixOperationType.NoMixing, ActiveLoad.MixOperation)
+    End Sub
+
+    <Fact>
+    Public Sub AnIngredientIsNotAdvancedOutsideItsToleranceWithoutTheRight()
+        LogIn(2)
+        ProcessAction(Act.ShowBatchRecipeSelector)
+        Choose8(2, Act.ShowBatchRecipeStartPage)
+        ProcessAction(Act.StartBatchRecipeLoad)
+        Advance(4000)
+        Assert.Equal(0, ActiveLoad.IngredientIndex)
+        Advance(4990)
+        Assert.Equal(1, ActiveLoad.IngredientIndex)
+        Assert.Equal(3990, LoadIngredientList(0).LoadedAmount)
+    End Sub
+
+    <Fact>
+    Public Sub AnAutomaticScriptedLoadDropsEachPenItsShareAndCreditsTheFeedings()
+        ReceiveScripts()
+        ProcessAction(Act.AutoScriptPeriodSelector)
+        Assert.Equal("3600", Forms.MixStartForm.Label2.Text)
+        ProcessAction(Act.StartAutoScriptLoad)
+        Assert.Equal({1800, 720, 1080}, LoadIngredientList.Select(Function(Ingredient) Ingredient.TargetAmount))
+        Advance(2800)
+        Advance(3520)
+        Advance(4780)
+        Assert.Equal(MixOperationType.Dropping, ActiveLoad.MixOperation)
+        Assert.Equal({2100, 1680}, LoadDropList.Select(Function(Drop) Drop.TargetAmount))
+        Advance(2680)
+        Advance(1000, Answer(True))
+        Dim Drops = HistoryFiles("DropHistoryTNX").Select(Function(Name) ReadHistory(Of DropHistoryTNX)(Name)).ToArray
+        Assert.Equal({1, 2}, Drops.Select(Function(Drop) Drop.FeedingKey))
+        Assert.Equal({2100, 1680}, Drops.Select(Function(Drop) Drop.ActualAmountAF))
+        Dim Credit As New FeedDropped
+        Assert.Equal(1, Credit.ReadRecordByScriptKey(1).DropCount)
+        Assert.Equal("All Loads Complete", Forms.DialogForm.Label2.Text)
+    End Sub
+
+    <Fact>
+    Public Sub APenCleanupPostsItsPickUpAndItsDrop()
+        ProcessAction(Act.ShowCleanupPenIngredientSelector)
+        Choose8(2, Act.SetCleanupPenIngredient)
+        Choose8(20, Act.StartPenCleanup)
+        Assert.Single(HistoryFiles("CleanupParentHistoryTNX"))
+        Advance(1300, Answer(False))
+        Dim PickUp As CleanupLoadHistoryTNX = ReadHistory(Of CleanupLoadHistoryTNX)(HistoryFiles("CleanupLoadHistoryTNX").Single)
+        Assert.Equal({300, 1, 100}, {PickUp.ActualAmountAF, PickUp.PenKey, PickUp.PenCount})
+        Choose8(14, Act.SetCleanupDropLocation)
+        Advance(1000)
+        Dim Drop As CleanupDropHistoryTNX = ReadHistory(Of CleanupDropHistoryTNX)(HistoryFiles("CleanupDropHistoryTNX").Single)
+        Assert.Equal({300, 14}, {Drop.ActualAmountAF, Drop.PenKey})
+    End Sub
+
+    <Fact>
+    Public Sub DropTargetsShareTheBoxAmongTheDropsStillOwed()
+        LoadDropList.Clear()
+        LoadDropList.Add(New MixDrop With {.ScheduledAmount = 600, .TargetAmount = 600})
+        LoadDropList.Add(New MixDrop With {.ScheduledAmount = 400, .TargetAmount = 400})
+        LoadDropList.Add(New MixDrop With {.ScheduledAmount = 500, .TargetAmount = 500, .Completed = True})
+        LoadDropList.Add(New MixDrop With {.ScheduledAmount = 30, .TargetAmount = 30, .CompletionAmount = 50})
+        CalcDropTargets(800)
+        Assert.Equal({480, 320, 500, 30}, LoadDropList.Select(Function(Drop) Drop.TargetAmount))
+    End Sub
+
+End Class
