@@ -47,10 +47,14 @@ Public Class ConnectForm
         Refresh()
     End Sub
 
+    ''' <summary>
+    ''' Wakes the radio thread while waiting, so it reads the reply as it arrives.
+    ''' </summary>
     Private Function WaitFor(ByVal Condition As Func(Of Boolean), ByVal Seconds As Integer) As Boolean
         Dim Deadline As Date = Now.AddSeconds(Seconds)
         Do Until Condition()
             If Now > Deadline Then Return False
+            Comm.CommThreadSignalEvent.Set()
             Application.DoEvents()
             Threading.Thread.Sleep(100)
         Loop

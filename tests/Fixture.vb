@@ -58,6 +58,25 @@ Module Fixture
         Assert.True(Done(), "the monitor did not finish its work")
     End Sub
 
+    ''' <summary>
+    ''' Lets the screens run (timers, scale readings) until the condition holds.
+    ''' </summary>
+    Function PumpUntil(ByVal Done As Func(Of Boolean)) As Boolean
+        Dim Deadline As Date = Now.AddSeconds(10)
+        Do Until Done() OrElse Now > Deadline
+            System.Windows.Forms.Application.DoEvents()
+            Thread.Sleep(50)
+        Loop
+        Return Done()
+    End Function
+
+    ''' <summary>
+    ''' One tick of a screen's timer.
+    ''' </summary>
+    Sub Tick(ByVal Clock As System.Windows.Forms.Timer)
+        GetType(System.Windows.Forms.Timer).GetMethod("OnTick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Clock, New Object() {EventArgs.Empty})
+    End Sub
+
     Sub LogIn(ByVal EmployeeKey As Integer)
         LoggedInUser = LoggedInUser.ReadRecordByKey(EmployeeKey)
         LoggedInCompany = Company.ReadRecordByIndex(0)
