@@ -87,7 +87,11 @@ Module Fixture
     ''' </summary>
     Sub SetWeight(ByVal Gross As Integer)
         File.WriteAllText(WeightFile, Gross.ToString)
-        Thread.Sleep(700)
+        Thread.Sleep(300)
+        Dim Deadline As Date = Now.AddSeconds(3)
+        Do Until ActiveLoad.CurrentGrossWeight = Gross OrElse Now > Deadline
+            Thread.Sleep(50)
+        Loop
     End Sub
 
     Function HistoryFiles(ByVal RecordType As String) As String()
