@@ -1,7 +1,8 @@
 ' Stand-in for the M3060 SDK, the scale indicator's own library (a device that is not on this
 ' machine). It has only the members the program calls. The gross weight is read from the text file
-' that the environment variable M3060_WEIGHT_FILE names (a number; 0 when unset or unreadable), so a
-' tester can change it while the program runs; net, tare, zero, hold and motion are worked out here.
+' that the environment variable M3060_WEIGHT_FILE names (a number; 0 when unset, the last reading while
+' the file is being rewritten), so a tester can change it while the program runs; net, tare, zero,
+' hold and motion are worked out here.
 Namespace M3060.Weighing
 
     Public Class ScaleDevice
@@ -57,13 +58,15 @@ Namespace M3060.Weighing
             Return If(unit = 1, "kg", "lb")
         End Function
 
-        Private Shared Function RawWeight() As Double
+        Private LastReading As Double
+
+        Private Function RawWeight() As Double
             Dim value As Double
             Try
-                Double.TryParse(IO.File.ReadAllText(Environment.GetEnvironmentVariable("M3060_WEIGHT_FILE")).Trim(), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, value)
+                If Double.TryParse(IO.File.ReadAllText(Environment.GetEnvironmentVariable("M3060_WEIGHT_FILE")).Trim(), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, value) Then LastReading = value
             Catch
             End Try
-            Return value
+            Return LastReading
         End Function
 
         Private Function Gross() As Double
