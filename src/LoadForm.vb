@@ -292,23 +292,22 @@ Public Class LoadForm
     ''' </summary>
     Private Sub NextDrop()
         Dim BoxWeight As Integer = ActiveLoad.CurrentGrossWeight - ActiveLoad.LoadTareWeight
+        Dim Selector As Action = Action.NoAction
         If ActiveLoad.DropToEquipmentKey = 0 AndAlso BoxWeight > BaseEquipment.MinimumScaleDetect Then
-            ActiveLoad.MixOperation = MixOperationType.DropSelection
             Select Case ActiveLoad.DroppingOperation
                 Case DroppingOperationType.BatchPremixDrop
-                    BackupActiveLoad()
-                    FormActions.ProcessAction(Action.ShowBatchPremixDropSelector)
-                    Exit Sub
+                    Selector = Action.ShowBatchPremixDropSelector
                 Case DroppingOperationType.BatchRecipeDrop, DroppingOperationType.BatchIngredientDrop
-                    BackupActiveLoad()
-                    FormActions.ProcessAction(Action.ShowBatchPenDropSelector)
-                    Exit Sub
+                    Selector = Action.ShowBatchPenDropSelector
                 Case DroppingOperationType.CleanupDrop
-                    BackupActiveLoad()
-                    FormActions.ProcessAction(Action.ShowCleanupDropSelector)
-                    Exit Sub
+                    Selector = Action.ShowCleanupDropSelector
             End Select
-            ActiveLoad.MixOperation = MixOperationType.Dropping
+        End If
+        If Selector <> Action.NoAction Then
+            ActiveLoad.MixOperation = MixOperationType.DropSelection
+            BackupActiveLoad()
+            FormActions.ProcessAction(Selector)
+            Exit Sub
         End If
         ActiveLoad.DropIndex += 1
         If ActiveLoad.DropIndex < ActiveLoad.DropCount Then
