@@ -13,9 +13,20 @@ Module Fixture
     Public ReadOnly WeightFile As String = Path.GetFullPath("scale-weight.txt")
 
     ''' <summary>
-    ''' Empties the data, history and error folders and the tables, and takes the drive out.
+    ''' Closes every screen and stops its timers, which no container disposes and which would
+    ''' run on into the next test (the Start menu's daily reset among them), empties the data,
+    ''' history and error folders and the tables, and takes the drive out.
     ''' </summary>
     Sub FreshDevice()
+        For Each Instance As FieldInfo In Forms.GetType.GetFields.Where(Function(Field) GetType(Form).IsAssignableFrom(Field.FieldType))
+            Dim Screen As Form = CType(Instance.GetValue(Forms), Form)
+            If Screen Is Nothing Then Continue For
+            For Each Clock As FieldInfo In Screen.GetType.GetFields(BindingFlags.NonPublic Or BindingFlags.Instance).Where(Function(Field) Field.FieldType Is GetType(System.Windows.Forms.Timer))
+                CType(Clock.GetValue(Screen), IDisposable).Dispose()
+            Next
+            Screen.Dispose()
+            Instance.SetValue(Forms, Nothing)
+        Next
         Environment.SetEnvironmentVariable("M3060_WEIGHT_FILE", WeightFile)
         File.WriteAllText(WeightFile, "0")
         Database.SystemRunning = False
