@@ -67,6 +67,17 @@ Public Module Comm
     End Sub
 
     ''' <summary>
+    ''' Does what DataReceived does on the device, which Mono never raises: wakes the radio
+    ''' thread while the radio port has bytes waiting, until the program stops.
+    ''' </summary>
+    Public Sub RfDataMonitor()
+        Do While Database.SystemRunning
+            If RfPort.IsOpen AndAlso RfPort.BytesToRead > 0 Then CommThreadSignalEvent.Set()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>
     ''' The two weight displays of the scale-only screen and the LED clear.
     ''' </summary>
     Public Class LedComm

@@ -8,7 +8,7 @@ Module Program
     Dim M3060Menus As New M3060.Notification
 
     ''' <summary>
-    ''' Loads the database, starts the radio and thumb-drive loops on background threads, wires the
+    ''' Loads the database, starts the radio (with its data-waiting watch) and thumb-drive loops on background threads, wires the
     ''' indicator's menu and power keys and the Start menu's exit picture, and runs the Start menu.
     ''' </summary>
     Sub Main()
@@ -20,7 +20,7 @@ Module Program
             DialogForm.ShowModalException("Database Load Error", ex.ToString)
         End Try
         Comm.OpenDisplayPorts()
-        For Each Monitor As Threading.ThreadStart In New Threading.ThreadStart() {AddressOf RfComm.RxMonitor, AddressOf RfComm.ThumbDriveMonitor, AddressOf FeedForemanData.ThumbDriveMonitor}
+        For Each Monitor As Threading.ThreadStart In New Threading.ThreadStart() {AddressOf RfComm.RxMonitor, AddressOf Comm.RfDataMonitor, AddressOf RfComm.ThumbDriveMonitor, AddressOf FeedForemanData.ThumbDriveMonitor}
             Dim MonitorThread As New Threading.Thread(Monitor)
             MonitorThread.IsBackground = True
             MonitorThread.Start()

@@ -207,7 +207,14 @@ Public Class Selector4Form
     End Sub
 
     Private Sub PanelMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
-        Handles Panel10.MouseUp, Panel11.MouseUp, Panel13.MouseUp, Panel12.MouseUp
+        Handles Panel10.MouseUp, Panel11.MouseUp, Panel13.MouseUp, Panel12.MouseUp, _
+        Label10.MouseUp, Label11.MouseUp, Label12.MouseUp, Label13.MouseUp, _
+        Label20.MouseUp, Label21.MouseUp, Label22.MouseUp, Label23.MouseUp, _
+        Label30.MouseUp, Label31.MouseUp, Label32.MouseUp, Label33.MouseUp, _
+        Label40.MouseUp, Label41.MouseUp, Label42.MouseUp, Label43.MouseUp, _
+        Label50.MouseUp, Label51.MouseUp, Label52.MouseUp, Label53.MouseUp
+        ' A touch on a row's text is a touch on its row, as on the indicator.
+        If TypeOf sender Is Label Then sender = sender.Parent
         InfoLabel.Text = MyLanguageRecord.GetTerm(217, "Processing... Stand By")
         InfoLabel.Refresh()
         ' This lets the stand-by text paint before the selected action, which may take a while,
@@ -267,7 +274,13 @@ Public Class Selector4Form
     End Sub
 
     Private Sub PanelMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
-        Handles Panel10.MouseDown, Panel11.MouseDown, Panel12.MouseDown, Panel13.MouseDown
+        Handles Panel10.MouseDown, Panel11.MouseDown, Panel12.MouseDown, Panel13.MouseDown, _
+        Label10.MouseDown, Label11.MouseDown, Label12.MouseDown, Label13.MouseDown, _
+        Label20.MouseDown, Label21.MouseDown, Label22.MouseDown, Label23.MouseDown, _
+        Label30.MouseDown, Label31.MouseDown, Label32.MouseDown, Label33.MouseDown, _
+        Label40.MouseDown, Label41.MouseDown, Label42.MouseDown, Label43.MouseDown, _
+        Label50.MouseDown, Label51.MouseDown, Label52.MouseDown, Label53.MouseDown
+        If TypeOf sender Is Label Then sender = sender.Parent
         If sender.Equals(Panel10) Then
             Panel10.BackColor = Color.Goldenrod
             Panel10.Refresh()

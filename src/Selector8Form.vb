@@ -46,7 +46,10 @@ Public Class Selector8Form
 
     Private Sub PanelMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _
     Panel1.MouseDown, Panel0.MouseDown, Panel2.MouseDown, Panel3.MouseDown, Panel4.MouseDown, _
-    Panel5.MouseDown, Panel6.MouseDown, Panel7.MouseDown
+    Panel5.MouseDown, Panel6.MouseDown, Panel7.MouseDown, _
+    DataLabel0.MouseDown, DataLabel1.MouseDown, DataLabel2.MouseDown, DataLabel3.MouseDown, DataLabel4.MouseDown, DataLabel5.MouseDown, DataLabel6.MouseDown, DataLabel7.MouseDown
+        ' A touch on a row's text is a touch on its row, as on the indicator.
+        If TypeOf sender Is Label Then sender = sender.Parent
         If sender.Equals(Panel0) Then
             Panel0.BackColor = Color.Goldenrod
             Panel0.Refresh()
@@ -76,7 +79,9 @@ Public Class Selector8Form
 
     Private Sub PanelMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles _
          Panel1.MouseUp, Panel0.MouseUp, Panel2.MouseUp, Panel3.MouseUp, Panel4.MouseUp, _
-         Panel5.MouseUp, Panel6.MouseUp, Panel7.MouseUp
+         Panel5.MouseUp, Panel6.MouseUp, Panel7.MouseUp, _
+         DataLabel0.MouseUp, DataLabel1.MouseUp, DataLabel2.MouseUp, DataLabel3.MouseUp, DataLabel4.MouseUp, DataLabel5.MouseUp, DataLabel6.MouseUp, DataLabel7.MouseUp
+        If TypeOf sender Is Label Then sender = sender.Parent
         ' The text is painted and DoEvents pumps pending messages before ProcessAction runs. This
         ' lets the user see the notice while the action works.
         InfoLabel.Text = MyLanguageRecord.GetTerm(217, "Processing... Stand By")

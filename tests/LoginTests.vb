@@ -8,7 +8,7 @@ Public Class LoginTests
         ImportSampleDatabase()
         Press(Forms.StartMenuForm.PictureBox1)
         Assert.Equal({"Bob Driver", "Carl Feeder"}, SmartDeviceProject1.Selector8Form.StringList.ToArray)
-        WithDialogs(Sub() Press(Forms.Selector8Form.Panel0), Keys("5678E"))
+        WithDialogs(Sub() Press(Forms.Selector8Form.DataLabel0), Keys("5678E"))
         Assert.True(Forms.KeypadForm.MaskKeycode)
         Assert.Equal(2, LoggedInUser.Key)
         Assert.Equal("North Yard", LoggedInCompany.Name)

@@ -34,23 +34,30 @@ Public Class RadioTests
         LogIn(1)
     End Sub
 
+    ''' <summary>
+    ''' The radio thread and its data-waiting watch, as Sub Main starts them: nothing else wakes
+    ''' the radio thread when the office writes.
+    ''' </summary>
     Private Sub StartRadio()
         Comm.CommThreadSignalEvent.Reset()
         Database.SystemRunning = True
         Radio = New Thread(AddressOf RfComm.RxMonitor)
         Radio.Start()
+        Call New Thread(AddressOf Comm.RfDataMonitor).Start()
         Assert.True(PumpUntil(Function() Comm.RfPort.IsOpen))
         Thread.Sleep(300)
     End Sub
 
     ''' <summary>
-    ''' Stops the radio thread; a stray byte ends its wait for a frame.
+    ''' Stops the radio thread; a stray byte ends its wait for a frame, the signal its wait for
+    ''' bytes.
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Database.SystemRunning = False
         If Radio IsNot Nothing Then
             Do Until Radio.Join(300)
                 Send(New Byte() {0})
+                Comm.CommThreadSignalEvent.Set()
             Loop
         End If
     End Sub
@@ -59,7 +66,6 @@ Public Class RadioTests
         Office.Write(Bytes, 0, Bytes.Length)
         Office.Flush()
         Thread.Sleep(100)
-        Comm.CommThreadSignalEvent.Set()
     End Sub
 
     Private Function ReadBytes(ByVal Count As Integer) As Byte()
