@@ -240,11 +240,12 @@ Public Enum Action
     '******************************************************************************************************************
     Custom8
     ''' <summary>
-    ''' Custom8 is 134 and this member is 135, the highest value. New members added after this one
-    ''' leave all existing values unchanged.
+    ''' Custom8 is 134 and this member is 135. New members added after the last one leave all
+    ''' existing values unchanged.
     ''' </summary>
     BunkScoreSort                                   'Bunk Score sort utilizing Central Server
     BatchRec = ShowBatchIngredientSelector          'Selector icon 4 on the batch recipe list
     BatchIng = ShowBatchRecipeSelector              'Selector icon 4 on the batch ingredient list
+    LogInToCompany = BunkScoreSort + 1              'Log in to the company chosen from the company list
 
 End Enum

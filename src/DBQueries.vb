@@ -25,9 +25,10 @@ Public Class DBQueries
         Else
             Dim StringCount As Integer
             Dim InLoop As Integer
-            For InLoop = 0 To EmployeeTable.Count
+            For InLoop = 0 To EmployeeTable.Count - 1
                 If Employee.ReadRecordByIndex(InLoop).Number = LoggedInUser.Number Then StringCount += 1
             Next
+            EmployeeCompanyTotal = StringCount
         End If
 
     End Function
@@ -39,13 +40,25 @@ Public Class DBQueries
         Selector8Form.ClearSelectorLists()
         For InLoop = 0 To CompanyTable.Count - 1
             NewComp = Company.ReadRecordByIndex(InLoop)
-            ' A logged-in user whose Key is 0 sees every company. Any other user sees only their
-            ' own company.
-            If LoggedInUser.Key = 0 OrElse LoggedInUser.CompanyKey = NewComp.Key Then
+            ' A logged-in user of company 0 sees every company. Any other user sees the companies
+            ' of their records with the same Number.
+            If LoggedInUser.CompanyKey = 0 OrElse EmployeeCompanyRecord(NewComp.Key) IsNot Nothing Then
                 Selector8Form.StringList.Add(NewComp.Name)
                 Selector8Form.KeyList.Add(NewComp.Key)
             End If
         Next
+    End Function
+
+    ''' <summary>
+    ''' The logged-in employee's record (the same Number) in the company, or Nothing.
+    ''' </summary>
+    Public Shared Function EmployeeCompanyRecord(ByVal CompanyKey As Integer) As Employee
+        Dim Record As Employee
+        For InLoop As Integer = 0 To EmployeeTable.Count - 1
+            Record = Employee.ReadRecordByIndex(InLoop)
+            If Record.Number = LoggedInUser.Number AndAlso Record.CompanyKey = CompanyKey Then Return Record
+        Next
+        Return Nothing
     End Function
 
 #End Region

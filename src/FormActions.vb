@@ -116,11 +116,12 @@ Module FormActions
                         ' code of 1234.
                         If Int(KeypadValue) = LoggedInUser.ScaleLoginCode Then   ' ********************************* Login Good
                             ' An employee with more than one company must pick one. Otherwise the
-                            ' record at index 0 becomes the logged-in company.
+                            ' employee's own company becomes the logged-in company (for company 0,
+                            ' the only record).
                             If EmployeeCompanyTotal() > 1 Then
                                 ProcessAction(Action.ShowCompanySelector)
                             Else
-                                LoggedInCompany = Company.ReadRecordByIndex(0)
+                                LoggedInCompany = If(LoggedInUser.CompanyKey = 0, Company.ReadRecordByIndex(0), LoggedInCompany.ReadRecordByKey(LoggedInUser.CompanyKey))
                                 ProcessAction(Action.ShowHomePageLogIn)
                             End If
                         Else
@@ -135,7 +136,7 @@ Module FormActions
 
             Case Action.ShowCompanySelector
                 EmployeeCompanies()
-                Selector8Form.SetFormActions(4, 0, 0)
+                Selector8Form.SetFormActions(Action.LogInToCompany, 0, 0)
                 Selector8Form.SetFormKeyActions(0, 0, 1)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(41, "User Company Log In"), MyLanguage.GetTerm(42, "Select your User Name"))
@@ -143,6 +144,11 @@ Module FormActions
                 Selector8Form.HideNavIcons()
                 Selector8Form.DisableMessageProcessing()
                 Selector8Form.ShowSelector(True)
+
+            Case Action.LogInToCompany
+                LoggedInCompany = LoggedInCompany.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
+                If EmployeeCompanyRecord(LoggedInCompany.Key) IsNot Nothing Then LoggedInUser = EmployeeCompanyRecord(LoggedInCompany.Key)
+                ProcessAction(Action.ShowHomePageLogIn)
 
             Case Action.ShowHomePageLogIn
                 HomeForm.SetHomeFormUserContent()
