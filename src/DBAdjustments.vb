@@ -253,7 +253,8 @@ Public Class DBAdjustments
 
         FeedScript = FeedScript.ReadRecordByKey(ScriptKey)
         Pen = Pen.ReadRecordByKey(FeedScript.PenKey)
-        PctDM = RecipeIngredient.RecipePctDM(FeedScript.RecipeKey)
+        ' The active recipe's fraction: with an alternate active, loads are made of the alternate.
+        PctDM = RecipeIngredient.RecipePctDM(New Recipe().ActiveRecipeKey(FeedScript.RecipeKey))
 
         OldAF = FeedScript.AFHD
         OldDM = FeedScript.DMHD
@@ -345,9 +346,9 @@ Public Class DBAdjustments
             FeedScript = FeedScript.ReadRecordByIndex(scriptindex)
             If FeedScript.PenKey = PenKey Then
                 ScriptKeyList.Add(FeedScript.Key)
-                ' Each feeding uses its own recipe's DM fraction, so a pen fed several recipes
-                ' keeps a consistent DM/AF pair on every feeding.
-                PctDM = RecipeIngredient.RecipePctDM(FeedScript.RecipeKey)
+                ' Each feeding uses its own active recipe's DM fraction, so a pen fed several
+                ' recipes keeps a consistent DM/AF pair on every feeding.
+                PctDM = RecipeIngredient.RecipePctDM(New Recipe().ActiveRecipeKey(FeedScript.RecipeKey))
                 Dim OldScriptAF = FeedScript.AFHD
                 Dim OldScriptDM = FeedScript.DMHD
 
@@ -399,9 +400,8 @@ Public Class DBAdjustments
                 TruckFeedingTNX.NewFeedingAmount = FeedScript.DMHD
                 TruckFeedingTNX.PenKey = Pen.Key
                 TruckFeedingTNX.PenCount = Pen.Count
-                ' PctDM still holds the fraction of the last feeding matched in the loop above, so
-                ' every truck record carries that one value.
-                TruckFeedingTNX.AdjustmentPctDM = PctDM
+                ' Each truck record carries its own feeding's fraction, as the loop above used it.
+                TruckFeedingTNX.AdjustmentPctDM = RecipeIngredient.RecipePctDM(New Recipe().ActiveRecipeKey(FeedScript.RecipeKey))
                 TruckFeedingTNX.AdjustmentMethod = AdjustMethod.DryMatter
                 TruckFeedingTNX.EmployeeKey = Database.LoggedInUser.Key
                 TruckFeedingTNX.CompanyKey = Database.LoggedInCompany.Key

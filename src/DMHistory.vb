@@ -41,9 +41,9 @@ Public Class DMHistory
                 End If
                 MyIndex = MyIndex + 1
             Loop
+            ' With no match, a blank record is returned and the table is left alone.
             If Not Found Then
-                MyDMHistory.PercentDM = 0.0
-                MyDMHistory.ModificationTime = New Date
+                MyDMHistory = New DMHistory
             End If
             Return MyDMHistory
         End SyncLock

@@ -44,10 +44,10 @@ Public Class PenCountHistory
                 RecordIndex = RecordIndex + 1
             Loop
 
-            ' With no match, Count is 0 and ModificationTime is Nothing, the minimum DateTime.
+            ' With no match, a blank record (Count 0, ModificationTime the minimum DateTime) is
+            ' returned and the table is left alone.
             If RecordFound = False Then
-                PenCountHistoryRecord.Count = 0
-                PenCountHistoryRecord.ModificationTime = Nothing
+                PenCountHistoryRecord = New PenCountHistory
             End If
 
             ' A found record is the table's own instance, so changing it changes the table.

@@ -51,13 +51,10 @@ Public Class PenDailyHistory
                 RecordIndex = RecordIndex + 1
             Loop
 
-            ' With no match, both amounts and Count are 0 and CompletionTime is Nothing, the
-            ' minimum DateTime.
+            ' With no match, a blank record (amounts and Count 0, CompletionTime the minimum
+            ' DateTime) is returned and the table is left alone.
             If RecordFound = False Then
-                PenDailyHistoryRecord.AmountAF = 0
-                PenDailyHistoryRecord.AmountDM = 0
-                PenDailyHistoryRecord.Count = 0
-                PenDailyHistoryRecord.CompletionTime = Nothing
+                PenDailyHistoryRecord = New PenDailyHistory
             End If
 
             ' A found record is the table's own instance, so changing it changes the table.

@@ -50,13 +50,11 @@ Public Class PenPeriodHistory
                 RecordIndex = RecordIndex + 1
             Loop
 
-            ' Without a match, the result has zero amounts, Count 0 and CompletionTime Nothing,
-            ' the minimum DateTime. A Count of 0 alone does not tell a miss from a stored record.
+            ' Without a match, a blank record (zero amounts, Count 0 and CompletionTime the minimum
+            ' DateTime) is returned and the table is left alone. A Count of 0 alone does not tell
+            ' a miss from a stored record.
             If RecordFound = False Then
-                PenPeriodHistoryRecord.AmountAF = 0
-                PenPeriodHistoryRecord.AmountDM = 0
-                PenPeriodHistoryRecord.Count = 0
-                PenPeriodHistoryRecord.CompletionTime = Nothing
+                PenPeriodHistoryRecord = New PenPeriodHistory
             End If
 
             ' A found record is the stored instance itself, so edits to it reach the table.

@@ -34,6 +34,8 @@ Public Class AdjustmentTests
         Receive(4, 4, 2, 82, "261201060000".ToCharArray)
         Receive(4, 4, 2, 81, "261202060000".ToCharArray)
         ProcessAction(Act.ShowPenCountSelector)
+        WithDialogs(Sub() Choose4(1, Act.ShowPenCountHistoryPage), Sub() Press(Forms.HistoryForm.Row1Col1))
+        Assert.Equal("0", Forms.HistoryForm.Row1Col1.Text)
         WithDialogs(Sub() Choose4(2, Act.ShowPenCountHistoryPage), Sub() Press(Forms.HistoryForm.Row1Col1))
         Assert.Equal("Pen 102", Forms.HistoryForm.SubjectLabel.Text)
         Assert.Equal({"82", "81", "0"}, {Forms.HistoryForm.Row1Col1.Text, Forms.HistoryForm.Row2Col1.Text, Forms.HistoryForm.Row3Col1.Text})
@@ -123,6 +125,27 @@ Public Class AdjustmentTests
         WithDialogs(Sub() Choose4(2, Act.DailyAmountEntry), Keys("30E"))
         Assert.Equal(30.0!, FeedScript.ReadRecordByIndex(1).AFHD)
         Assert.Equal(30.0!, ReadHistory(Of PenDailyAdjustmentTNX)(HistoryFiles("PenDailyAdjustmentTNX").Single).NewDailyAmount)
+    End Sub
+
+    <Fact>
+    Public Sub DailyAmountTruckRecordsCarryEachFeedingsFraction()
+        ReceiveScripts()
+        Receive(4, 15, 3, 1, 1, 2, 12.5!, 20.0!, 0, "0930".ToCharArray, 5, False, 0.0!, 0)
+        ProcessAction(Act.ShowDailyAdjustFeedingSelector)
+        WithDialogs(Sub() Choose4(1, Act.DailyAmountEntry), Keys("60E"))
+        Assert.Equal({0.71!, 0.625!}, HistoryFiles("TruckFeedingAdjustmentTNX").Select(Function(Name) ReadHistory(Of TruckFeedingAdjustmentTNX)(Name)).OrderBy(Function(Change) Change.FeedingKey).Select(Function(Change) Change.AdjustmentPctDM))
+    End Sub
+
+    <Fact>
+    Public Sub PeriodAmountConvertsWithTheActiveAlternateRecipe()
+        ReceiveScripts()
+        Receive(4, 9, 1, 1, 2)
+        ProcessAction(Act.ShowAlternateRecipeSelector)
+        Choose8(1, Act.ShowAlternateRecipeSwapSelector)
+        Choose4(2, Act.SwapAlternateRecipe)
+        ProcessAction(Act.ShowPeriodAdjustPeriodSelector)
+        WithDialogs(Sub() Choose4(1, Act.PeriodAmountEntry), Keys("24E"))
+        Assert.Equal(15.0!, FeedScript.ReadRecordByIndex(0).DMHD)
     End Sub
 
 End Class
