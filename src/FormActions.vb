@@ -1421,6 +1421,7 @@ Module FormActions
                         MyActionCode = Action.StartCleanupFillerLoad
                     End If
                 End If
+                LoadForm.PostCleanupPickUp()
                 ProcessAction(MyActionCode)
 
             Case Action.StartCleanupIngredientLoad

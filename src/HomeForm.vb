@@ -24,11 +24,13 @@ Public Class HomeForm
     End Sub
 
     ''' <summary>
-    ''' A load left in progress by a restart is taken up again before the home page shows.
+    ''' A load left in progress by a restart is taken up again, at its ingredient or drop, before
+    ''' the home page shows.
     ''' </summary>
     Public Sub ShowHomeForm()
         If IO.File.Exists(Database.DatabasePath & "\CurrentLoad.xml") Then
             RestoreActiveLoad()
+            If ActiveLoad.MixOperation = MixOperationType.Dropping Then LoadForm.SetCurrentDropLocation() Else LoadForm.SetLoadFormIngredient()
             LoadForm.ShowLoadForm(ActiveLoad.LoadName)
             Exit Sub
         End If

@@ -67,12 +67,12 @@ Public Class LoadForm
     End Sub
 
     ''' <summary>
-    ''' The ingredient at IngredientIndex starts loading now.
+    ''' The ingredient at IngredientIndex starts loading now, or goes on as restored.
     ''' </summary>
     Public Sub SetLoadFormIngredient()
         If ActiveLoad.IngredientIndex >= LoadIngredientList.Count Then Exit Sub
         Dim Ingredient As MixIngredient = LoadIngredientList(ActiveLoad.IngredientIndex)
-        Ingredient.StartTime = Now
+        If Ingredient.StartTime = Nothing Then Ingredient.StartTime = Now
         ItemLabel.Text = Ingredient.Name
         LocationLabel.Text = Ingredient.LocationName
         IndexLabel.Text = (ActiveLoad.IngredientIndex + 1) & " / " & LoadIngredientList.Count
@@ -84,12 +84,12 @@ Public Class LoadForm
     End Sub
 
     ''' <summary>
-    ''' The drop at DropIndex starts now.
+    ''' The drop at DropIndex starts now, or goes on as restored.
     ''' </summary>
     Public Sub SetCurrentDropLocation()
         If ActiveLoad.DropIndex >= LoadDropList.Count Then Exit Sub
         Dim Drop As MixDrop = LoadDropList(ActiveLoad.DropIndex)
-        Drop.StartTime = Now
+        If Drop.StartTime = Nothing Then Drop.StartTime = Now
         ItemLabel.Text = Drop.LocationName
         LocationLabel.Text = ""
         IndexLabel.Text = (ActiveLoad.DropIndex + 1) & " / " & ActiveLoad.DropCount
@@ -168,7 +168,7 @@ Public Class LoadForm
             Case MixOperationType.MixingIngredient
                 If LoggedInUser.MixerAdvance Then EndMix() Else Beep()
             Case MixOperationType.Dropping
-                CompleteDrop()
+                If ActiveLoad.DropIndex < LoadDropList.Count Then CompleteDrop() Else FinishLoad()
         End Select
     End Sub
 
@@ -214,16 +214,18 @@ Public Class LoadForm
     End Sub
 
     ''' <summary>
-    ''' Posts the load's history, then starts its drops as its dropping operation says.
+    ''' Posts the load's history (a cleanup, what was picked up at this pen; an auto-size batch's
+    ''' first ingredient, its ingredient record alone), then starts its drops as its dropping
+    ''' operation says.
     ''' </summary>
     Private Sub CompleteLoad()
         Dim FinalLoadWeight As Integer = ActiveLoad.CurrentGrossWeight - ActiveLoad.LoadTareWeight
         ActiveLoad.EndTime = Now
         CalcLoadKey()
         If ActiveLoad.LoadingOperation = LoadingOperationType.CleanupByPenLoad OrElse ActiveLoad.LoadingOperation = LoadingOperationType.CleanupByListLoad Then
-            PostCleanupLoadHistory(FinalLoadWeight)
+            PostCleanupLoadHistory(ActiveLoad.CurrentGrossWeight - ActiveLoad.IngredientTareWeight)
         Else
-            PostLoadHistory(FinalLoadWeight)
+            If ActiveLoad.LoadingOperation <> LoadingOperationType.AutoSizeFirstIngredientLoad Then PostLoadHistory(FinalLoadWeight)
             PostIngredientHistory()
         End If
         ActiveLoad.MixOperation = MixOperationType.DropSelection
@@ -318,6 +320,17 @@ Public Class LoadForm
         Else
             FinishLoad()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The cleanup feed picked up so far goes into a scripted recipe: its pick-up is posted as a
+    ''' completed one.
+    ''' </summary>
+    Public Sub PostCleanupPickUp()
+        LoadIngredientList(0).EndTime = Now
+        ActiveLoad.EndTime = Now
+        CalcLoadKey()
+        PostCleanupLoadHistory(ActiveLoad.CurrentGrossWeight - ActiveLoad.IngredientTareWeight)
     End Sub
 
     Private Sub FinishLoad()

@@ -94,6 +94,71 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Public Sub ABatchByPenListWithNoPenEndsAsAfterItsLastDrop()
+        ProcessAction(Act.ShowBatchByPenListRecipeSelector)
+        Choose8(2, Act.ShowBatchByPenListPenSelector)
+        ProcessAction(Act.ShowBatchByPenListStartPage)
+        ProcessAction(Act.StartBatchByPenListLoad)
+        Do While ActiveLoad.MixOperation = MixOperationType.LoadingIngredient
+            Advance(1000)
+        Loop
+        Advance(1000)
+        Assert.Equal(MixOperationType.NoMixing, ActiveLoad.MixOperation)
+        Assert.True(Forms.Selector8Form.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub AnAutoSizedBatchPostsOneLoadAndEachIngredientOnce()
+        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(True))
+        Choose8(2, Act.ShowBatchAutoSizeRecipeSelector)
+        Choose8(2, Act.ShowBatchAutoSizeStartPage)
+        ProcessAction(Act.StartBatchAutoSizeLoad)
+        Advance(3000)
+        Assert.Equal("Silage", Forms.LoadForm.ItemLabel.Text)
+        Advance(5000)
+        Assert.Equal(4000, ReadHistory(Of LoadHistoryTNX)(HistoryFiles("LoadHistoryTNX").Single).ActualAmountAF)
+        Assert.Equal({2000, 2000}, HistoryFiles("LoadIngredientHistoryTNX").Select(Function(Name) ReadHistory(Of LoadIngredientHistoryTNX)(Name).ActualAmountAF))
+    End Sub
+
+    <Fact>
+    Public Sub EachPenOfACleanupListPostsWhatWasPickedUpThere()
+        ProcessAction(Act.ShowCleanupPenListIngredientSelector)
+        Choose8(2, Act.SetCleanupPenListIngredient)
+        Choose8(20, Act.AddCleanupPenListLocation)
+        ProcessAction(Act.ShowCleanupPenListSelector)
+        Choose8(21, Act.AddCleanupPenListLocation)
+        ProcessAction(Act.StartPenListCleanup)
+        Advance(1300, Answer(True))
+        Advance(1500, Answer(False))
+        Assert.Equal({300, 200}, HistoryFiles("CleanupLoadHistoryTNX").Select(Function(Name) ReadHistory(Of CleanupLoadHistoryTNX)(Name).ActualAmountAF))
+    End Sub
+
+    <Fact>
+    Public Sub CleanupFeedReusedInAScriptedRecipePostsItsPickUp()
+        ReceiveScripts()
+        ProcessAction(Act.ShowCleanupPenIngredientSelector)
+        Choose8(2, Act.SetCleanupPenIngredient)
+        Choose8(20, Act.StartPenCleanup)
+        SetWeight(1300)
+        Press(Forms.LoadForm.CleanRecipePicture)
+        Choose4(SmartDeviceProject1.Selector4Form.KeyList(0), Act.StartScriptedCleanupRecipe)
+        Dim PickUp As CleanupLoadHistoryTNX = ReadHistory(Of CleanupLoadHistoryTNX)(HistoryFiles("CleanupLoadHistoryTNX").Single)
+        Assert.Equal({300, 1}, {PickUp.ActualAmountAF, PickUp.PenKey})
+    End Sub
+
+    <Fact>
+    Public Sub ALoadRestoredAfterARestartShowsItsCurrentIngredient()
+        ProcessAction(Act.ShowBatchRecipeSelector)
+        Choose8(2, Act.ShowBatchRecipeStartPage)
+        ProcessAction(Act.StartBatchRecipeLoad)
+        Advance(5000)
+        Forms.LoadForm = Nothing
+        ActiveLoad = New ActiveLoadRecord
+        ProcessAction(Act.ShowHomePage)
+        Assert.Equal({"Silage", "2 / 2"}, {Forms.LoadForm.ItemLabel.Text, Forms.LoadForm.IndexLabel.Text})
+    End Sub
+
+    <Fact>
     Public Sub DropTargetsShareTheBoxAmongTheDropsStillOwed()
         LoadDropList.Clear()
         LoadDropList.Add(New MixDrop With {.ScheduledAmount = 600, .TargetAmount = 600})
