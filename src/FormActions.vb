@@ -1544,9 +1544,11 @@ Module FormActions
                 ' The selected key is narrowed to Integer before it is stored as the alias
                 ' equipment key.
                 SetAliasEquipmentKey(CType(Selector8Form.KeyList(Selector8Form.ListIndex), Integer))
+                ' An equipment record's type becomes the alias type; the reserved IDs 1 to 3 keep theirs.
                 If ReadAliasEquipmentKey() > 3 Then
                     AliasEquipmentUI = New Equipment
                     AliasEquipmentUI = AliasEquipmentUI.ReadRecordByKey(ReadAliasEquipmentKey())
+                    SetAliasEquipmentType(AliasEquipmentUI.EquipmentType)
                 End If
                 WriteTable()
                 ' With no scales, alias setup ends at the home page instead of the config menu.

@@ -73,14 +73,8 @@ Public Class LoadScripter
         For Index = 0 To Database.FeedScriptTable.Count - 1
             TestFeedScript = FeedScript.ReadRecordByIndex(Index)
             TestPen = TestPen.ReadRecordByKey(TestFeedScript.PenKey)
-            ' With more than one equipment record, only scripts on the base equipment read their
-            ' record. Others get a new Equipment, and the type and key tests below see that
-            ' object.
-            If Database.EquipmentTable.Count > 1 AndAlso TestFeedScript.EquipmentKey <> SystemRecord.ReadBaseEquipmentKey Then
-                TestEquipment = New Equipment
-            Else
-                TestEquipment = TestEquipment.ReadRecordByKey(TestFeedScript.EquipmentKey)
-            End If
+            ' Each script's type and key tests below see its own equipment record.
+            TestEquipment = TestEquipment.ReadRecordByKey(TestFeedScript.EquipmentKey)
             MixerIsApplicable = False
             If SystemRecord.ReadAliasEquipmentType = EquipTypes.Stationary Then
                 ' For a stationary alias only the equipment being loaded from qualifies.
@@ -296,14 +290,15 @@ Public Class LoadScripter
                         Pen1 = 0
                         ' A pen that already has feed is not taken as the start while another pen
                         ' within LoadWindow has the same recipe, mixer and zone, still owes feed,
-                        ' has nothing scheduled and is not SingleLoad.
+                        ' could itself start (nothing scheduled, no drops yet) and is not
+                        ' SingleLoad.
                         While (Pen1 < TestScriptList.Count) And Not UseStart
                             If Pen1 <> ScriptedMax AndAlso DeltaMinutes(TestScriptList(ScriptedMax).FeedingStartHHMM, TestScriptList(Pen1).FeedingStartHHMM) <= LoggedInCompany.LoadWindow AndAlso _
                              AmountDuePenAF(Pen1) > TestScriptList(Pen1).PenAllowableBalance AndAlso _
                              TestScriptList(ScriptedMax).RecipeKey = TestScriptList(Pen1).RecipeKey AndAlso _
                              TestScriptList(ScriptedMax).MixEquipmentKey = TestScriptList(Pen1).MixEquipmentKey AndAlso _
                              TestScriptList(ScriptedMax).FeedingZone = TestScriptList(Pen1).FeedingZone AndAlso _
-                             TestScriptList(Pen1).AmountScheduledAF = 0 AndAlso TestScriptList(Pen1).SingleLoad = False Then
+                             TestScriptList(Pen1).AmountScheduledAF = 0 AndAlso TestScriptList(Pen1).DropsToPen = 0 AndAlso TestScriptList(Pen1).SingleLoad = False Then
                                 UseStart = True
                             End If
                             Pen1 += 1

@@ -238,14 +238,14 @@ Module Fixture
 
     ''' <summary>
     ''' The scripted side of the sample database, as the office sends it over the radio: scripting
-    ''' on, the morning period 05:00-11:00 and one feeding of Finisher for each pen at 07:30 on the
-    ''' truck, 20 lb a head.
+    ''' on, the morning period 05:00-11:00 and one feeding of Finisher (71% dry matter) for each pen
+    ''' at 07:30 on the truck, 20 lb a head.
     ''' </summary>
     Sub ReceiveScripts()
         Receive(8, 22, 0, False, False, False, 0, False, Database.US_DATE, "lb", False, False, 0)
         Receive(4, 3, 1, "Morning", 1, "0500".ToCharArray, "1100".ToCharArray)
-        Receive(4, 15, 1, 1, 1, 1, 17.0!, 20.0!, 0, "0730".ToCharArray, 5, False, 0.0!, 0)
-        Receive(4, 15, 2, 1, 2, 1, 17.0!, 20.0!, 0, "0730".ToCharArray, 5, False, 0.0!, 0)
+        Receive(4, 15, 1, 1, 1, 1, 14.2!, 20.0!, 0, "0730".ToCharArray, 5, False, 0.0!, 0)
+        Receive(4, 15, 2, 1, 2, 1, 14.2!, 20.0!, 0, "0730".ToCharArray, 5, False, 0.0!, 0)
         SetAliasEquipmentKey(5)
         SetAliasEquipmentType(Database.MOBILE)
     End Sub

@@ -159,6 +159,28 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Public Sub ADeliveryAliasFindsTheMixersFeedingOfThePeriod()
+        ReceiveScripts()
+        Receive(4, 15, 3, 1, 1, 1, 14.2!, 20.0!, 0, "0730".ToCharArray, 6, False, 0.0!, 0)
+        SetAliasEquipmentType(Database.DELIVERY)
+        ActiveLoad.PeriodKey = 1
+        ActiveLoad.LoadFromStationaryKey = 6
+        Call New LoadScripter().BuildScriptedLoadList()
+        Assert.Equal(3, LoadScripter.ScriptedLoadList.Single.ScriptKey)
+    End Sub
+
+    <Fact>
+    Public Sub TwoPensDroppedShortAreOfferedTheirBalanceAsOneLoad()
+        ReceiveScripts()
+        Dim Credit As New FeedDropped
+        Credit.CreditScriptingDrop(1, 1500, 1, Now, 0.71!)
+        Credit.CreditScriptingDrop(2, 1300, 1, Now, 0.71!)
+        ActiveLoad.PeriodKey = 1
+        Call New LoadScripter().BuildScriptedLoadList()
+        Assert.Equal(800, LoadScripter.ScriptedLoadList.Single.LoadAmountAF)
+    End Sub
+
+    <Fact>
     Public Sub DropTargetsShareTheBoxAmongTheDropsStillOwed()
         LoadDropList.Clear()
         LoadDropList.Add(New MixDrop With {.ScheduledAmount = 600, .TargetAmount = 600})
