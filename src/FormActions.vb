@@ -147,7 +147,8 @@ Module FormActions
 
             Case Action.LogInToCompany
                 LoggedInCompany = LoggedInCompany.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
-                If EmployeeCompanyRecord(LoggedInCompany.Key) IsNot Nothing Then LoggedInUser = EmployeeCompanyRecord(LoggedInCompany.Key)
+                Dim CompanyRecord As Employee = EmployeeCompanyRecord(LoggedInCompany.Key)
+                If CompanyRecord IsNot Nothing Then LoggedInUser = CompanyRecord
                 ProcessAction(Action.ShowHomePageLogIn)
 
             Case Action.ShowHomePageLogIn
