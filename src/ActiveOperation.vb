@@ -1761,6 +1761,7 @@ Public Class ActiveOperation
             ' LoadFromStationaryKey.
             TempMixIngredient.TargetAmount = .TargetAF
             TempMixIngredient.LoadTargetPercent = 1
+            TempMixIngredient.PercentDM = RecipeIngredient.RecipePctDM(.RecipeKey)
             TempMixIngredient.IngredientKey = .IngredientKey
             TempMixIngredient.MixMinutes = 0
             TempMixIngredient.AllowAdvance = True
@@ -1849,6 +1850,7 @@ Public Class ActiveOperation
             TempMixIngredient = New MixIngredient
             TempMixIngredient.TargetAmount = .TargetAF
             TempMixIngredient.LoadTargetPercent = 1
+            TempMixIngredient.PercentDM = RecipeIngredient.RecipePctDM(.RecipeKey)
             TempMixIngredient.IngredientKey = .IngredientKey
             TempMixIngredient.MixMinutes = 0
             TempMixIngredient.AllowAdvance = True

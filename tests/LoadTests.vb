@@ -170,6 +170,21 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Public Sub ADeliveredDropIsCreditedItsRecipesDryMatterAndIsNoLongerOffered()
+        ReceiveScripts()
+        Receive(4, 15, 3, 1, 1, 1, 14.2!, 20.0!, 0, "0730".ToCharArray, 6, False, 0.0!, 0)
+        SetAliasEquipmentType(Database.DELIVERY)
+        ActiveLoad.PeriodKey = 1
+        ProcessAction(Act.ShowDeliveryMixerSelector)
+        Choose8(0, Act.DeliveryPenListTogglePenDrop)
+        ProcessAction(Act.StartManualDeliveryLoad)
+        Advance(3000)
+        Advance(1000, Answer(True))
+        Assert.Equal(1420, New FeedDropped().ReadRecordByScriptKey(3).AmountDroppedLbsDM, 0)
+        Assert.Equal("All Loads Complete", Forms.DialogForm.Label2.Text)
+    End Sub
+
+    <Fact>
     Public Sub TwoPensDroppedShortAreOfferedTheirBalanceAsOneLoad()
         ReceiveScripts()
         Dim Credit As New FeedDropped
