@@ -438,6 +438,15 @@ Public Class ActiveOperation
 
         Next
 
+        ' These loads leave the ingredient already in the box out of the list: the rest of the
+        ' net weight counts at that ingredient's own dry matter.
+        Select Case Database.ActiveLoad.LoadingOperation
+            Case LoadingOperationType.AutoSizeBalanceLoad, LoadingOperationType.CleanupIngredientLoad, LoadingOperationType.CleanupFillerLoad
+                Dim InBox As Integer = Database.ActiveLoad.CurrentGrossWeight - Database.ActiveLoad.LoadTareWeight - LoadTotalAF
+                LoadTotalDM += InBox * New Ingredient().ReadRecordByKey(Database.ActiveLoad.IngredientKey).PctDM
+                LoadTotalAF += InBox
+        End Select
+
         Return LoadTotalDM / LoadTotalAF
 
     End Function

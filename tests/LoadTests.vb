@@ -116,7 +116,8 @@ Public Class LoadTests
         Advance(3000)
         Assert.Equal("Silage", Forms.LoadForm.ItemLabel.Text)
         Advance(5000)
-        Assert.Equal(4000, ReadHistory(Of LoadHistoryTNX)(HistoryFiles("LoadHistoryTNX").Single).ActualAmountAF)
+        Dim Load As LoadHistoryTNX = ReadHistory(Of LoadHistoryTNX)(HistoryFiles("LoadHistoryTNX").Single)
+        Assert.Equal({4000, 0.625}, {Load.ActualAmountAF, Math.Round(Load.ActualPctDM, 3)})
         Assert.Equal({2000, 2000}, HistoryFiles("LoadIngredientHistoryTNX").Select(Function(Name) ReadHistory(Of LoadIngredientHistoryTNX)(Name).ActualAmountAF))
     End Sub
 
@@ -134,7 +135,7 @@ Public Class LoadTests
     End Sub
 
     <Fact>
-    Public Sub CleanupFeedReusedInAScriptedRecipePostsItsPickUp()
+    Public Sub CleanupFeedReusedInAScriptedRecipePostsItsPickUpAndCountsInTheDropsCredit()
         ReceiveScripts()
         ProcessAction(Act.ShowCleanupPenIngredientSelector)
         Choose8(2, Act.SetCleanupPenIngredient)
@@ -144,6 +145,10 @@ Public Class LoadTests
         Choose4(SmartDeviceProject1.Selector4Form.KeyList(0), Act.StartScriptedCleanupRecipe)
         Dim PickUp As CleanupLoadHistoryTNX = ReadHistory(Of CleanupLoadHistoryTNX)(HistoryFiles("CleanupLoadHistoryTNX").Single)
         Assert.Equal({300, 1}, {PickUp.ActualAmountAF, PickUp.PenKey})
+        Advance(2050)
+        Advance(2500)
+        Advance(2500 - LoadDropList(0).TargetAmount)
+        Assert.Equal({833, 592}, {LoadDropList(0).TargetAmount, CInt(New FeedDropped().ReadRecordByScriptKey(1).AmountDroppedLbsDM)})
     End Sub
 
     <Fact>
