@@ -1212,6 +1212,7 @@ Public Class ActiveOperation
         If Database.ActiveLoad.ScaleObjectGross - Database.ActiveLoad.LoadTareWeight <= 0 Then
             DialogForm.ShowModalMessage(NewLanguage.GetTerm(140, "Batch Target Amount Error"))
             Database.ActiveLoad.MixOperation = MixOperationType.NoMixing
+            LoadForm.LoadBackupDelete()
             FormActions.ProcessAction(Action.ShowMixMenu)
             Exit Sub
         End If
@@ -1280,6 +1281,7 @@ Public Class ActiveOperation
                 ' 6000 maximum at 0.25 gives 500 to remove.
                 StrCapacity = Str(Int((DesiredAmount - Database.ActiveLoad.MaxBatchSize) * TempPercent)) & " " & SystemRecord.ReadUnitText
                 DialogForm.ShowModalMessage(NewLanguage.GetTerm(180, "Reduce Loaded Ingredient by") & " " & StrCapacity)
+                LoadForm.LoadBackupDelete()
                 FormActions.ProcessAction(Action.ShowMixMenu)
 
             End If

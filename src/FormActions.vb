@@ -924,6 +924,10 @@ Module FormActions
                     ActivateLoadControlAndTare()
                     InitializeBatchAutoSizeIngredientLoad()
                 Else
+                    ' A new load all the same: the ingredient already loaded is part of it.
+                    ActiveLoad.StartTime = Now
+                    ActiveLoad.DroppingOperation = DroppingOperationType.BatchRecipeDrop
+                    LoadForm.ClearDropState()
                     InitializeBatchAutoSizeRecipeLoad()
                 End If
                 ' The load form is shown only if initialization left a mixing operation in place.

@@ -32,6 +32,10 @@ Public Class LoadForm
     ''' </summary>
     Public Sub PerformLoadTare()
         ActiveLoad.LoadTareWeight = ActiveLoad.CurrentGrossWeight
+        ClearDropState()
+    End Sub
+
+    Public Sub ClearDropState()
         ActiveLoad.UnloadTareWeight = 0
         ActiveLoad.DropTareWeight = 0
         ActiveLoad.DropSequenceNumber = 0
@@ -101,11 +105,13 @@ Public Class LoadForm
     End Sub
 
     ''' <summary>
-    ''' "" keeps the title.
+    ''' "" keeps the title. The load is backed up at each step shown, so a restart takes it up
+    ''' again there.
     ''' </summary>
     Public Sub ShowLoadForm(ByVal Title As String)
         If Title <> "" Then FormLabel.Text = Title
         LoadNameLabel.Text = ActiveLoad.LoadName
+        BackupActiveLoad()
         Show()
         BringToFront()
     End Sub

@@ -122,6 +122,33 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Public Sub AnAutoSizedBatchOfAnIngredientAlreadyLoadedIsSizedLoadedAndDropped()
+        ActiveLoad.Deleted = True
+        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(False))
+        Choose8(2, Act.ShowBatchAutoSizeRecipeSelector)
+        Choose8(2, Act.ShowBatchAutoSizeStartPage)
+        ProcessAction(Act.StartBatchAutoSizeLoad)
+        Advance(2000)
+        Choose8(20, Act.SetPenDropLocation)
+        Advance(0)
+        Dim Load As LoadHistoryTNX = ReadHistory(Of LoadHistoryTNX)(HistoryFiles("LoadHistoryTNX").Single)
+        Assert.Equal({2000, 0}, {Load.ActualAmountAF, Load.TargetAmountAF - 2000})
+        Assert.False(Load.DeletedLoad)
+        Assert.Equal(2000, ReadHistory(Of DropHistoryTNX)(HistoryFiles("DropHistoryTNX").Single).ActualAmountAF)
+    End Sub
+
+    <Fact>
+    Public Sub AnAutoSizedBatchWithNothingLoadedLeavesNoLoadBehind()
+        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(True))
+        Choose8(2, Act.ShowBatchAutoSizeRecipeSelector)
+        Choose8(2, Act.ShowBatchAutoSizeStartPage)
+        ProcessAction(Act.StartBatchAutoSizeLoad)
+        Advance(1000, Answer(True))
+        Assert.Equal("Batch Target Amount Error", Forms.DialogForm.Label2.Text)
+        Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))
+    End Sub
+
+    <Fact>
     Public Sub EachPenOfACleanupListPostsWhatWasPickedUpThere()
         ProcessAction(Act.ShowCleanupPenListIngredientSelector)
         Choose8(2, Act.SetCleanupPenListIngredient)
@@ -151,16 +178,29 @@ Public Class LoadTests
         Assert.Equal({833, 592}, {LoadDropList(0).TargetAmount, CInt(New FeedDropped().ReadRecordByScriptKey(1).AmountDroppedLbsDM)})
     End Sub
 
-    <Fact>
-    Public Sub ALoadRestoredAfterARestartShowsItsCurrentIngredient()
-        ProcessAction(Act.ShowBatchRecipeSelector)
-        Choose8(2, Act.ShowBatchRecipeStartPage)
-        ProcessAction(Act.StartBatchRecipeLoad)
-        Advance(5000)
+    Private Shared Sub Restart()
         Forms.LoadForm = Nothing
         ActiveLoad = New ActiveLoadRecord
         ProcessAction(Act.ShowHomePage)
+    End Sub
+
+    <Fact>
+    Public Sub ALoadIsTakenUpAgainAfterARestartAtEachIngredientAndDrop()
+        ProcessAction(Act.ShowBatchRecipeSelector)
+        Choose8(2, Act.ShowBatchRecipeStartPage)
+        ProcessAction(Act.StartBatchRecipeLoad)
+        Restart()
+        Assert.Equal({"Hay", "1 / 2"}, {Forms.LoadForm.ItemLabel.Text, Forms.LoadForm.IndexLabel.Text})
+        Advance(5000)
+        Restart()
         Assert.Equal({"Silage", "2 / 2"}, {Forms.LoadForm.ItemLabel.Text, Forms.LoadForm.IndexLabel.Text})
+        Advance(9010)
+        Choose8(20, Act.SetPenDropLocation)
+        Restart()
+        Assert.Equal("Pen 101", Forms.LoadForm.ItemLabel.Text)
+        Advance(1000)
+        Assert.Single(HistoryFiles("DropHistoryTNX"))
+        Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))
     End Sub
 
     <Fact>
