@@ -319,7 +319,9 @@ Public Class RfComm
                 PacketProcessor.ProcessPacketAdd()
             Case &H10
                 ' The file list is reloaded only once it is exhausted. The oldest name by sort
-                ' order is sent first, and a plain ack is sent when no files remain.
+                ' order is sent first, and a plain ack is sent when no files remain. Files the
+                ' thumb drive or an error took away are dropped from the list first.
+                tnxFileList.RemoveAll(Function(Name) Not File.Exists(Name))
                 If tnxFileList.Count = 0 Then
                     TnxFiles = Directory.GetFiles("\ALNEREX_DRV3\VAS\FWHistory", "*.xml")
                     Dim SortedFileList As New List(Of String)(TnxFiles)

@@ -145,6 +145,7 @@ Public Class StartMenuForm
             Dim p As Process
             p = Process.Start("explorer.exe", "")
             Visible = False
+            Application.DoEvents()
             ' The form stays hidden until the started process exits.
             Do Until (p.HasExited)
                 Threading.Thread.Sleep(500)

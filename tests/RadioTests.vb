@@ -121,6 +121,23 @@ Public Class RadioTests
     End Sub
 
     <Fact>
+    Public Sub HistoryTheThumbDriveTookIsNotAskedForAgain()
+        For Key As Integer = 1 To 2
+            TNXHistory.WritePenCountChangeTNX(New PenCountChangeTNX With {.PenKey = Key, .NewPenCount = 100 + Key, .TNXDate = "261215060000"})
+        Next
+        StartRadio()
+        Send(Frame(16, 0))
+        Assert.Equal(1, LongAt(ReadFrame(), 4))
+        Directory.CreateDirectory(ThumbDrivePath)
+        Call New Thread(AddressOf FeedForemanData.ThumbDriveMonitor).Start()
+        Assert.True(PumpUntil(Function() Directory.GetFiles(HistoryPath, "*.xml").Length = 0))
+        Directory.Delete(ThumbDrivePath, True)
+        TNXHistory.WritePenCountChangeTNX(New PenCountChangeTNX With {.PenKey = 3, .NewPenCount = 103, .TNXDate = "261215060000"})
+        Send(Frame(16, 0))
+        Assert.Equal(3, LongAt(ReadFrame(), 4))
+    End Sub
+
+    <Fact>
     Public Sub ATruckDropsIntoTheDeliveryVehicleThatAsksForItsLoad()
         Receive(4, 13, 7, "Delivery 7", Database.DELIVERY, 1, 1000, 8000, 500, 0, 0.0!, 0, 0.0!, 50, 0, 0, 0.0!, 0, 0, False, 20, 7, 0.0!, False, 777)
         ReceiveScripts()
