@@ -320,8 +320,10 @@ Public Class RfComm
             Case &H10
                 ' The file list is reloaded only once it is exhausted. The oldest name by sort
                 ' order is sent first, and a plain ack is sent when no files remain. Files the
-                ' thumb drive or an error took away are dropped from the list first.
-                tnxFileList.RemoveAll(Function(Name) Not File.Exists(Name))
+                ' thumb drive or an error took away are dropped from the head of the list first.
+                Do While tnxFileList.Count > 0 AndAlso Not File.Exists(tnxFileList(0))
+                    tnxFileList.RemoveAt(0)
+                Loop
                 If tnxFileList.Count = 0 Then
                     TnxFiles = Directory.GetFiles("\ALNEREX_DRV3\VAS\FWHistory", "*.xml")
                     Dim SortedFileList As New List(Of String)(TnxFiles)
