@@ -107,12 +107,19 @@ Public Class LoadTests
         Assert.True(Forms.Selector8Form.Visible)
     End Sub
 
-    <Fact>
-    Public Sub AnAutoSizedBatchPostsOneLoadAndEachIngredientOnce()
-        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(True))
+    ''' <summary>
+    ''' An auto-size batch of Starter sized from its hay, loaded now or already in the box.
+    ''' </summary>
+    Private Shared Sub StartAutoSizedStarterOnHay(ByVal LoadHayNow As Boolean)
+        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(LoadHayNow))
         Choose8(2, Act.ShowBatchAutoSizeRecipeSelector)
         Choose8(2, Act.ShowBatchAutoSizeStartPage)
         ProcessAction(Act.StartBatchAutoSizeLoad)
+    End Sub
+
+    <Fact>
+    Public Sub AnAutoSizedBatchPostsOneLoadAndEachIngredientOnce()
+        StartAutoSizedStarterOnHay(True)
         Advance(3000)
         Assert.Equal("Silage", Forms.LoadForm.ItemLabel.Text)
         Advance(5000)
@@ -124,10 +131,7 @@ Public Class LoadTests
     <Fact>
     Public Sub AnAutoSizedBatchOfAnIngredientAlreadyLoadedIsSizedLoadedAndDropped()
         ActiveLoad.Deleted = True
-        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(False))
-        Choose8(2, Act.ShowBatchAutoSizeRecipeSelector)
-        Choose8(2, Act.ShowBatchAutoSizeStartPage)
-        ProcessAction(Act.StartBatchAutoSizeLoad)
+        StartAutoSizedStarterOnHay(False)
         Advance(2000)
         Choose8(20, Act.SetPenDropLocation)
         Advance(0)
@@ -139,10 +143,7 @@ Public Class LoadTests
 
     <Fact>
     Public Sub AnAutoSizedBatchWithNothingLoadedLeavesNoLoadBehind()
-        WithDialogs(Sub() ProcessAction(Act.ShowBatchAutoSizeIngredientSelector), Answer(True))
-        Choose8(2, Act.ShowBatchAutoSizeRecipeSelector)
-        Choose8(2, Act.ShowBatchAutoSizeStartPage)
-        ProcessAction(Act.StartBatchAutoSizeLoad)
+        StartAutoSizedStarterOnHay(True)
         Advance(1000, Answer(True))
         Assert.Equal("Batch Target Amount Error", Forms.DialogForm.Label2.Text)
         Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))

@@ -104,10 +104,17 @@ Public Class RadioTests
         Assert.True(PumpUntil(Function() Pen.ReadRecordByIndex(0).Count = 90))
     End Sub
 
+    ''' <summary>
+    ''' A history file waiting for the office: pen Key's count changed to 100 + Key.
+    ''' </summary>
+    Private Shared Sub WritePenCountChange(ByVal Key As Integer)
+        TNXHistory.WritePenCountChangeTNX(New PenCountChangeTNX With {.PenKey = Key, .NewPenCount = 100 + Key, .TNXDate = "261215060000"})
+    End Sub
+
     <Fact>
     Public Sub HistoryGoesOutOldestFirstAndIsDeletedOnceAcknowledged()
         For Key As Integer = 1 To 30
-            TNXHistory.WritePenCountChangeTNX(New PenCountChangeTNX With {.PenKey = Key, .NewPenCount = 100 + Key, .TNXDate = "261215060000"})
+            WritePenCountChange(Key)
         Next
         StartRadio()
         Send(Frame(16, 0))
@@ -123,7 +130,7 @@ Public Class RadioTests
     <Fact>
     Public Sub HistoryTheThumbDriveTookIsNotAskedForAgain()
         For Key As Integer = 1 To 2
-            TNXHistory.WritePenCountChangeTNX(New PenCountChangeTNX With {.PenKey = Key, .NewPenCount = 100 + Key, .TNXDate = "261215060000"})
+            WritePenCountChange(Key)
         Next
         StartRadio()
         Send(Frame(16, 0))
@@ -132,7 +139,7 @@ Public Class RadioTests
         Call New Thread(AddressOf FeedForemanData.ThumbDriveMonitor).Start()
         Assert.True(PumpUntil(Function() Directory.GetFiles(HistoryPath, "*.xml").Length = 0))
         Directory.Delete(ThumbDrivePath, True)
-        TNXHistory.WritePenCountChangeTNX(New PenCountChangeTNX With {.PenKey = 3, .NewPenCount = 103, .TNXDate = "261215060000"})
+        WritePenCountChange(3)
         Send(Frame(16, 0))
         Assert.Equal(3, LongAt(ReadFrame(), 4))
     End Sub
