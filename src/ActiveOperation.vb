@@ -1632,7 +1632,7 @@ Public Class ActiveOperation
             ' Dry matter already in the box: 2500 net at 0.5 DM is 1250, which exceeds 1000,
             ' so the user is asked.
             If (Database.ActiveLoad.CurrentGrossWeight - Database.ActiveLoad.LoadTareWeight) * TempIng.PctDM > MaxLoadAmount Then
-                StrCapacity = Str(Int(MaxLoadAmount - ((Database.ActiveLoad.CurrentGrossWeight - Database.ActiveLoad.LoadTareWeight) * TempIng.PctDM) / TempIng.PctDM)) & " " & SystemRecord.ReadUnitText
+                StrCapacity = Str(Int(((Database.ActiveLoad.CurrentGrossWeight - Database.ActiveLoad.LoadTareWeight) * TempIng.PctDM - MaxLoadAmount) / TempIng.PctDM)) & " " & SystemRecord.ReadUnitText
                 ProceedWithCleanup = DialogForm.ShowModalChoice(StrCapacity & " " & NewLanguage.GetTerm(179, "Over Capacity... Proceed?"))
             Else
                 ProceedWithCleanup = True
@@ -1683,7 +1683,7 @@ Public Class ActiveOperation
                 LoadForm.ShowLoadForm(NewLanguage.GetTerm(83, "Cleanup Filler Load"))
             End With
         Else
-            StrCapacity = Str(Int(MaxLoadAmount - ((Database.ActiveLoad.CurrentGrossWeight - Database.ActiveLoad.LoadTareWeight) * TempIng.PctDM) / TempIng.PctDM)) & " " & SystemRecord.ReadUnitText
+            StrCapacity = Str(Int(((Database.ActiveLoad.CurrentGrossWeight - Database.ActiveLoad.LoadTareWeight) * TempIng.PctDM - MaxLoadAmount) / TempIng.PctDM)) & " " & SystemRecord.ReadUnitText
             DialogForm.ShowModalMessage(NewLanguage.GetTerm(180, "Reduce Loaded Ingredient by") & StrCapacity)
             LoadForm.LoadBackupDelete()
             FormActions.ProcessAction(Action.ShowMixMenu)

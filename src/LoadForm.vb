@@ -301,16 +301,7 @@ Public Class LoadForm
     Private Sub NextDrop()
         Dim BoxWeight As Integer = ActiveLoad.CurrentGrossWeight - ActiveLoad.LoadTareWeight
         Dim Selector As Action = Action.NoAction
-        If ActiveLoad.DropToEquipmentKey = 0 AndAlso BoxWeight > BaseEquipment.MinimumScaleDetect Then
-            Select Case ActiveLoad.DroppingOperation
-                Case DroppingOperationType.BatchPremixDrop
-                    Selector = Action.ShowBatchPremixDropSelector
-                Case DroppingOperationType.BatchRecipeDrop, DroppingOperationType.BatchIngredientDrop
-                    Selector = Action.ShowBatchPenDropSelector
-                Case DroppingOperationType.CleanupDrop
-                    Selector = Action.ShowCleanupDropSelector
-            End Select
-        End If
+        If ActiveLoad.DropToEquipmentKey = 0 AndAlso BoxWeight > BaseEquipment.MinimumScaleDetect Then Selector = DropSelector()
         If Selector <> Action.NoAction Then
             ActiveLoad.MixOperation = MixOperationType.DropSelection
             BackupActiveLoad()
@@ -327,6 +318,21 @@ Public Class LoadForm
             FinishLoad()
         End If
     End Sub
+
+    ''' <summary>
+    ''' The drop selector of a batch or cleanup load; other loads have none.
+    ''' </summary>
+    Public Function DropSelector() As Action
+        Select Case ActiveLoad.DroppingOperation
+            Case DroppingOperationType.BatchPremixDrop
+                Return Action.ShowBatchPremixDropSelector
+            Case DroppingOperationType.BatchRecipeDrop, DroppingOperationType.BatchIngredientDrop
+                Return Action.ShowBatchPenDropSelector
+            Case DroppingOperationType.CleanupDrop
+                Return Action.ShowCleanupDropSelector
+        End Select
+        Return Action.NoAction
+    End Function
 
     ''' <summary>
     ''' The cleanup feed picked up so far goes into a scripted recipe: its pick-up is posted as a

@@ -179,14 +179,29 @@ Public Class LoadTests
         Assert.Equal({833, 592}, {LoadDropList(0).TargetAmount, CInt(New FeedDropped().ReadRecordByScriptKey(1).AmountDroppedLbsDM)})
     End Sub
 
+    <Fact>
+    Public Sub CleanupFillerOverTheCompanysDryMatterCapAsksToTakeOutTheAsFedExcess()
+        ReceiveScripts()
+        LoggedInUser.AllowCleanupFiller = True
+        ProcessAction(Act.ShowCleanupPenIngredientSelector)
+        Choose8(2, Act.SetCleanupPenIngredient)
+        Choose8(20, Act.StartPenCleanup)
+        SetWeight(5000)
+        Press(Forms.LoadForm.CleanRecipePicture)
+        WithDialogs(Sub() Choose4(SmartDeviceProject1.Selector4Form.KeyList(0), Act.StartScriptedCleanupRecipe), Answer(True), Answer(False), Answer(True))
+        Assert.Equal("Reduce Loaded Ingredient by 1600", Forms.DialogForm.Label2.Text.Trim)
+    End Sub
+
     Private Shared Sub Restart()
         Forms.LoadForm = Nothing
+        Forms.Selector8Form.Hide()
+        SmartDeviceProject1.Selector8Form.KeyList.Clear()
         ActiveLoad = New ActiveLoadRecord
         ProcessAction(Act.ShowHomePage)
     End Sub
 
     <Fact>
-    Public Sub ALoadIsTakenUpAgainAfterARestartAtEachIngredientAndDrop()
+    Public Sub ALoadIsTakenUpAgainAfterARestartAtEachIngredientDropAndDropSelector()
         ProcessAction(Act.ShowBatchRecipeSelector)
         Choose8(2, Act.ShowBatchRecipeStartPage)
         ProcessAction(Act.StartBatchRecipeLoad)
@@ -196,11 +211,16 @@ Public Class LoadTests
         Restart()
         Assert.Equal({"Silage", "2 / 2"}, {Forms.LoadForm.ItemLabel.Text, Forms.LoadForm.IndexLabel.Text})
         Advance(9010)
+        Restart()
         Choose8(20, Act.SetPenDropLocation)
         Restart()
         Assert.Equal("Pen 101", Forms.LoadForm.ItemLabel.Text)
+        Advance(5000)
+        Restart()
+        Assert.True(Forms.Selector8Form.Visible)
+        Choose8(21, Act.SetPenDropLocation)
         Advance(1000)
-        Assert.Single(HistoryFiles("DropHistoryTNX"))
+        Assert.Equal({4010, 4000}, HistoryFiles("DropHistoryTNX").Select(Function(Name) ReadHistory(Of DropHistoryTNX)(Name).ActualAmountAF))
         Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))
     End Sub
 
