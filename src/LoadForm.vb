@@ -244,10 +244,8 @@ Public Class LoadForm
             Case DroppingOperationType.ScriptedPenDrop, DroppingOperationType.BatchByPenListDrop
                 CalcDropTargets(FinalLoadWeight)
                 InitializeScriptingDropOperations()
-            Case DroppingOperationType.BatchPremixDrop
-                FormActions.ProcessAction(Action.ShowBatchPremixDropSelector)
-            Case DroppingOperationType.BatchRecipeDrop, DroppingOperationType.BatchIngredientDrop
-                FormActions.ProcessAction(Action.ShowBatchPenDropSelector)
+            Case DroppingOperationType.BatchPremixDrop, DroppingOperationType.BatchRecipeDrop, DroppingOperationType.BatchIngredientDrop
+                FormActions.ProcessAction(DropSelector())
             Case DroppingOperationType.CleanupDrop
                 If DialogForm.ShowModalChoice(MyLanguage.GetTerm(168, "Add Another Pen")) Then
                     If ActiveLoad.LoadingOperation = LoadingOperationType.CleanupByListLoad Then
