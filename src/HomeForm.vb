@@ -24,12 +24,16 @@ Public Class HomeForm
     End Sub
 
     ''' <summary>
-    ''' A load left in progress by a restart is taken up again, at its ingredient, drop or drop
-    ''' selector, before the home page shows.
+    ''' A load left in progress by a restart is taken up again, at its ingredient, drop, drop
+    ''' selector or auto-size sizing step, before the home page shows.
     ''' </summary>
     Public Sub ShowHomeForm()
         If IO.File.Exists(Database.DatabasePath & "\CurrentLoad.xml") Then
             RestoreActiveLoad()
+            If ActiveLoad.MixOperation = MixOperationType.DropSelection AndAlso ActiveLoad.LoadingOperation = LoadingOperationType.AutoSizeFirstIngredientLoad Then
+                ActiveOperation.InitializeBatchAutoSizeRecipeLoad()
+                Exit Sub
+            End If
             If ActiveLoad.MixOperation = MixOperationType.DropSelection AndAlso LoadForm.DropSelector() <> Action.NoAction Then
                 FormActions.ProcessAction(LoadForm.DropSelector())
                 Exit Sub

@@ -28,7 +28,7 @@ Module Fixture
             Instance.SetValue(Forms, Nothing)
         Next
         Environment.SetEnvironmentVariable("M3060_WEIGHT_FILE", WeightFile)
-        File.WriteAllText(WeightFile, "0")
+        WriteWeight(0)
         Database.SystemRunning = False
         For Each Folder As String In New String() {DatabasePath, HistoryPath, XmlErrorPath, DropHistoryPath, ThumbDrivePath}
             If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
@@ -94,10 +94,19 @@ Module Fixture
     End Sub
 
     ''' <summary>
+    ''' Writes the scale's gross weight, sharing the file with the stand-in's reads.
+    ''' </summary>
+    Sub WriteWeight(ByVal Gross As Integer)
+        Using Writer As New StreamWriter(New FileStream(WeightFile, FileMode.Create, FileAccess.Write, FileShare.ReadWrite))
+            Writer.Write(Gross)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Puts a gross weight on the scale and waits for the readings to carry it.
     ''' </summary>
     Sub SetWeight(ByVal Gross As Integer)
-        File.WriteAllText(WeightFile, Gross.ToString)
+        WriteWeight(Gross)
         Thread.Sleep(300)
         Dim Deadline As Date = Now.AddSeconds(3)
         Do Until ActiveLoad.CurrentGrossWeight = Gross OrElse Now > Deadline

@@ -225,6 +225,23 @@ Public Class LoadTests
     End Sub
 
     <Fact>
+    Public Sub AnAutoSizedBatchRestartedAtItsSizingQuestionAsksItAgain()
+        Dim Backup As String = DatabasePath & "\CurrentLoad.xml"
+        StartAutoSizedStarterOnHay(True)
+        Advance(6000, Sub()
+                          File.Copy(Backup, Backup & ".lost")
+                          Answer(False)()
+                      End Sub, Answer(True))
+        File.Move(Backup & ".lost", Backup)
+        WithDialogs(AddressOf Restart, Answer(True))
+        Assert.Equal("Silage", Forms.LoadForm.ItemLabel.Text)
+        Advance(11000)
+        Choose8(20, Act.SetPenDropLocation)
+        Advance(1000)
+        Assert.Equal(0.625, ReadHistory(Of DropHistoryTNX)(HistoryFiles("DropHistoryTNX").Single).ActualPctDM, 3)
+    End Sub
+
+    <Fact>
     Public Sub ADeliveryAliasFindsTheMixersFeedingOfThePeriod()
         ReceiveScripts()
         Receive(4, 15, 3, 1, 1, 1, 14.2!, 20.0!, 0, "0730".ToCharArray, 6, False, 0.0!, 0)

@@ -63,7 +63,9 @@ Namespace M3060.Weighing
         Private Function RawWeight() As Double
             Dim value As Double
             Try
-                If Double.TryParse(IO.File.ReadAllText(Environment.GetEnvironmentVariable("M3060_WEIGHT_FILE")).Trim(), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, value) Then LastReading = value
+                Using Reader As New IO.StreamReader(New IO.FileStream(Environment.GetEnvironmentVariable("M3060_WEIGHT_FILE"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                    If Double.TryParse(Reader.ReadToEnd().Trim(), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, value) Then LastReading = value
+                End Using
             Catch
             End Try
             Return LastReading
