@@ -31,6 +31,7 @@ Public Class HomeForm
         If IO.File.Exists(Database.DatabasePath & "\CurrentLoad.xml") Then
             RestoreActiveLoad()
             If ActiveLoad.MixOperation = MixOperationType.DropSelection AndAlso ActiveLoad.LoadingOperation = LoadingOperationType.AutoSizeFirstIngredientLoad Then
+                LoadForm.CreateControl() ' its first reading replaces the weight saved in the backup
                 ActiveOperation.InitializeBatchAutoSizeRecipeLoad()
                 Exit Sub
             End If

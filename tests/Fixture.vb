@@ -47,7 +47,7 @@ Module Fixture
     Sub ImportSampleDatabase()
         FreshDevice()
         Directory.CreateDirectory(ThumbDrivePath)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "FeedForemanData.xml"), ThumbDrivePath & "\FeedForemanData.xml")
+        File.Copy(Path.Combine("data", "FeedForemanData.xml"), ThumbDrivePath & "\FeedForemanData.xml")
         RunMonitor(AddressOf FeedForemanData.ThumbDriveMonitor, Function() Not File.Exists(ThumbDrivePath & "\FeedForemanData.xml"))
         Directory.Delete(ThumbDrivePath, True)
     End Sub

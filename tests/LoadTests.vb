@@ -224,8 +224,10 @@ Public Class LoadTests
         Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))
     End Sub
 
-    <Fact>
-    Public Sub AnAutoSizedBatchRestartedAtItsSizingQuestionAsksItAgain()
+    ''' <summary>
+    ''' Starts again from the backup taken at the over-capacity question, with the gross weight given.
+    ''' </summary>
+    Private Shared Sub RestartAtTheSizingQuestion(ByVal Gross As Integer)
         Dim Backup As String = DatabasePath & "\CurrentLoad.xml"
         StartAutoSizedStarterOnHay(True)
         Advance(6000, Sub()
@@ -233,12 +235,26 @@ Public Class LoadTests
                           Answer(False)()
                       End Sub, Answer(True))
         File.Move(Backup & ".lost", Backup)
+        SetWeight(Gross)
         WithDialogs(AddressOf Restart, Answer(True))
+    End Sub
+
+    <Fact>
+    Public Sub AnAutoSizedBatchRestartedAtItsSizingQuestionAsksItAgain()
+        RestartAtTheSizingQuestion(6000)
         Assert.Equal("Silage", Forms.LoadForm.ItemLabel.Text)
         Advance(11000)
         Choose8(20, Act.SetPenDropLocation)
         Advance(1000)
         Assert.Equal(0.625, ReadHistory(Of DropHistoryTNX)(HistoryFiles("DropHistoryTNX").Single).ActualPctDM, 3)
+    End Sub
+
+    <Fact>
+    Public Sub AnAutoSizedBatchRestartedWithItsBoxEmptiedIsNotSizedFromTheBackup()
+        RestartAtTheSizingQuestion(0)
+        Assert.Equal("Batch Target Amount Error", Forms.DialogForm.Label2.Text)
+        Assert.True(Forms.MenuForm.Visible)
+        Assert.False(File.Exists(DatabasePath & "\CurrentLoad.xml"))
     End Sub
 
     <Fact>
