@@ -955,6 +955,7 @@ Public Class ActiveOperation
                 ' Read by master key, because IngredientKey now holds PremixMasterKey.
                 Descrip = Descrip.ReadRecordByMasterKey(.IngredientKey)
                 TempIng.Name = Descrip.Name
+                TempIng.PercentDM = Descrip.PctDM
                 TempIng.TargetAmount = .TargetAF
                 TempIng.MicroIngrName = "0"
                 .IngredientName = Descrip.Name
@@ -1595,7 +1596,8 @@ Public Class ActiveOperation
             LoadForm.SetLoadFormIngredient()
             LoadForm.ShowLoadForm(NewLanguage.GetTerm(79, "Cleanup Ingredient Load"))
         Else
-            StrCapacity = Str(Int(MaxLoadAmount - (Database.BaseEquipment.MaximumRecipeLoad * Database.ActiveLoad.RecipeDensity))) & " " & SystemRecord.ReadUnitText
+            ' The loaded ingredient's share of the excess.
+            StrCapacity = Str(Int((MaxLoadAmount - (Database.BaseEquipment.MaximumRecipeLoad * Database.ActiveLoad.RecipeDensity)) * TempPercent)) & " " & SystemRecord.ReadUnitText
             DialogForm.ShowModalMessage(NewLanguage.GetTerm(180, "Reduce Loaded Ingredient by") & StrCapacity)
             ' On cancel, the saved load copy is deleted before returning to the menu.
             LoadForm.LoadBackupDelete()
@@ -1718,7 +1720,7 @@ Public Class ActiveOperation
             .LoadName = ""
             For I = 0 To LoadScripter.ScriptedDropList.Count - 1
                 If LoadScripter.ScriptedDropList.Item(I).Selected Then
-                    If LoadStartIndex = 0 Then
+                    If .DropCount = 0 Then
                         LoadStartIndex = LoadScripter.ScriptedDropList.Item(I).LoadListIndex
                     End If
                     TempPen = TempPen.ReadRecordByKey(LoadScripter.ScriptedDropList.Item(I).PenKey)

@@ -99,18 +99,21 @@ Public Class Company
             If (File.Exists("\ALNEREX_DRV3\VAS\FWData\CompanyFile.db")) Then
                 MyStreamReader = New StreamReader("\ALNEREX_DRV3\VAS\FWData\CompanyFile.db")
                 CompanyTable.Clear()
-                Do While MyStreamReader.Peek() <> -1
-                    MyCompany.Key = CInt(MyStreamReader.ReadLine)
-                    ' Name is written as a raw line, so a name containing a line break would shift
-                    ' every field after it.
-                    MyCompany.Name = MyStreamReader.ReadLine
-                    MyCompany.LoadWindow = CInt(MyStreamReader.ReadLine)
-                    MyCompany.StartOfDayHHMM = CInt(MyStreamReader.ReadLine)
-                    MyCompany.MaxFillPctDM = CSng(MyStreamReader.ReadLine)
-                    CompanyTable.Add(MyCompany)
-                    MyCompany = New Company
-                Loop
-                MyStreamReader.Close()
+                Try
+                    Do While MyStreamReader.Peek() <> -1
+                        MyCompany.Key = CInt(MyStreamReader.ReadLine)
+                        ' Name is written as a raw line, so a name containing a line break would shift
+                        ' every field after it.
+                        MyCompany.Name = MyStreamReader.ReadLine
+                        MyCompany.LoadWindow = CInt(MyStreamReader.ReadLine)
+                        MyCompany.StartOfDayHHMM = CInt(MyStreamReader.ReadLine)
+                        MyCompany.MaxFillPctDM = CSng(MyStreamReader.ReadLine)
+                        CompanyTable.Add(MyCompany)
+                        MyCompany = New Company
+                    Loop
+                Finally
+                    MyStreamReader.Close()
+                End Try
             End If
         End SyncLock
     End Sub

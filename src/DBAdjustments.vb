@@ -805,9 +805,9 @@ Public Class DBAdjustments
         End If
         DBUtilities.LogUserAction("Recipe alternate activated from " & BaseRecipeRecord.Name & " to " & If(NewAlternate Is Nothing, "UNKNOWN", NewAlternate.Name), BaseRecipeRecord)
 
-        ' Passing the base key itself clears the alternate to 0, and the base recipe's totals are
-        ' used.
-        If BaseRecipeKey = NewAlternateKey Then
+        ' Passing the base key itself, or 0, clears the alternate to 0, and the base recipe's
+        ' totals are used.
+        If BaseRecipeKey = NewAlternateKey OrElse NewAlternateKey = 0 Then
             BaseRecipeRecord.AlternateKey = 0
             RecipeKey = BaseRecipeKey
         Else
@@ -859,7 +859,7 @@ Public Class DBAdjustments
 
         BaseRecipeRecord = BaseRecipeRecord.ReadRecordByKey(BaseRecipeKey)
 
-        If BaseRecipeKey = NewAlternateKey Then
+        If BaseRecipeKey = NewAlternateKey OrElse NewAlternateKey = 0 Then
             BaseRecipeRecord.AlternateKey = 0
             RecipeKey = BaseRecipeKey
         Else
@@ -978,9 +978,9 @@ Public Class DBAdjustments
 
                     If TransferNeeded = True Then
                         ' Combined DM per as-fed pound across this recipe's feedings in the
-                        ' period. For example, 18 DM over 30 AF gives 0.6. An AFhd of zero gives
-                        ' 0/0, which is NaN for Single.
-                        Dim Batchtotal As Single = DMhd / AFhd
+                        ' period. For example, 18 DM over 30 AF gives 0.6. With no feed (AFhd
+                        ' of zero) it is 0.
+                        Dim Batchtotal As Single = If(AFhd = 0, 0, DMhd / AFhd)
                         Dim AFDone As Integer
                         ' Turns the per-head total into whole-pen pounds and stores it as an
                         ' Integer. Math.Round sends midpoints to the even value, so 2500.5 becomes
@@ -1013,9 +1013,9 @@ Public Class DBAdjustments
                                     AFDone = 0
                                 End If
                             Else
-                                ' A feeding without a cap takes everything still left, and AFDone
-                                ' is left as it is.
+                                ' A feeding without a cap takes everything still left.
                                 TransferFeedScript.AFHD = AFDone / Pen.Count
+                                AFDone = 0
                             End If
                             ' Every feeding of the recipe gets the same combined DM-to-AF ratio
                             ' from before the redistribution, so DM follows the new AF split.
@@ -1096,7 +1096,7 @@ Public Class DBAdjustments
                     Next
 
                     If TransferNeeded = True Then
-                        Dim Batchtotal As Single = DMhd / AFhd
+                        Dim Batchtotal As Single = If(AFhd = 0, 0, DMhd / AFhd)
                         Dim AFDone As Integer
                         AFDone = Math.Round(Convert.ToSingle(AFhd * Pen.Count))
                         scriptlist3.Sort()
@@ -1118,6 +1118,7 @@ Public Class DBAdjustments
                                 End If
                             Else
                                 TransferFeedScript.AFHD = AFDone / Pen.Count
+                                AFDone = 0
                             End If
                             TransferFeedScript.DMHD = TransferFeedScript.AFHD * Batchtotal
                             TransferFeedScript.ScaleModifyRecord(TransferFeedScript, True)

@@ -58,16 +58,19 @@ Public Class DMHistory
             If (File.Exists("\ALNEREX_DRV3\VAS\FWData\DMHistoryFile.db")) Then
                 MyStreamReader = New StreamReader("\ALNEREX_DRV3\VAS\FWData\DMHistoryFile.db")
                 DMHistoryTable.Clear()
-                Do While MyStreamReader.Peek() <> -1
-                    MyDMHistory.IngredientKey = CInt(MyStreamReader.ReadLine)
-                    MyDMHistory.PercentDM = CSng(MyStreamReader.ReadLine)
-                    ' ToString writes and CSng/CDate read using the current culture, so the file
-                    ' reads back only under the same culture settings.
-                    MyDMHistory.ModificationTime = CDate(MyStreamReader.ReadLine)
-                    DMHistoryTable.Add(MyDMHistory)
-                    MyDMHistory = New DMHistory
-                Loop
-                MyStreamReader.Close()
+                Try
+                    Do While MyStreamReader.Peek() <> -1
+                        MyDMHistory.IngredientKey = CInt(MyStreamReader.ReadLine)
+                        MyDMHistory.PercentDM = CSng(MyStreamReader.ReadLine)
+                        ' ToString writes and CSng/CDate read using the current culture, so the file
+                        ' reads back only under the same culture settings.
+                        MyDMHistory.ModificationTime = CDate(MyStreamReader.ReadLine)
+                        DMHistoryTable.Add(MyDMHistory)
+                        MyDMHistory = New DMHistory
+                    Loop
+                Finally
+                    MyStreamReader.Close()
+                End Try
             End If
         End SyncLock
     End Sub

@@ -28,7 +28,7 @@ Public Class DataParser
 
     Public Shared Function ParseLongData() As UInt32
 
-        ParseLongData = (Comm.RxBuffer(Comm.RxIndex) * 16777216) + _
+        ParseLongData = (CUInt(Comm.RxBuffer(Comm.RxIndex)) * 16777216UI) + _
                         (Comm.RxBuffer(Comm.RxIndex + 1) * 65536) + _
                         (Comm.RxBuffer(Comm.RxIndex + 2) * 256) + _
                         (Comm.RxBuffer(Comm.RxIndex + 3))
@@ -107,7 +107,7 @@ Public Class DataParser
 
     ''' <summary>
     ''' Twelve ASCII digits, two each of year, month, day, hour, minute and second, rebuilt as
-    ''' MM/DD/YY hh:mm:ss and parsed with the current culture.
+    ''' MM/DD/YY hh:mm:ss and parsed as such, whatever the culture.
     ''' </summary>
     Public Shared Function ParseYMDHMSdata() As Date
 
@@ -121,7 +121,7 @@ Public Class DataParser
 
         Comm.RxIndex += 12
 
-        Return CType(DateString + " " + TimeString, Date)
+        Return Date.ParseExact(DateString + " " + TimeString, "MM/dd/yy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
 
     End Function
 

@@ -156,37 +156,40 @@ Public Class Employee
             If (File.Exists(Database.DatabasePath & "\" & Database.EmployeeTableFileName)) Then
                 ReadWriteFile = New StreamReader(Database.DatabasePath & "\" & Database.EmployeeTableFileName)
                 Database.EmployeeTable.Clear()
-                Do While (ReadWriteFile.Peek <> -1)
-                    EmployeeRecord = New Employee
-                    EmployeeRecord.Key = CInt(ReadWriteFile.ReadLine())
-                    EmployeeRecord.CompanyKey = CInt(ReadWriteFile.ReadLine())
-                    ' Each name is stored as a single line, so a line break inside a name would
-                    ' shift every later field.
-                    EmployeeRecord.FirstName = ReadWriteFile.ReadLine()
-                    EmployeeRecord.LastName = ReadWriteFile.ReadLine()
-                    EmployeeRecord.AdjustmentMethod = CInt(ReadWriteFile.ReadLine())
-                    EmployeeRecord.LanguageAlternate = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.PenOnOffAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.PenCountAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.PenPeriodAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.PenDailyAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.InventoryAdjustDM = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.AllowBatch = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.RecipeIngredientAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.RecipeOrderAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.RecipeAlternateAdjust = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.IngredientAdvance = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.MixerAdvance = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.AllowCleanup = CBool(ReadWriteFile.ReadLine())
-                    ' The file order differs from the declaration order here: ScaleLoginCode and
-                    ' Number come late in each record.
-                    EmployeeRecord.ScaleLoginCode = CInt(ReadWriteFile.ReadLine())
-                    EmployeeRecord.DropAdvance = CBool(ReadWriteFile.ReadLine())
-                    EmployeeRecord.Number = CInt(ReadWriteFile.ReadLine())
-                    EmployeeRecord.AllowCleanupFiller = CBool(ReadWriteFile.ReadLine())
-                    Database.EmployeeTable.Add(EmployeeRecord)
-                Loop
-                ReadWriteFile.Close()
+                Try
+                    Do While (ReadWriteFile.Peek <> -1)
+                        EmployeeRecord = New Employee
+                        EmployeeRecord.Key = CInt(ReadWriteFile.ReadLine())
+                        EmployeeRecord.CompanyKey = CInt(ReadWriteFile.ReadLine())
+                        ' Each name is stored as a single line, so a line break inside a name would
+                        ' shift every later field.
+                        EmployeeRecord.FirstName = ReadWriteFile.ReadLine()
+                        EmployeeRecord.LastName = ReadWriteFile.ReadLine()
+                        EmployeeRecord.AdjustmentMethod = CInt(ReadWriteFile.ReadLine())
+                        EmployeeRecord.LanguageAlternate = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.PenOnOffAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.PenCountAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.PenPeriodAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.PenDailyAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.InventoryAdjustDM = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.AllowBatch = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.RecipeIngredientAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.RecipeOrderAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.RecipeAlternateAdjust = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.IngredientAdvance = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.MixerAdvance = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.AllowCleanup = CBool(ReadWriteFile.ReadLine())
+                        ' The file order differs from the declaration order here: ScaleLoginCode and
+                        ' Number come late in each record.
+                        EmployeeRecord.ScaleLoginCode = CInt(ReadWriteFile.ReadLine())
+                        EmployeeRecord.DropAdvance = CBool(ReadWriteFile.ReadLine())
+                        EmployeeRecord.Number = CInt(ReadWriteFile.ReadLine())
+                        EmployeeRecord.AllowCleanupFiller = CBool(ReadWriteFile.ReadLine())
+                        Database.EmployeeTable.Add(EmployeeRecord)
+                    Loop
+                Finally
+                    ReadWriteFile.Close()
+                End Try
             End If
 
         End SyncLock
@@ -203,33 +206,36 @@ Public Class Employee
 
         ReadWriteFile = New StreamWriter(Database.DatabasePath & "\" & Database.EmployeeTableFileName)
 
-        For i = 0 To Database.EmployeeTable.Count - 1
-            Employee = CType(Database.EmployeeTable.Item(i), Employee)
-            ReadWriteFile.WriteLine(Employee.Key.ToString())
-            ReadWriteFile.WriteLine(Employee.CompanyKey.ToString())
-            ReadWriteFile.WriteLine(Employee.FirstName)
-            ReadWriteFile.WriteLine(Employee.LastName)
-            ReadWriteFile.WriteLine(Employee.AdjustmentMethod.ToString())
-            ReadWriteFile.WriteLine(Employee.LanguageAlternate.ToString())
-            ReadWriteFile.WriteLine(Employee.PenOnOffAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.PenCountAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.PenPeriodAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.PenDailyAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.InventoryAdjustDM.ToString())
-            ReadWriteFile.WriteLine(Employee.AllowBatch.ToString())
-            ReadWriteFile.WriteLine(Employee.RecipeIngredientAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.RecipeOrderAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.RecipeAlternateAdjust.ToString())
-            ReadWriteFile.WriteLine(Employee.IngredientAdvance.ToString())
-            ReadWriteFile.WriteLine(Employee.MixerAdvance.ToString())
-            ReadWriteFile.WriteLine(Employee.AllowCleanup.ToString())
-            ReadWriteFile.WriteLine(Employee.ScaleLoginCode.ToString())
-            ReadWriteFile.WriteLine(Employee.DropAdvance.ToString())
-            ReadWriteFile.WriteLine(Employee.Number.ToString())
-            ReadWriteFile.WriteLine(Employee.AllowCleanupFiller.ToString())
-        Next
+        Try
+            For i = 0 To Database.EmployeeTable.Count - 1
+                Employee = CType(Database.EmployeeTable.Item(i), Employee)
+                ReadWriteFile.WriteLine(Employee.Key.ToString())
+                ReadWriteFile.WriteLine(Employee.CompanyKey.ToString())
+                ReadWriteFile.WriteLine(Employee.FirstName)
+                ReadWriteFile.WriteLine(Employee.LastName)
+                ReadWriteFile.WriteLine(Employee.AdjustmentMethod.ToString())
+                ReadWriteFile.WriteLine(Employee.LanguageAlternate.ToString())
+                ReadWriteFile.WriteLine(Employee.PenOnOffAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.PenCountAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.PenPeriodAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.PenDailyAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.InventoryAdjustDM.ToString())
+                ReadWriteFile.WriteLine(Employee.AllowBatch.ToString())
+                ReadWriteFile.WriteLine(Employee.RecipeIngredientAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.RecipeOrderAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.RecipeAlternateAdjust.ToString())
+                ReadWriteFile.WriteLine(Employee.IngredientAdvance.ToString())
+                ReadWriteFile.WriteLine(Employee.MixerAdvance.ToString())
+                ReadWriteFile.WriteLine(Employee.AllowCleanup.ToString())
+                ReadWriteFile.WriteLine(Employee.ScaleLoginCode.ToString())
+                ReadWriteFile.WriteLine(Employee.DropAdvance.ToString())
+                ReadWriteFile.WriteLine(Employee.Number.ToString())
+                ReadWriteFile.WriteLine(Employee.AllowCleanupFiller.ToString())
+            Next
 
-        ReadWriteFile.Close()
+        Finally
+            ReadWriteFile.Close()
+        End Try
     End Sub
 
 #End Region

@@ -176,38 +176,41 @@ Public Class Equipment
             If (File.Exists(Database.DatabasePath & "\" & Database.EquipmentTableFileName)) Then
                 ReadWriteFile = New StreamReader(Database.DatabasePath & "\" & Database.EquipmentTableFileName)
                 Database.EquipmentTable.Clear()
-                Do While (ReadWriteFile.Peek <> -1)
-                    EquipmentRecord = New Equipment
-                    EquipmentRecord.Key = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.Name = ReadWriteFile.ReadLine()
-                    EquipmentRecord.Number = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.EquipmentType = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.CompanyKey = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.MinimumRecipeLoad = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.MaximumRecipeLoad = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.MinimumPremixLoad = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.IngredientMsgSecs = CInt(ReadWriteFile.ReadLine())
-                    ' Single fields are written with ToString and read back with CSng, both under
-                    ' the current culture, so the file must be read with the same number format it
-                    ' was written with.
-                    EquipmentRecord.IngredientMsgWeightOnlyPct = CSng(ReadWriteFile.ReadLine())
-                    EquipmentRecord.DropMsgSecs = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.DropMsgWeightOnlyPct = CSng(ReadWriteFile.ReadLine())
-                    EquipmentRecord.LoadWeightDoneTolerance = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.LoadDoneHornAmount = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.IngredientTimestampPct = CSng(ReadWriteFile.ReadLine())
-                    EquipmentRecord.LedScrollSpeed = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.RoundingLBS = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.IngredientLocation = CBool(ReadWriteFile.ReadLine())
-                    EquipmentRecord.MinimumScaleDetect = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.DropTimestampPct = CSng(ReadWriteFile.ReadLine())
-                    EquipmentRecord.IngrHornFactor = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.XLR12Display = CBool(ReadWriteFile.ReadLine())
-                    EquipmentRecord.ModemSN = CInt(ReadWriteFile.ReadLine())
-                    EquipmentRecord.RD40Display = CBool(ReadWriteFile.ReadLine())
-                    Database.EquipmentTable.Add(EquipmentRecord)
-                Loop
-                ReadWriteFile.Close()
+                Try
+                    Do While (ReadWriteFile.Peek <> -1)
+                        EquipmentRecord = New Equipment
+                        EquipmentRecord.Key = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.Name = ReadWriteFile.ReadLine()
+                        EquipmentRecord.Number = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.EquipmentType = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.CompanyKey = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.MinimumRecipeLoad = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.MaximumRecipeLoad = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.MinimumPremixLoad = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.IngredientMsgSecs = CInt(ReadWriteFile.ReadLine())
+                        ' Single fields are written with ToString and read back with CSng, both under
+                        ' the current culture, so the file must be read with the same number format it
+                        ' was written with.
+                        EquipmentRecord.IngredientMsgWeightOnlyPct = CSng(ReadWriteFile.ReadLine())
+                        EquipmentRecord.DropMsgSecs = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.DropMsgWeightOnlyPct = CSng(ReadWriteFile.ReadLine())
+                        EquipmentRecord.LoadWeightDoneTolerance = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.LoadDoneHornAmount = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.IngredientTimestampPct = CSng(ReadWriteFile.ReadLine())
+                        EquipmentRecord.LedScrollSpeed = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.RoundingLBS = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.IngredientLocation = CBool(ReadWriteFile.ReadLine())
+                        EquipmentRecord.MinimumScaleDetect = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.DropTimestampPct = CSng(ReadWriteFile.ReadLine())
+                        EquipmentRecord.IngrHornFactor = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.XLR12Display = CBool(ReadWriteFile.ReadLine())
+                        EquipmentRecord.ModemSN = CInt(ReadWriteFile.ReadLine())
+                        EquipmentRecord.RD40Display = CBool(ReadWriteFile.ReadLine())
+                        Database.EquipmentTable.Add(EquipmentRecord)
+                    Loop
+                Finally
+                    ReadWriteFile.Close()
+                End Try
             End If
         End SyncLock
     End Sub

@@ -237,18 +237,21 @@ Public Class FeedDropped
             If (File.Exists(Database.DatabasePath & "\" & Database.FeedDroppedTableFileName)) Then
                 ReadWriteFile = New StreamReader(Database.DatabasePath & "\" & Database.FeedDroppedTableFileName)
                 Database.FeedDroppedTable.Clear()
-                Do While (ReadWriteFile.Peek <> -1)
-                    FeedDroppedRecord = New FeedDropped
-                    FeedDroppedRecord.ScriptKey = CInt(ReadWriteFile.ReadLine())
-                    FeedDroppedRecord.PenKey = CInt(ReadWriteFile.ReadLine())
-                    FeedDroppedRecord.CompanyKey = CInt(ReadWriteFile.ReadLine())
-                    FeedDroppedRecord.AmountDroppedLbsAF = CInt(ReadWriteFile.ReadLine())
-                    FeedDroppedRecord.AmountDroppedLbsDM = CSng(ReadWriteFile.ReadLine())
-                    FeedDroppedRecord.DropCount = CInt(ReadWriteFile.ReadLine())
+                Try
+                    Do While (ReadWriteFile.Peek <> -1)
+                        FeedDroppedRecord = New FeedDropped
+                        FeedDroppedRecord.ScriptKey = CInt(ReadWriteFile.ReadLine())
+                        FeedDroppedRecord.PenKey = CInt(ReadWriteFile.ReadLine())
+                        FeedDroppedRecord.CompanyKey = CInt(ReadWriteFile.ReadLine())
+                        FeedDroppedRecord.AmountDroppedLbsAF = CInt(ReadWriteFile.ReadLine())
+                        FeedDroppedRecord.AmountDroppedLbsDM = CSng(ReadWriteFile.ReadLine())
+                        FeedDroppedRecord.DropCount = CInt(ReadWriteFile.ReadLine())
 
-                    Database.FeedDroppedTable.Add(FeedDroppedRecord)
-                Loop
-                ReadWriteFile.Close()
+                        Database.FeedDroppedTable.Add(FeedDroppedRecord)
+                    Loop
+                Finally
+                    ReadWriteFile.Close()
+                End Try
             End If
         End SyncLock
     End Sub

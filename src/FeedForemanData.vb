@@ -11,23 +11,23 @@ Public Class FeedWatchData
 End Class
 Public Class FeedForemanData
     'put arrays representing all tables that need to be serialized at this level if they are going to be written or read from the XML file
-    Public PenCountHistory_() As PenCountHistory
-    Public DMHistory_() As DMHistory
-    Public Companies() As Company
-    Public Locations() As Location
-    Public Employees() As Employee
-    Public Ingredients() As Ingredient
-    Public Equipment_() As Equipment
-    Public Pens() As Pen
-    Public Recipes() As Recipe
-    Public RecipeIngredients() As RecipeIngredient
-    Public Languages() As Language
+    Public PenCountHistory_() As PenCountHistory = {}
+    Public DMHistory_() As DMHistory = {}
+    Public Companies() As Company = {}
+    Public Locations() As Location = {}
+    Public Employees() As Employee = {}
+    Public Ingredients() As Ingredient = {}
+    Public Equipment_() As Equipment = {}
+    Public Pens() As Pen = {}
+    Public Recipes() As Recipe = {}
+    Public RecipeIngredients() As RecipeIngredient = {}
+    Public Languages() As Language = {}
     Public FFSystemRecord As SystemRecord
-    Public PenDailyHistory_() As PenDailyHistory
-    Public PenDailyFeedHistory_() As PenPeriodHistory
-    Public Periods() As Period
-    Public PenFeedings() As FeedScript
-    Public RecipeAlternates() As RecipeAlternate
+    Public PenDailyHistory_() As PenDailyHistory = {}
+    Public PenDailyFeedHistory_() As PenPeriodHistory = {}
+    Public Periods() As Period = {}
+    Public PenFeedings() As FeedScript = {}
+    Public RecipeAlternates() As RecipeAlternate = {}
 
     ''' <summary>
     ''' Returns Nothing when the file does not exist. The reader is closed even if Deserialize
@@ -102,9 +102,8 @@ Public Class FeedForemanData
                             ' replaces the data rather than merging with it.
                             Call ClearDatabase(False)
 
-                            ' Every array has to be present in the file. A missing one is Nothing,
-                            ' this loop then throws, control goes to the Catch, and the file stays
-                            ' on the drive.
+                            ' An array missing from the file stays empty, so its table is left
+                            ' empty.
                             For Each TableRecord In objData.PenCountHistory_
                                 TableRecord.Add(TableRecord)
 

@@ -140,28 +140,31 @@ Public Class FeedScript
                 FeedScriptTable.Clear()
                 Dim A As New FeedScript
                 Dim xtime As String
-                While S.Peek <> -1
-                    A.Key = S.ReadLine
-                    A.PeriodKey = S.ReadLine
-                    A.PenKey = S.ReadLine
-                    A.RecipeKey = S.ReadLine
-                    A.DMHD = S.ReadLine
-                    A.AFHD = S.ReadLine
-                    A.ZoneKey = S.ReadLine
-                    ' TargetTime is kept as an HHmm number without its leading zero, so 6:05 is
-                    ' stored as 605. Padding to "0605" gives "06:05" back. The parsed time carries
-                    ' the current date.
-                    xtime = CInt(S.ReadLine).ToString.PadLeft(4, "0"c)
-                    A.TargetTime = DateTime.Parse(xtime.Substring(0, 2) & ":" & xtime.Substring(2))
-                    A.EquipmentKey = S.ReadLine
-                    A.SingleFeeding = S.ReadLine
-                    A.Split = S.ReadLine
-                    A.LastScriptChange = S.ReadLine
-                    A.AlternateRecipeKey = S.ReadLine
-                    FeedScriptTable.Add(A)
-                    A = New FeedScript
-                End While
-                S.Close()
+                Try
+                    While S.Peek <> -1
+                        A.Key = S.ReadLine
+                        A.PeriodKey = S.ReadLine
+                        A.PenKey = S.ReadLine
+                        A.RecipeKey = S.ReadLine
+                        A.DMHD = S.ReadLine
+                        A.AFHD = S.ReadLine
+                        A.ZoneKey = S.ReadLine
+                        ' TargetTime is kept as an HHmm number without its leading zero, so 6:05 is
+                        ' stored as 605. Padding to "0605" gives "06:05" back. The parsed time carries
+                        ' the current date.
+                        xtime = CInt(S.ReadLine).ToString.PadLeft(4, "0"c)
+                        A.TargetTime = DateTime.Parse(xtime.Substring(0, 2) & ":" & xtime.Substring(2))
+                        A.EquipmentKey = S.ReadLine
+                        A.SingleFeeding = S.ReadLine
+                        A.Split = S.ReadLine
+                        A.LastScriptChange = S.ReadLine
+                        A.AlternateRecipeKey = S.ReadLine
+                        FeedScriptTable.Add(A)
+                        A = New FeedScript
+                    End While
+                Finally
+                    S.Close()
+                End Try
             End If
         End SyncLock
     End Sub
@@ -175,23 +178,26 @@ Public Class FeedScript
         Dim A As New FeedScript
         Dim S As New IO.StreamWriter(Database.DatabasePath & "\" & Database.FeedScriptTableFileName)
         Dim X As Integer
-        For X = 0 To FeedScriptTable.Count - 1
-            A = FeedScriptTable.Item(X)
-            S.WriteLine(A.Key.ToString)
-            S.WriteLine(A.PeriodKey.ToString)
-            S.WriteLine(A.PenKey.ToString)
-            S.WriteLine(A.RecipeKey.ToString)
-            S.WriteLine(A.DMHD.ToString)
-            S.WriteLine(A.AFHD.ToString)
-            S.WriteLine(A.ZoneKey.ToString)
-            ' Only hour and minute are written, so the date part of TargetTime is not kept.
-            S.WriteLine(Convert.ToInt32(A.TargetTime.ToString("HHmm")).ToString())
-            S.WriteLine(A.EquipmentKey.ToString)
-            S.WriteLine(A.SingleFeeding.ToString)
-            S.WriteLine(A.Split.ToString)
-            S.WriteLine(A.LastScriptChange.ToString)
-            S.WriteLine(A.AlternateRecipeKey.ToString)
-        Next
-        S.Close()
+        Try
+            For X = 0 To FeedScriptTable.Count - 1
+                A = FeedScriptTable.Item(X)
+                S.WriteLine(A.Key.ToString)
+                S.WriteLine(A.PeriodKey.ToString)
+                S.WriteLine(A.PenKey.ToString)
+                S.WriteLine(A.RecipeKey.ToString)
+                S.WriteLine(A.DMHD.ToString)
+                S.WriteLine(A.AFHD.ToString)
+                S.WriteLine(A.ZoneKey.ToString)
+                ' Only hour and minute are written, so the date part of TargetTime is not kept.
+                S.WriteLine(Convert.ToInt32(A.TargetTime.ToString("HHmm")).ToString())
+                S.WriteLine(A.EquipmentKey.ToString)
+                S.WriteLine(A.SingleFeeding.ToString)
+                S.WriteLine(A.Split.ToString)
+                S.WriteLine(A.LastScriptChange.ToString)
+                S.WriteLine(A.AlternateRecipeKey.ToString)
+            Next
+        Finally
+            S.Close()
+        End Try
     End Sub
 End Class

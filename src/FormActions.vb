@@ -336,7 +336,7 @@ Module FormActions
                 ' pen.
                 MyFeedScriptUI = MyFeedScriptUI.ReadRecordByKey(Selector4Form.KeyList(Selector4Form.ListIndex))
                 HistoryForm.SetFormLabels(MyLanguage.GetTerm(121, "Pen Period Feeding History"), Selector4Form.Col1List(Selector4Form.ListIndex), MyLanguage.GetTerm(117, "Touch to Exit"))
-                HistoryForm.SetFormColumns(UserAdjustmentTerm(), MyLanguage.GetTerm(118, "Date"), MyLanguage.GetTerm(120, "Time"))
+                HistoryForm.SetFormColumns(UserAdjustmentTerm(), MyLanguage.GetTerm(118, "Date"), MyLanguage.GetTerm(119, "Time"))
                 DisplayString = ""
                 ' ListIndex is reused here as a loop counter; values 0 to 2 pick the history
                 ' record and the page row.
@@ -394,7 +394,7 @@ Module FormActions
             Case Action.ShowPenDailyHistoryPage
                 MyPenUI = MyPenUI.ReadRecordByKey(Selector4Form.KeyList(Selector4Form.ListIndex))
                 HistoryForm.SetFormLabels(MyLanguage.GetTerm(122, "Pen Daily Feeding History"), Selector4Form.Col1List(Selector4Form.ListIndex), MyLanguage.GetTerm(117, "Touch to Exit"))
-                HistoryForm.SetFormColumns(UserAdjustmentTerm(), MyLanguage.GetTerm(119, "Date"), MyLanguage.GetTerm(120, "Time"))
+                HistoryForm.SetFormColumns(UserAdjustmentTerm(), MyLanguage.GetTerm(118, "Date"), MyLanguage.GetTerm(119, "Time"))
                 DisplayString = ""
                 ' Same row layout and adjustment-method rules as the period history above, keyed
                 ' by the pen.
@@ -933,7 +933,7 @@ Module FormActions
                 ' The load form is shown only if initialization left a mixing operation in place.
                 If ActiveLoad.MixOperation <> MixOperationType.NoMixing Then
                     LoadForm.SetLoadFormIngredient()
-                    LoadForm.ShowLoadForm(MyLanguage.GetTerm(61, "Auto Sizing Batch Load"))
+                    LoadForm.ShowLoadForm(MyLanguage.GetTerm(63, "Auto Sizing Batch Load"))
                 End If
 
             Case Action.StartBatchByPenListLoad
@@ -1099,7 +1099,7 @@ Module FormActions
                     Selector4Form.SetFormKeyActions(0, 0, 73)         ' Set Soft, Rew and ff
                     Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(167, "Amount Due") & " / " & MyLanguage.GetTerm(135, "Pens"), MyPeriodUI.Name, "")
-                    Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), MyLanguage.GetTerm(101, "Pen ID"), MyLanguage.GetTerm(113, "Recipe"), MyLanguage.GetTerm(100, "Time"), MyLanguage.GetTerm(120, "Period Amount"))
+                    Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), MyLanguage.GetTerm(101, "Pen ID"), MyLanguage.GetTerm(113, "Recipe"), MyLanguage.GetTerm(119, "Time"), MyLanguage.GetTerm(120, "Period Amount"))
                     Selector4Form.ShowSelector()
                 Else
                     DialogForm.ShowModalMessage(MyLanguage.GetTerm(207, "All Loads Complete"))

@@ -218,7 +218,7 @@ Public Class Ingredient
         End SyncLock
     End Function
     ''' <summary>
-    ''' Each record is 9 lines in WriteTable's order. A missing file leaves the table unchanged.
+    ''' Each record is 10 lines in WriteTable's order. A missing file leaves the table unchanged.
     ''' </summary>
     Public Shared Sub ReadTable()
         SyncLock IngredientTable.SyncRoot
@@ -237,6 +237,7 @@ Public Class Ingredient
                         A.CleanupFlag = S.ReadLine
                         A.BatchFlag = S.ReadLine
                         A.MicroBatcherRationName = S.ReadLine
+                        A.LastChangeDM = S.ReadLine
                         IngredientTable.Add(A)
                         A = New Ingredient
                     End While
@@ -268,6 +269,7 @@ Public Class Ingredient
             S.WriteLine(I.CleanupFlag.ToString)
             S.WriteLine(I.BatchFlag.ToString)
             S.WriteLine(I.MicroBatcherRationName)
+            S.WriteLine(I.LastChangeDM.ToString("o"))
         Next
         S.Close()
     End Sub

@@ -95,15 +95,18 @@ Public Class Location
                 Dim S As New IO.StreamReader(Database.DatabasePath & "\" & Database.LocationTableFileName)
                 LocationTable.Clear()
                 Dim A As New Location
-                While S.Peek <> -1
-                    A.Key = S.ReadLine
-                    A.Name = S.ReadLine
-                    A.CompanyKey = S.ReadLine
-                    A.IsPen = S.ReadLine
-                    LocationTable.Add(A)
-                    A = New Location
-                End While
-                S.Close()
+                Try
+                    While S.Peek <> -1
+                        A.Key = S.ReadLine
+                        A.Name = S.ReadLine
+                        A.CompanyKey = S.ReadLine
+                        A.IsPen = S.ReadLine
+                        LocationTable.Add(A)
+                        A = New Location
+                    End While
+                Finally
+                    S.Close()
+                End Try
             End If
         End SyncLock
 

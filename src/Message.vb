@@ -136,18 +136,21 @@ DonPutOnTable:
                 Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.MessageTableFileName)
                 Database.MessageTable.Clear()
                 Dim MessageRecord As New Message 'Messages 
-                Do While TextReader.Peek <> -1
-                    ' Each record is five lines in the order WriteTable writes them. Changing one
-                    ' side without the other shifts every later record.
-                    MessageRecord.Key = CType(TextReader.ReadLine, Integer) 'Messages
-                    MessageRecord.EquipmentKey = CType(TextReader.ReadLine, Integer)
-                    MessageRecord.EmployeeKey = CType(TextReader.ReadLine, Integer)
-                    MessageRecord.MessageTime = CType(TextReader.ReadLine, Date)
-                    MessageRecord.Text = TextReader.ReadLine
-                    Database.MessageTable.Add(MessageRecord)
-                    MessageRecord = New Message 'Messages
-                Loop
-                TextReader.Close()
+                Try
+                    Do While TextReader.Peek <> -1
+                        ' Each record is five lines in the order WriteTable writes them. Changing one
+                        ' side without the other shifts every later record.
+                        MessageRecord.Key = CType(TextReader.ReadLine, Integer) 'Messages
+                        MessageRecord.EquipmentKey = CType(TextReader.ReadLine, Integer)
+                        MessageRecord.EmployeeKey = CType(TextReader.ReadLine, Integer)
+                        MessageRecord.MessageTime = CType(TextReader.ReadLine, Date)
+                        MessageRecord.Text = TextReader.ReadLine
+                        Database.MessageTable.Add(MessageRecord)
+                        MessageRecord = New Message 'Messages
+                    Loop
+                Finally
+                    TextReader.Close()
+                End Try
             End If
         End SyncLock
     End Sub

@@ -422,7 +422,7 @@ Public Class PacketProcessor
                     Else
                         CsFeedDropped.CreditScriptingDrop(CsDropHistoryRecord.FeedingKey, CsDropHistoryRecord.AdjustedAmountAF, CsDropHistoryRecord.CompanyKey, CsDropHistoryRecord.StartTime, CsDropHistoryRecord.ActualPctDM)
                     End If
-                ElseIf SystemRecord.ReadAliasEquipmentType() = 22 Or SystemRecord.ReadAliasEquipmentType() = 22 AndAlso CsDropHistoryRecord.ActualEquipmentType <> 21 Then
+                ElseIf SystemRecord.ReadAliasEquipmentType() = 22 AndAlso CsDropHistoryRecord.ActualEquipmentType <> 21 And CsDropHistoryRecord.FeedingKey <> 0 Then
                     If SystemRecord.ReadClosedLoopFeeding Then
                         CsFeedDropped.CreditScriptingDrop(CsDropHistoryRecord.FeedingKey, CsDropHistoryRecord.ActualAmountAF, CsDropHistoryRecord.CompanyKey, CsDropHistoryRecord.StartTime, CsDropHistoryRecord.ActualPctDM)
                     Else

@@ -137,14 +137,12 @@ Public Class Pen
                     PenRecord.LastEnabledChange = TempPenRecord.LastEnabledChange
                     PenRecord.Enabled = TempPenRecord.Enabled
                 End If
-                PenRecord.LastEnabledChange = TempPenRecord.LastEnabledChange
             End If
             If PenRecord.Count <> TempPenRecord.Count Then
                 If TempPenRecord.LastCountChange > PenRecord.LastCountChange Then
                     PenRecord.LastCountChange = TempPenRecord.LastCountChange
                     PenRecord.Count = TempPenRecord.Count
                 End If
-                PenRecord.LastCountChange = TempPenRecord.LastCountChange
             End If
             Database.PenTable.Item(TableIndex) = PenRecord
             WriteTable()

@@ -69,16 +69,19 @@ Public Class PenDailyHistory
                 Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.PenDailyHistoryTableFileName)
                 Database.PenDailyHistoryTable.Clear()
                 Dim PenDailyHistoryRecord As New PenDailyHistory 'PenDailyHistorys PenDailyHistory 
-                Do While TextReader.Peek <> -1
-                    PenDailyHistoryRecord.PenKey = CType(TextReader.ReadLine, Integer) 'PenDailyHistorys PenDailyHistory
-                    PenDailyHistoryRecord.Count = CType(TextReader.ReadLine, Integer)
-                    PenDailyHistoryRecord.AmountAF = CType(TextReader.ReadLine, Integer)
-                    PenDailyHistoryRecord.AmountDM = CType(TextReader.ReadLine, Integer)
-                    PenDailyHistoryRecord.CompletionTime = CType(TextReader.ReadLine, Date)
-                    Database.PenDailyHistoryTable.Add(PenDailyHistoryRecord)
-                    PenDailyHistoryRecord = New PenDailyHistory 'PenDailyHistory
-                Loop
-                TextReader.Close()
+                Try
+                    Do While TextReader.Peek <> -1
+                        PenDailyHistoryRecord.PenKey = CType(TextReader.ReadLine, Integer) 'PenDailyHistorys PenDailyHistory
+                        PenDailyHistoryRecord.Count = CType(TextReader.ReadLine, Integer)
+                        PenDailyHistoryRecord.AmountAF = CType(TextReader.ReadLine, Integer)
+                        PenDailyHistoryRecord.AmountDM = CType(TextReader.ReadLine, Integer)
+                        PenDailyHistoryRecord.CompletionTime = CType(TextReader.ReadLine, Date)
+                        Database.PenDailyHistoryTable.Add(PenDailyHistoryRecord)
+                        PenDailyHistoryRecord = New PenDailyHistory 'PenDailyHistory
+                    Loop
+                Finally
+                    TextReader.Close()
+                End Try
             End If
         End SyncLock
     End Sub
@@ -92,16 +95,19 @@ Public Class PenDailyHistory
         Dim PenDailyHistoryRecord As New PenDailyHistory 'PenDailyHistory
         Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.PenDailyHistoryTableFileName)
 
-        Do While Index <= Database.PenDailyHistoryTable.Count - 1
-            PenDailyHistoryRecord = CType(Database.PenDailyHistoryTable.Item(Index), PenDailyHistory) 'PenDailyHistory
-            TextWriter.WriteLine(PenDailyHistoryRecord.PenKey.ToString) 'PenDailyHistory
-            TextWriter.WriteLine(PenDailyHistoryRecord.Count.ToString) 'PenDailyHistory
-            TextWriter.WriteLine(PenDailyHistoryRecord.AmountAF.ToString) 'PenDailyHistory
-            TextWriter.WriteLine(PenDailyHistoryRecord.AmountDM.ToString) 'PenDailyHistory
-            TextWriter.WriteLine(PenDailyHistoryRecord.CompletionTime.ToString) 'PenDailyHistory
-            Index = Index + 1
-        Loop
-        TextWriter.Close()
+        Try
+            Do While Index <= Database.PenDailyHistoryTable.Count - 1
+                PenDailyHistoryRecord = CType(Database.PenDailyHistoryTable.Item(Index), PenDailyHistory) 'PenDailyHistory
+                TextWriter.WriteLine(PenDailyHistoryRecord.PenKey.ToString) 'PenDailyHistory
+                TextWriter.WriteLine(PenDailyHistoryRecord.Count.ToString) 'PenDailyHistory
+                TextWriter.WriteLine(PenDailyHistoryRecord.AmountAF.ToString) 'PenDailyHistory
+                TextWriter.WriteLine(PenDailyHistoryRecord.AmountDM.ToString) 'PenDailyHistory
+                TextWriter.WriteLine(PenDailyHistoryRecord.CompletionTime.ToString) 'PenDailyHistory
+                Index = Index + 1
+            Loop
+        Finally
+            TextWriter.Close()
+        End Try
 
     End Sub
 #End Region

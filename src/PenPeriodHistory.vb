@@ -69,17 +69,20 @@ Public Class PenPeriodHistory
                 Dim TextReader As New System.IO.StreamReader(Database.DatabasePath & "\" & Database.PenPeriodHistoryTableFileName)
                 Database.PenPeriodHistoryTable.Clear()
                 Dim PenPeriodHistoryRecord As New PenPeriodHistory 'PenPeriodHistorys PenPeriodHistory 
-                Do While TextReader.Peek <> -1
-                    ' Five lines per record, ScriptKey first, matching WriteTable.
-                    PenPeriodHistoryRecord.ScriptKey = CType(TextReader.ReadLine, Integer) 'PenPeriodHistorys PenPeriodHistory
-                    PenPeriodHistoryRecord.Count = CType(TextReader.ReadLine, Integer)
-                    PenPeriodHistoryRecord.AmountAF = CType(TextReader.ReadLine, Integer)
-                    PenPeriodHistoryRecord.AmountDM = CType(TextReader.ReadLine, Integer)
-                    PenPeriodHistoryRecord.CompletionTime = CType(TextReader.ReadLine, Date)
-                    Database.PenPeriodHistoryTable.Add(PenPeriodHistoryRecord)
-                    PenPeriodHistoryRecord = New PenPeriodHistory 'PenPeriodHistory
-                Loop
-                TextReader.Close()
+                Try
+                    Do While TextReader.Peek <> -1
+                        ' Five lines per record, ScriptKey first, matching WriteTable.
+                        PenPeriodHistoryRecord.ScriptKey = CType(TextReader.ReadLine, Integer) 'PenPeriodHistorys PenPeriodHistory
+                        PenPeriodHistoryRecord.Count = CType(TextReader.ReadLine, Integer)
+                        PenPeriodHistoryRecord.AmountAF = CType(TextReader.ReadLine, Integer)
+                        PenPeriodHistoryRecord.AmountDM = CType(TextReader.ReadLine, Integer)
+                        PenPeriodHistoryRecord.CompletionTime = CType(TextReader.ReadLine, Date)
+                        Database.PenPeriodHistoryTable.Add(PenPeriodHistoryRecord)
+                        PenPeriodHistoryRecord = New PenPeriodHistory 'PenPeriodHistory
+                    Loop
+                Finally
+                    TextReader.Close()
+                End Try
             End If
         End SyncLock
     End Sub
@@ -93,16 +96,19 @@ Public Class PenPeriodHistory
         Dim PenPeriodHistoryRecord As New PenPeriodHistory 'PenPeriodHistory
         Dim TextWriter As New System.IO.StreamWriter(Database.DatabasePath & "\" & Database.PenPeriodHistoryTableFileName)
 
-        Do While Index <= Database.PenPeriodHistoryTable.Count - 1
-            PenPeriodHistoryRecord = CType(Database.PenPeriodHistoryTable.Item(Index), PenPeriodHistory) 'PenPeriodHistory
-            TextWriter.WriteLine(PenPeriodHistoryRecord.ScriptKey.ToString) 'PenPeriodHistory
-            TextWriter.WriteLine(PenPeriodHistoryRecord.Count.ToString) 'PenPeriodHistory
-            TextWriter.WriteLine(PenPeriodHistoryRecord.AmountAF.ToString) 'PenPeriodHistory
-            TextWriter.WriteLine(PenPeriodHistoryRecord.AmountDM.ToString) 'PenPeriodHistory
-            TextWriter.WriteLine(PenPeriodHistoryRecord.CompletionTime.ToString) 'PenPeriodHistory
-            Index = Index + 1
-        Loop
-        TextWriter.Close()
+        Try
+            Do While Index <= Database.PenPeriodHistoryTable.Count - 1
+                PenPeriodHistoryRecord = CType(Database.PenPeriodHistoryTable.Item(Index), PenPeriodHistory) 'PenPeriodHistory
+                TextWriter.WriteLine(PenPeriodHistoryRecord.ScriptKey.ToString) 'PenPeriodHistory
+                TextWriter.WriteLine(PenPeriodHistoryRecord.Count.ToString) 'PenPeriodHistory
+                TextWriter.WriteLine(PenPeriodHistoryRecord.AmountAF.ToString) 'PenPeriodHistory
+                TextWriter.WriteLine(PenPeriodHistoryRecord.AmountDM.ToString) 'PenPeriodHistory
+                TextWriter.WriteLine(PenPeriodHistoryRecord.CompletionTime.ToString) 'PenPeriodHistory
+                Index = Index + 1
+            Loop
+        Finally
+            TextWriter.Close()
+        End Try
 
     End Sub
 #End Region

@@ -272,21 +272,24 @@ Public Class RecipeIngredient
                 Database.RecipeIngredientTable.Clear()
                 ' Each record is ten lines, in the same order WriteTable writes them. Values are
                 ' parsed with the current culture, matching the ToString calls used when writing.
-                Do While Reader.Peek <> -1
-                    R = New RecipeIngredient
-                    R.Key = CType(Reader.ReadLine, Integer)
-                    R.RecipeKey = CType(Reader.ReadLine, Integer)
-                    R.IngredientKey = CType(Reader.ReadLine, Integer)
-                    R.AmountDM = CType(Reader.ReadLine, Single)
-                    R.AmountAF = CType(Reader.ReadLine, Single)
-                    R.MixOrder = CType(Reader.ReadLine, Single)
-                    R.MixTime = CType(Reader.ReadLine, Single)
-                    R.ManualAdvance = CType(Reader.ReadLine, Boolean)
-                    R.LastIngredientChange = CType(Reader.ReadLine, DateTime)
-                    R.LastMixOrderChange = CType(Reader.ReadLine, DateTime)
-                    Database.RecipeIngredientTable.Add(R)
-                Loop
-                Reader.Close()
+                Try
+                    Do While Reader.Peek <> -1
+                        R = New RecipeIngredient
+                        R.Key = CType(Reader.ReadLine, Integer)
+                        R.RecipeKey = CType(Reader.ReadLine, Integer)
+                        R.IngredientKey = CType(Reader.ReadLine, Integer)
+                        R.AmountDM = CType(Reader.ReadLine, Single)
+                        R.AmountAF = CType(Reader.ReadLine, Single)
+                        R.MixOrder = CType(Reader.ReadLine, Single)
+                        R.MixTime = CType(Reader.ReadLine, Single)
+                        R.ManualAdvance = CType(Reader.ReadLine, Boolean)
+                        R.LastIngredientChange = CType(Reader.ReadLine, DateTime)
+                        R.LastMixOrderChange = CType(Reader.ReadLine, DateTime)
+                        Database.RecipeIngredientTable.Add(R)
+                    Loop
+                Finally
+                    Reader.Close()
+                End Try
             End If
         End SyncLock
     End Sub

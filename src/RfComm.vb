@@ -131,7 +131,9 @@ Public Class RfComm
                 Comm.RfPort.WriteTimeout = 500
                 Comm.RfPort.ReadBufferSize = MAX_BUFFER_SIZE
                 Comm.RfPort.Open()
-            Catch
+            Catch Ex As Exception
+                ' Shown once; RxMonitor tries the port again until it opens.
+                Database.ExceptionList.Add("Comm Port Exception: " + Ex.Message)
             End Try
             AddHandler Comm.RfPort.DataReceived, AddressOf RfByteReceive
             Comm.ACKPending = False
@@ -196,6 +198,16 @@ Public Class RfComm
 
         Do While Database.SystemRunning = True
             Try
+                ' A port that did not open is tried again each second instead of failing on every
+                ' pass.
+                If Not Comm.RfPort.IsOpen Then
+                    System.Threading.Thread.Sleep(1000)
+                    Try
+                        Comm.RfPort.Open()
+                    Catch
+                    End Try
+                    Continue Do
+                End If
                 ' It only waits when nothing is pending, so bytes that arrived before the wait are
                 ' not left waiting for another signal.
                 If Comm.RfPort.BytesToRead = 0 Then
@@ -222,7 +234,7 @@ Public Class RfComm
                     ' The frame layout is: byte 1 type, byte 2 ID, bytes 3 and 4 total length
                     ' (high, low), and the last byte the checksum.
                     Do Until RxPacketFault = True OrElse RxPacketReceived = True
-                        Do While Comm.RfPort.BytesToRead > 0 And RxPacketReceived = False
+                        Do While Comm.RfPort.BytesToRead > 0 And RxPacketReceived = False And RxPacketFault = False
                             Comm.RxByte = CByte(Comm.RfPort.ReadByte)
                             ' A frame that grows past MAX_PACKET_SIZE (750) bytes without
                             ' completing is treated as a fault.

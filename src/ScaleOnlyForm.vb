@@ -55,7 +55,7 @@ Public Class ScaleOnlyForm
                     Case M3060.Weighing.ScaleDevice.VALUE_TYPE.VT_NET
                         WeightValue = e.RequestData.HighResolutionNet
                     Case M3060.Weighing.ScaleDevice.VALUE_TYPE.VT_TARE
-                        WeightValue = e.RequestData.HighResolutionNet
+                        WeightValue = e.RequestData.HighResolutionGross - e.RequestData.HighResolutionNet
                 End Select
                 WeightDisplayControl1.Motion = e.RequestData.Motion
 

@@ -113,9 +113,9 @@ Public Class Selector4Form
         ElseIf sender.Equals(LeftArrowPictureBox) Then
             LeftArrowPanel.BackColor = Color.Silver
             LeftArrowPanel.Refresh()
-            ' DisplayIndex moves in steps of 4, one page at a time.
+            ' DisplayIndex moves in steps of 4, one page at a time, and stops at the first record.
             If DisplayIndex > 0 Then
-                DisplayIndex = DisplayIndex - 4
+                DisplayIndex = Math.Max(DisplayIndex - 4, 0)
                 ShowSelections()
             Else
                 Beep()
@@ -481,12 +481,12 @@ Public Class Selector4Form
 
     Public Sub ShowSelector()
         DisplayIndex = 0
-        ' A FindAction of 0 hides the search button. Code 75 gets the refresh icon and every other
-        ' code gets the find icon.
+        ' A FindAction of 0 hides the search button. Codes 75 and 77 get the refresh icon, as
+        ' their label says, and every other code gets the find icon.
         If FindAction = 0 Then
             PictureBox4.Visible = False
             PicturePanel4.Visible = False
-        ElseIf FindAction = 75 Then
+        ElseIf FindAction = 75 Or FindAction = 77 Then
             PictureBox4.Visible = True
             PicturePanel4.Visible = True
             PictureBox4.Image = My.Resources.Refresh

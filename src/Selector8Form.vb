@@ -185,9 +185,9 @@ Public Class Selector8Form
             LeftArrowPanel.BackColor = Color.Silver
             LeftArrowPanel.Refresh()
             ' The arrows move a whole page of 8. DisplayIndex stays a multiple of 8 unless
-            ' SearchRefresh sets another value.
+            ' SearchRefresh sets another value; going left stops at the first item.
             If DisplayIndex > 0 Then
-                DisplayIndex = DisplayIndex - 8
+                DisplayIndex = Math.Max(DisplayIndex - 8, 0)
                 ShowSelections()
             Else
                 Beep()
@@ -235,7 +235,7 @@ Public Class Selector8Form
                 Case Action.BatchRec
                     InfoLabel.Text = MyLanguageRecord.GetTerm(61, "Ingredient Batch Load")
                 Case Action.BatchIng
-                    InfoLabel.Text = MyLanguageRecord.GetTerm(103, "Batch Load by Recipe")
+                    InfoLabel.Text = MyLanguageRecord.GetTerm(59, "Batch Load by Recipe")
                 Case Else
                     InfoLabel.Text = MyLanguageRecord.GetTerm(103, "Search For Pen")
             End Select

@@ -130,18 +130,18 @@ Public Class StartMenuForm
     Private Sub ShowKeyPad()
         KeypadForm.PromptLabel.Text = "Enter Admin Code"
         KeypadForm.MaskKeycode = True
-        ' ShowDialog blocks until the keypad closes, so KeypadString is read only after entry. A
-        ' code that matches nothing does nothing.
+        ' ShowDialog blocks until the keypad closes, so KeypadString is read only after entry. The
+        ' codes are the site's settings; a code that matches nothing does nothing.
         KeypadForm.ShowDialog()
-        If KeypadString = "...911" Then
+        If KeypadString = My.Settings.DatabaseResetCode Then
             ClearDatabase(True)
             DialogForm.ShowModalMessage("Database Reset Successful")
-        ElseIf KeypadString = "...0" Then
+        ElseIf KeypadString = My.Settings.ScriptTotalsResetCode Then
             ClearFeedDroppedTable()
             DialogForm.ShowModalMessage("Script Totals Reset Successful")
-        ElseIf KeypadString = "789" Then
+        ElseIf KeypadString = My.Settings.AdminUsersCode Then
             ProcessAction(Action.ShowUsersWithAdminSelector)
-        ElseIf KeypadString = "79.31" Then
+        ElseIf KeypadString = My.Settings.ShellCode Then
             Dim p As Process
             p = Process.Start("explorer.exe", "")
             Visible = False

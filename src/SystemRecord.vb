@@ -154,7 +154,7 @@ Public Class SystemRecord
 
         SyncLock Database.SystemTable
             Database.SystemTable.ExportIsActive = NewStatus
-            Database.SystemTable.ExportCommit = Not ExportIsActive
+            Database.SystemTable.ExportCommit = Not NewStatus
         End SyncLock
 
     End Sub
@@ -477,9 +477,7 @@ Public Class SystemRecord
                 Database.SystemTable.IncludeMobileForDrop = CBool(SR.ReadLine())
                 Database.SystemTable.IncludeMobileForLoad = CBool(SR.ReadLine())
                 Database.SystemTable.ManualAdvance = CBool(SR.ReadLine())
-                ' CInt limits the serial loaded from the file to the Integer range even though the
-                ' field is a Long.
-                Database.SystemTable.MicroBatcherModemSN = CInt(SR.ReadLine())
+                Database.SystemTable.MicroBatcherModemSN = CLng(SR.ReadLine())
 
                 SR.Close()
 

@@ -97,18 +97,21 @@ Public Class Period
                 ' The table is cleared only after the file has opened, so a missing file leaves
                 ' the current list as it is.
                 Database.PeriodTable.Clear()
-                Do While tr.Peek <> -1
-                    PeriodRecord.Key = CType(tr.ReadLine(), Integer)
-                    PeriodRecord.Name = tr.ReadLine()
-                    PeriodRecord.CompanyKey = CType(tr.ReadLine(), Integer)
-                    PeriodRecord.StartHHMM = CType(tr.ReadLine(), Integer)
-                    PeriodRecord.EndHHMM = CType(tr.ReadLine(), Integer)
-                    Database.PeriodTable.Add(PeriodRecord)
-                    ' The list keeps references, so each record needs its own instance. Reusing
-                    ' one would make every entry the same object.
-                    PeriodRecord = New Period
-                Loop
-                tr.Close()
+                Try
+                    Do While tr.Peek <> -1
+                        PeriodRecord.Key = CType(tr.ReadLine(), Integer)
+                        PeriodRecord.Name = tr.ReadLine()
+                        PeriodRecord.CompanyKey = CType(tr.ReadLine(), Integer)
+                        PeriodRecord.StartHHMM = CType(tr.ReadLine(), Integer)
+                        PeriodRecord.EndHHMM = CType(tr.ReadLine(), Integer)
+                        Database.PeriodTable.Add(PeriodRecord)
+                        ' The list keeps references, so each record needs its own instance. Reusing
+                        ' one would make every entry the same object.
+                        PeriodRecord = New Period
+                    Loop
+                Finally
+                    tr.Close()
+                End Try
             End If
         End SyncLock
 
@@ -121,15 +124,18 @@ Public Class Period
         ' The file is rewritten from scratch each time, and the line order must match ReadTable.
         ' An empty table writes an empty file, which ReadTable later turns into an empty list.
         Dim tw As New IO.StreamWriter(Database.DatabasePath & "\" & Database.PeriodTableFileName)
-        For Index = 0 To Database.PeriodTable.Count - 1
-            PeriodRecord = CType(Database.PeriodTable(Index), Period)
-            tw.WriteLine(PeriodRecord.Key.ToString())
-            tw.WriteLine(PeriodRecord.Name)
-            tw.WriteLine(PeriodRecord.CompanyKey.ToString())
-            tw.WriteLine(PeriodRecord.StartHHMM.ToString())
-            tw.WriteLine(PeriodRecord.EndHHMM.ToString())
-        Next
-        tw.Close()
+        Try
+            For Index = 0 To Database.PeriodTable.Count - 1
+                PeriodRecord = CType(Database.PeriodTable(Index), Period)
+                tw.WriteLine(PeriodRecord.Key.ToString())
+                tw.WriteLine(PeriodRecord.Name)
+                tw.WriteLine(PeriodRecord.CompanyKey.ToString())
+                tw.WriteLine(PeriodRecord.StartHHMM.ToString())
+                tw.WriteLine(PeriodRecord.EndHHMM.ToString())
+            Next
+        Finally
+            tw.Close()
+        End Try
 
     End Sub
 

@@ -151,22 +151,25 @@ Public Class Recipe
             If IO.File.Exists(Database.DatabasePath & "\" & Database.RecipeTableFileName) = True Then
                 tr = New IO.StreamReader(Database.DatabasePath & "\" & Database.RecipeTableFileName)
                 Database.RecipeTable.Clear()
-                Do While tr.Peek <> -1
-                    RecipeRecord.Key = CType(tr.ReadLine(), Integer)
-                    RecipeRecord.Name = tr.ReadLine()
-                    RecipeRecord.CompanyKey = CType(tr.ReadLine(), Integer)
-                    RecipeRecord.PremixMasterKey = CType(tr.ReadLine(), Integer)
-                    ' Date and Single text is parsed with the current culture, the same culture
-                    ' WriteTable formats with. The file must be read under the culture settings it
-                    ' was written with.
-                    RecipeRecord.LastAlternateChange = CType(tr.ReadLine(), Date)
-                    RecipeRecord.DensityFactor = CType(tr.ReadLine(), Single)
-                    RecipeRecord.AlternateKey = CType(tr.ReadLine(), Integer)
-                    Database.RecipeTable.Add(RecipeRecord)
-                    ' The list keeps references, so each record needs its own instance.
-                    RecipeRecord = New Recipe
-                Loop
-                tr.Close()
+                Try
+                    Do While tr.Peek <> -1
+                        RecipeRecord.Key = CType(tr.ReadLine(), Integer)
+                        RecipeRecord.Name = tr.ReadLine()
+                        RecipeRecord.CompanyKey = CType(tr.ReadLine(), Integer)
+                        RecipeRecord.PremixMasterKey = CType(tr.ReadLine(), Integer)
+                        ' The date is in round-trip form, fractions of a second and all. Single text is
+                        ' parsed with the current culture, the same culture WriteTable formats with. The
+                        ' file must be read under the culture settings it was written with.
+                        RecipeRecord.LastAlternateChange = CType(tr.ReadLine(), Date)
+                        RecipeRecord.DensityFactor = CType(tr.ReadLine(), Single)
+                        RecipeRecord.AlternateKey = CType(tr.ReadLine(), Integer)
+                        Database.RecipeTable.Add(RecipeRecord)
+                        ' The list keeps references, so each record needs its own instance.
+                        RecipeRecord = New Recipe
+                    Loop
+                Finally
+                    tr.Close()
+                End Try
             End If
         End SyncLock
 
@@ -179,17 +182,20 @@ Public Class Recipe
         ' The whole file is overwritten each time. The line order must match ReadTable, seven
         ' lines per record.
         Dim tw As New IO.StreamWriter(Database.DatabasePath & "\" & Database.RecipeTableFileName)
-        For Index = 0 To Database.RecipeTable.Count - 1
-            RecipeRecord = CType(Database.RecipeTable(Index), Recipe)
-            tw.WriteLine(RecipeRecord.Key.ToString())
-            tw.WriteLine(RecipeRecord.Name)
-            tw.WriteLine(RecipeRecord.CompanyKey.ToString())
-            tw.WriteLine(RecipeRecord.PremixMasterKey.ToString())
-            tw.WriteLine(RecipeRecord.LastAlternateChange.ToString())
-            tw.WriteLine(RecipeRecord.DensityFactor.ToString())
-            tw.WriteLine(RecipeRecord.AlternateKey.ToString())
-        Next
-        tw.Close()
+        Try
+            For Index = 0 To Database.RecipeTable.Count - 1
+                RecipeRecord = CType(Database.RecipeTable(Index), Recipe)
+                tw.WriteLine(RecipeRecord.Key.ToString())
+                tw.WriteLine(RecipeRecord.Name)
+                tw.WriteLine(RecipeRecord.CompanyKey.ToString())
+                tw.WriteLine(RecipeRecord.PremixMasterKey.ToString())
+                tw.WriteLine(RecipeRecord.LastAlternateChange.ToString("o"))
+                tw.WriteLine(RecipeRecord.DensityFactor.ToString())
+                tw.WriteLine(RecipeRecord.AlternateKey.ToString())
+            Next
+        Finally
+            tw.Close()
+        End Try
 
     End Sub
 

@@ -107,6 +107,16 @@ Public Class AdjustmentTests
     End Sub
 
     <Fact>
+    Public Sub TheOfficeClearingTheAlternateFeedsTheBaseRecipeAgain()
+        ReceiveScripts()
+        Receive(4, 9, 1, 1, 2)
+        Receive(8, 64, 1, 2, "271201060000".ToCharArray)
+        Receive(8, 64, 1, 0, "271202060000".ToCharArray)
+        Assert.Equal(0, New Recipe().ReadRecordByKey(1).AlternateKey)
+        Assert.Equal(20.0!, FeedScript.ReadRecordByIndex(0).AFHD, 3)
+    End Sub
+
+    <Fact>
     Public Sub PeriodAmountEntryChangesTheFeedingAndItsHistoryPage()
         ReceiveScripts()
         ProcessAction(Act.ShowPeriodAdjustPeriodSelector)
@@ -125,6 +135,22 @@ Public Class AdjustmentTests
         WithDialogs(Sub() Choose4(2, Act.DailyAmountEntry), Keys("30E"))
         Assert.Equal(30.0!, FeedScript.ReadRecordByIndex(1).AFHD)
         Assert.Equal(30.0!, ReadHistory(Of PenDailyAdjustmentTNX)(HistoryFiles("PenDailyAdjustmentTNX").Single).NewDailyAmount)
+    End Sub
+
+    ''' <summary>
+    ''' Pen 101's morning feeding and a later one capped at 500 lb for the pen.
+    ''' </summary>
+    <Fact>
+    Public Sub ACappedFeedingGetsNoMoreThanThePensDailyAmountLeaves()
+        ReceiveScripts()
+        Receive(4, 15, 3, 1, 1, 1, 14.2!, 20.0!, 0, "0930".ToCharArray, 5, False, 500.0!, 0)
+        ProcessAction(Act.ShowDailyAdjustFeedingSelector)
+        WithDialogs(Sub() Choose4(1, Act.DailyAmountEntry), Keys("30E"))
+        Assert.Equal({30.0!, 0.0!}, {FeedScript.ReadRecordByIndex(0).AFHD, FeedScript.ReadRecordByIndex(2).AFHD})
+        Receive(8, 59, 1, CUShort(90), "301231235959".ToCharArray)
+        Assert.Equal({30.0!, 0.0!}, {FeedScript.ReadRecordByIndex(0).AFHD, FeedScript.ReadRecordByIndex(2).AFHD})
+        WithDialogs(Sub() Choose4(1, Act.DailyAmountEntry), Keys("0E"))
+        Assert.Equal({0.0!, 0.0!}, {FeedScript.ReadRecordByIndex(0).DMHD, FeedScript.ReadRecordByIndex(2).DMHD})
     End Sub
 
     <Fact>

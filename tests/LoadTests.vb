@@ -162,14 +162,22 @@ Public Class LoadTests
         Assert.Equal({300, 200}, HistoryFiles("CleanupLoadHistoryTNX").Select(Function(Name) ReadHistory(Of CleanupLoadHistoryTNX)(Name).ActualAmountAF))
     End Sub
 
-    <Fact>
-    Public Sub CleanupFeedReusedInAScriptedRecipePostsItsPickUpAndCountsInTheDropsCredit()
+    ''' <summary>
+    ''' The office's scripts, then hay picked up at pen 101 (the scale at Gross) and offered to the
+    ''' scripted recipes as cleanup feed.
+    ''' </summary>
+    Private Shared Sub PickUpHayAtPen101ForACleanupRecipe(ByVal Gross As Integer)
         ReceiveScripts()
         ProcessAction(Act.ShowCleanupPenIngredientSelector)
         Choose8(2, Act.SetCleanupPenIngredient)
         Choose8(20, Act.StartPenCleanup)
-        SetWeight(1300)
+        SetWeight(Gross)
         Press(Forms.LoadForm.CleanRecipePicture)
+    End Sub
+
+    <Fact>
+    Public Sub CleanupFeedReusedInAScriptedRecipePostsItsPickUpAndCountsInTheDropsCredit()
+        PickUpHayAtPen101ForACleanupRecipe(1300)
         Choose4(SmartDeviceProject1.Selector4Form.KeyList(0), Act.StartScriptedCleanupRecipe)
         Dim PickUp As CleanupLoadHistoryTNX = ReadHistory(Of CleanupLoadHistoryTNX)(HistoryFiles("CleanupLoadHistoryTNX").Single)
         Assert.Equal({300, 1}, {PickUp.ActualAmountAF, PickUp.PenKey})
@@ -181,15 +189,28 @@ Public Class LoadTests
 
     <Fact>
     Public Sub CleanupFillerOverTheCompanysDryMatterCapAsksToTakeOutTheAsFedExcess()
-        ReceiveScripts()
         LoggedInUser.AllowCleanupFiller = True
-        ProcessAction(Act.ShowCleanupPenIngredientSelector)
-        Choose8(2, Act.SetCleanupPenIngredient)
-        Choose8(20, Act.StartPenCleanup)
-        SetWeight(5000)
-        Press(Forms.LoadForm.CleanRecipePicture)
+        PickUpHayAtPen101ForACleanupRecipe(5000)
         WithDialogs(Sub() Choose4(SmartDeviceProject1.Selector4Form.KeyList(0), Act.StartScriptedCleanupRecipe), Answer(True), Answer(False), Answer(True))
         Assert.Equal("Reduce Loaded Ingredient by 1600", Forms.DialogForm.Label2.Text.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub CleanupRecipeOverTheBoxsCapacityAsksToTakeOutTheIngredientsShareOfTheExcess()
+        PickUpHayAtPen101ForACleanupRecipe(3000)
+        WithDialogs(Sub() Choose4(SmartDeviceProject1.Selector4Form.KeyList(0), Act.StartScriptedCleanupRecipe), Answer(False), Answer(True))
+        Assert.Equal("Reduce Loaded Ingredient by 400", Forms.DialogForm.Label2.Text.Trim)
+    End Sub
+
+    <Fact>
+    Public Sub APremixLoadedAtTheMixerCarriesThePremixsDryMatterToItsBin()
+        SetAliasEquipmentKey(6)
+        SetAliasEquipmentType(Database.STATIONARY)
+        ProcessAction(Act.ShowBatchPremixSelector)
+        ProcessAction(Act.StartBatchPremixLoad)
+        Advance(9000)
+        Advance(1000)
+        Assert.Equal(0.7!, ReadHistory(Of DryMatterChangeTNX)(HistoryFiles("DryMatterChangeTNX").Single).NewDMPercent)
     End Sub
 
     Private Shared Sub Restart()

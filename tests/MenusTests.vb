@@ -63,6 +63,9 @@ Public Class MenusTests
         Forms.ScaleOnlyForm.Button1.PerformClick()
         Assert.True(PumpUntil(Function() Forms.ScaleOnlyForm.WeightDisplayControl1.WeightString = "0"))
         Assert.Equal("Net", Forms.ScaleOnlyForm.WeightDisplayControl1.GTN)
+        Forms.ScaleOnlyForm.Button3.PerformClick()
+        Assert.True(PumpUntil(Function() Forms.ScaleOnlyForm.WeightDisplayControl1.GTN = "Tare"))
+        Assert.True(PumpUntil(Function() Forms.ScaleOnlyForm.WeightDisplayControl1.WeightString = "1250"))
         Forms.ScaleOnlyForm.Button4.PerformClick()
     End Sub
 

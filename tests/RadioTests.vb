@@ -60,6 +60,7 @@ Public Class RadioTests
                 Comm.CommThreadSignalEvent.Set()
             Loop
         End If
+        Comm.RfPort.Close()
     End Sub
 
     Private Sub Send(ByVal Bytes() As Byte)
@@ -102,6 +103,61 @@ Public Class RadioTests
         Send(Frame(8, 59, 1, CUShort(90), "301231235959".ToCharArray))
         Assert.Equal({1, 59}, ReadFrame().Take(2).Select(Function(B) CInt(B)))
         Assert.True(PumpUntil(Function() Pen.ReadRecordByIndex(0).Count = 90))
+        ' A frame of a type the program does not know is dropped whole, though its checksum holds.
+        Send(Frame(3, 59, 1, CUShort(95), "311231235959".ToCharArray))
+        Send(Frame(8, 59, 2, CUShort(70), "311231235959".ToCharArray))
+        Assert.Equal({1, 59}, ReadFrame().Take(2).Select(Function(B) CInt(B)))
+        Assert.True(PumpUntil(Function() Pen.ReadRecordByIndex(1).Count = 70))
+        Assert.Equal(90, Pen.ReadRecordByIndex(0).Count)
+    End Sub
+
+    <Fact>
+    Public Sub ARadioPortThatDoesNotOpenIsReportedOnceAndTriedAgain()
+        File.Move("COM1", "COM1.off")
+        Database.SystemRunning = True
+        Radio = New Thread(AddressOf RfComm.RxMonitor)
+        Radio.Start()
+        Thread.Sleep(1500)
+        File.Move("COM1.off", "COM1")
+        Assert.True(PumpUntil(Function() Comm.RfPort.IsOpen))
+        Assert.Equal(1, ExceptionList.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AnOfficeChangeOlderThanTheStoredOneIsRefusedAfterARestart()
+        Receive(8, 65, 2, 0.8!, "301201060000".ToCharArray)
+        Receive(8, 19, 1, "Pen 101", 101, 90, 20, True, 1, 10, 1, CUShort(2), 20.0!, "301201060000".ToCharArray)
+        LoadDatabase()
+        Receive(8, 65, 2, 0.75!, "301115060000".ToCharArray)
+        Receive(8, 59, 1, CUShort(95), "301115060000".ToCharArray)
+        Assert.Equal(0.8!, New Ingredient().ReadRecordByKey(2).PctDM)
+        Assert.Equal(90, Pen.ReadRecordByIndex(0).Count)
+    End Sub
+
+    <Fact>
+    Public Sub TimesAndLargeNumbersFromTheOfficeAreReadWhole()
+        Dim Culture As Globalization.CultureInfo = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Receive(8, 59, 1, CUShort(95), "261225103000".ToCharArray)
+        Finally
+            Thread.CurrentThread.CurrentCulture = Culture
+        End Try
+        Assert.Equal(New Date(2026, 12, 25, 10, 30, 0), Pen.ReadRecordByIndex(0).LastCountChange)
+        Receive(8, 22, 0, False, False, False, 0, False, Database.US_DATE, "lb", False, False, -1294967296)
+        SystemRecord.WriteTable()
+        SystemRecord.ReadTable()
+        Assert.Equal(3000000000L, Database.SystemTable.MicroBatcherModemSN)
+    End Sub
+
+    <Fact>
+    Public Sub ATruckIsCreditedTheDropsOfOtherTrucksButNotThoseOfTheMixer()
+        ReceiveScripts()
+        Dim Time() As Char = Now.ToString("yyMMddHHmmss").ToCharArray
+        For Each EquipmentType As Integer In {Database.STATIONARY, Database.MOBILE}
+            Receive(4, 25, 1, 1, 6, 6, 0, 0, 0, 0, 0, CUShort(0), Time, Time, 1000, 1000, 1000, 0.71!, False, 0, 0, 0, 0, 0, CUShort(1), EquipmentType)
+        Next
+        Assert.Equal(1, New FeedDropped().ReadRecordByScriptKey(1).DropCount)
     End Sub
 
     ''' <summary>

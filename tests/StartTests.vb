@@ -15,6 +15,16 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnImportLackingATableLoadsAllTheOthers()
+        FreshDevice()
+        Directory.CreateDirectory(ThumbDrivePath)
+        File.WriteAllText(ThumbDrivePath & "\FeedForemanData.xml", File.ReadAllText(Path.Combine("data", "FeedForemanData.xml")).Replace("<PenCountHistory_ />", ""))
+        RunMonitor(AddressOf FeedForemanData.ThumbDriveMonitor, Function() Not File.Exists(ThumbDrivePath & "\FeedForemanData.xml"))
+        Assert.Equal(3, EmployeeTable.Count)
+        Assert.Equal(2, PenTable.Count)
+    End Sub
+
+    <Fact>
     Public Sub LoadDatabaseReadsTheTablesBackAtTheNextStart()
         ImportSampleDatabase()
         EmployeeTable.Clear()

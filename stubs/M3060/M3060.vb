@@ -112,7 +112,7 @@ Namespace M3060.Weighing
             SyncLock Me
                 With e.RequestData
                     .HighResolutionGross = raw - ZeroOffset
-                    .HighResolutionNet = If(ActiveType = VALUE_TYPE.VT_TARE, Tare, .HighResolutionGross - Tare)
+                    .HighResolutionNet = .HighResolutionGross - Tare
                     .ActiveValueType = ActiveType
                     .HoldEnabled = Hold
                     .Motion = (raw <> LastRaw)
