@@ -15,7 +15,7 @@ Public Class Database
     ''' Written to DBVersion.db on every commit. LoadDatabase reads the tables only when that file
     ''' matches this text, so changing it clears the stored database on the next start.
     ''' </summary>
-    Public Const DatabaseVersion As String = "v1.10"
+    Public Const DatabaseVersion As String = "v1.11"
 
     Public Const MOBILE As Integer = 22
     Public Const STATIONARY As Integer = 21

@@ -157,9 +157,10 @@ Public Class Recipe
                         RecipeRecord.Name = tr.ReadLine()
                         RecipeRecord.CompanyKey = CType(tr.ReadLine(), Integer)
                         RecipeRecord.PremixMasterKey = CType(tr.ReadLine(), Integer)
-                        ' The date is in round-trip form, fractions of a second and all. Single text is
-                        ' parsed with the current culture, the same culture WriteTable formats with. The
-                        ' file must be read under the culture settings it was written with.
+                        ' The date is in round-trip form, fractions of a second and all. Single
+                        ' text is parsed with the current culture, the same culture WriteTable
+                        ' formats with. The file must be read under the culture settings it was
+                        ' written with.
                         RecipeRecord.LastAlternateChange = CType(tr.ReadLine(), Date)
                         RecipeRecord.DensityFactor = CType(tr.ReadLine(), Single)
                         RecipeRecord.AlternateKey = CType(tr.ReadLine(), Integer)
