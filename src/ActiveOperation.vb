@@ -471,7 +471,7 @@ Public Class ActiveOperation
 
     ''' <summary>
     ''' The baton key is used for non-batch loads that carry one. The result is 0 unless
-    ''' FeedForemanActive is true or the alias equipment type is 21 or 22.
+    ''' FeedForemanActive is true or the alias equipment type is STATIONARY or MOBILE.
     ''' </summary>
     Public Shared Function AssignLoadKey() As ULong
         Dim KeyToUse As ULong = 0
@@ -481,7 +481,7 @@ Public Class ActiveOperation
             KeyToUse = Database.ActiveLoad.LoadKey
         End If
 
-        If DBUtilities.FeedForemanActive() OrElse SystemRecord.ReadAliasEquipmentType() = 22 OrElse SystemRecord.ReadAliasEquipmentType() = 21 Then
+        If DBUtilities.FeedForemanActive() OrElse SystemRecord.ReadAliasEquipmentType() = Database.MOBILE OrElse SystemRecord.ReadAliasEquipmentType() = Database.STATIONARY Then
 
             Return KeyToUse
 
@@ -492,7 +492,7 @@ Public Class ActiveOperation
     End Function
 
     ''' <summary>
-    ''' Gated like AssignLoadKey, but on types 22 and Stationary. Whenever the gate passes, the
+    ''' Gated like AssignLoadKey, but on types MOBILE and Stationary. Whenever the gate passes, the
     ''' result is ActiveLoad.LoadKey itself.
     ''' </summary>
     Public Shared Function AssignDropKey() As ULong
@@ -504,7 +504,7 @@ Public Class ActiveOperation
             KeyToUse = Database.ActiveLoad.LoadKey
         End If
 
-        If DBUtilities.FeedForemanActive() OrElse SystemRecord.ReadAliasEquipmentType() = 22 OrElse SystemRecord.ReadAliasEquipmentType() = EquipmentType.Stationary Then
+        If DBUtilities.FeedForemanActive() OrElse SystemRecord.ReadAliasEquipmentType() = Database.MOBILE OrElse SystemRecord.ReadAliasEquipmentType() = EquipmentType.Stationary Then
 
             Return Database.ActiveLoad.LoadKey
 

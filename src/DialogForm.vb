@@ -121,7 +121,7 @@ Public Class DialogForm
         Windows.Forms.Application.DoEvents()
 
         'put the LogOut timer out of its misery	
-        Database.LogOutTimer = 900
+        Database.LogOutTimer = Database.LogOutResetTime
 
         'handle modal dialog here.  Only messages with no buttons are timed
         If (Me.Visible = True) Then

@@ -50,7 +50,7 @@ Module FormActions
 
         ' Every dispatched action restarts the logout countdown at 900, so any touch that reaches
         ' the dispatcher counts as activity.
-        LogOutTimer = 900
+        LogOutTimer = LogOutResetTime
 
         ' Most selector cases follow one pattern. With more than one entry the list is shown. With
         ' exactly one, ListIndex is set to 0 and the follow-on action is dispatched directly. With
@@ -300,9 +300,9 @@ Module FormActions
                 KeypadForm.ShowDialog()
                 If KeypadString <> "" Then
                     ScaleAdjustPeriodAmount(Selector4Form.KeyList(Selector4Form.ListIndex), KeypadValue)
-                    ' For adjustment method 67 the typed text is shown unchanged. The other
+                    ' For adjustment method AF_TOTAL_ADJUST the typed text is shown unchanged. The other
                     ' methods show one decimal: 12.345 becomes "12.3".
-                    If LoggedInUser.AdjustmentMethod = 67 Then
+                    If LoggedInUser.AdjustmentMethod = Database.AF_TOTAL_ADJUST Then
                         Selector4Form.Col5List(Selector4Form.ListIndex) = KeypadString
                     Else
                         Selector4Form.Col5List(Selector4Form.ListIndex) = Format(KeypadValue, "####0.0")
@@ -342,15 +342,15 @@ Module FormActions
                 ' record and the page row.
                 For ListIndex = 0 To 2
                     MyPenPeriodHistoryUI = MyPenPeriodHistoryUI.ReadRecord(MyFeedScriptUI.Key, ListIndex)
-                    ' Method 68 shows dry matter per head, 69 as-fed per head, and 67 the whole
+                    ' DM_HEAD_ADJUST shows dry matter per head, AF_HEAD_ADJUST as-fed per head, and AF_TOTAL_ADJUST the whole
                     ' as-fed amount truncated. For example, AmountAF 2500 over Count 100 shows
-                    ' "25.0" under 69, and AmountAF 2500.8 shows "2500" under 67.
+                    ' "25.0" under AF_HEAD_ADJUST, and AmountAF 2500.8 shows "2500" under AF_TOTAL_ADJUST.
                     Select Case LoggedInUser.AdjustmentMethod
-                        Case 68
+                        Case Database.DM_HEAD_ADJUST
                             DisplayString = Format(CDbl(MyPenPeriodHistoryUI.AmountDM) / CDbl(MyPenPeriodHistoryUI.Count), "####0.0")
-                        Case 69
+                        Case Database.AF_HEAD_ADJUST
                             DisplayString = Format(CDbl(MyPenPeriodHistoryUI.AmountAF) / CDbl(MyPenPeriodHistoryUI.Count), "####0.0")
-                        Case 67
+                        Case Database.AF_TOTAL_ADJUST
                             DisplayString = CStr(Int(MyPenPeriodHistoryUI.AmountAF))
                     End Select
                     Select Case ListIndex
@@ -383,7 +383,7 @@ Module FormActions
                 KeypadForm.ShowDialog()
                 If KeypadString <> "" Then
                     ScaleAdjustDailyAmount(Selector4Form.KeyList(Selector4Form.ListIndex), CSng(Val(KeypadString)))
-                    If LoggedInUser.AdjustmentMethod = 67 Then
+                    If LoggedInUser.AdjustmentMethod = Database.AF_TOTAL_ADJUST Then
                         Selector4Form.Col5List(Selector4Form.ListIndex) = KeypadString
                     Else
                         Selector4Form.Col5List(Selector4Form.ListIndex) = Format(KeypadValue, "####0.0")
@@ -401,11 +401,11 @@ Module FormActions
                 For ListIndex = 0 To 2
                     MyPenDailyHistoryUI = MyPenDailyHistoryUI.ReadRecord(MyPenUI.Key, ListIndex)
                     Select Case LoggedInUser.AdjustmentMethod
-                        Case 68
+                        Case Database.DM_HEAD_ADJUST
                             DisplayString = Format(CDbl(MyPenDailyHistoryUI.AmountDM) / CDbl(MyPenDailyHistoryUI.Count), "####0.0")
-                        Case 69
+                        Case Database.AF_HEAD_ADJUST
                             DisplayString = Format(CDbl(MyPenDailyHistoryUI.AmountAF) / CDbl(MyPenDailyHistoryUI.Count), "####0.0")
-                        Case 67
+                        Case Database.AF_TOTAL_ADJUST
                             DisplayString = CStr(Int(MyPenDailyHistoryUI.AmountAF))
                     End Select
                     Select Case ListIndex

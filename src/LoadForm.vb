@@ -151,7 +151,7 @@ Public Class LoadForm
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         DateTimeLabel.Text = SystemRecord.SystemDateTime(Now)
-        Database.LogOutTimer = 900
+        Database.LogOutTimer = Database.LogOutResetTime
         If MyThumbDriveStatus <> SystemRecord.ReadThumbDriveStatus Then
             MyThumbDriveStatus = SystemRecord.ReadThumbDriveStatus
             USBbox.Visible = MyThumbDriveStatus = SystemRecord.ThumbDriveStatus.DriveBusy Or MyThumbDriveStatus = SystemRecord.ThumbDriveStatus.DriveSafe

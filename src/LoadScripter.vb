@@ -84,7 +84,7 @@ Public Class LoadScripter
             Else
                 ' Alias keys 2 and 1 accept scripts by equipment type, and key 3 accepts every
                 ' script. Otherwise only the alias's own equipment key matches.
-                If SystemRecord.ReadAliasEquipmentKey = TestFeedScript.EquipmentKey Or (SystemRecord.ReadAliasEquipmentKey = 2 And TestEquipment.EquipmentType = EquipTypes.Grinder) Or (SystemRecord.ReadAliasEquipmentKey = 1 And TestEquipment.EquipmentType = EquipTypes.Accumulator) Or SystemRecord.ReadAliasEquipmentKey = 3 Then
+                If SystemRecord.ReadAliasEquipmentKey = TestFeedScript.EquipmentKey Or (SystemRecord.ReadAliasEquipmentKey = Database.ALL_STATIONARY_ID And TestEquipment.EquipmentType = EquipTypes.Grinder) Or (SystemRecord.ReadAliasEquipmentKey = Database.ALL_MOBILE_ID And TestEquipment.EquipmentType = EquipTypes.Accumulator) Or SystemRecord.ReadAliasEquipmentKey = Database.ALL_EQUIPMENT_ID Then
                     MixerIsApplicable = True
                 End If
             End If

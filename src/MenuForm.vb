@@ -221,10 +221,10 @@ Public Class MenuForm
         ElseIf sender.Equals(PictureBox11) Then
             If MenuType = MixMenu Then
                 If SystemRecord.ReadScriptDisable = False Then
-                    ' On equipment type 20, tiles 11 and 12 shift. Tile 11 opens the stationary
+                    ' On equipment type DELIVERY, tiles 11 and 12 shift. Tile 11 opens the stationary
                     ' request selector and tile 12 opens the automatic script selector that tile
                     ' 11 opens otherwise.
-                    If SystemRecord.ReadAliasEquipmentType = 20 Then
+                    If SystemRecord.ReadAliasEquipmentType = Database.DELIVERY Then
                         ' The same stationary request selector is reached from tile 11 with
                         ' BatchLoadRequest False and from tile 24 with it True. The flag must be
                         ' set before ProcessAction so the selector sees the right value.
@@ -240,7 +240,7 @@ Public Class MenuForm
         ElseIf sender.Equals(PictureBox12) Then
             If MenuType = MixMenu Then
                 If SystemRecord.ReadScriptDisable = False Then
-                    If SystemRecord.ReadAliasEquipmentType = 20 Then
+                    If SystemRecord.ReadAliasEquipmentType = Database.DELIVERY Then
                         FormActions.ProcessAction(Action.AutoScriptPeriodSelector)
                     Else
                         FormActions.ProcessAction(Action.ManualScriptPeriodSelector)
@@ -252,9 +252,9 @@ Public Class MenuForm
         ElseIf sender.Equals(PictureBox13) Then
             If MenuType = MixMenu Then
                 If SystemRecord.ReadScriptDisable = False Then
-                    ' Tiles 13 and 14 do nothing on equipment type 20. This matches ShowMenu
+                    ' Tiles 13 and 14 do nothing on equipment type DELIVERY. This matches ShowMenu
                     ' greying them for that type.
-                    If Database.SystemTable.AliasEquipmentType <> 20 Then
+                    If Database.SystemTable.AliasEquipmentType <> Database.DELIVERY Then
                         FormActions.ProcessAction(Action.ScriptByPenPeriodSelector)
                     End If
                 End If
@@ -264,7 +264,7 @@ Public Class MenuForm
         ElseIf sender.Equals(PictureBox14) Then
             If MenuType = MixMenu Then
                 If SystemRecord.ReadScriptDisable = False Then
-                    If Database.SystemTable.AliasEquipmentType <> 20 Then
+                    If Database.SystemTable.AliasEquipmentType <> Database.DELIVERY Then
                         FormActions.ProcessAction(Action.BalanceDuePeriodSelector)
                     End If
                 End If
@@ -304,7 +304,7 @@ Public Class MenuForm
         ElseIf sender.Equals(PictureBox24) Then
             If MenuType = MixMenu Then
                 If Database.LoggedInUser.AllowBatch Then
-                    If Database.SystemTable.AliasEquipmentType <> 20 Then
+                    If Database.SystemTable.AliasEquipmentType <> Database.DELIVERY Then
                         FormActions.ProcessAction(Action.ShowBatchAutoSizeIngredientSelector)
                     Else
                         ' This is the batch path into the stationary request selector; tile 11
@@ -419,10 +419,10 @@ Public Class MenuForm
             If SystemRecord.ReadScriptDisable = False Then
                 PictureBox11.Image = My.Resources.AutoLoad
                 PictureBox12.Image = My.Resources.Manual
-                If Database.SystemTable.AliasEquipmentType = 20 Then
+                If Database.SystemTable.AliasEquipmentType = Database.DELIVERY Then
                     PictureBox13.Image = My.Resources.N_ByPen
                     ' Only tile 13 is disabled here; tile 14 is greyed but still takes clicks,
-                    ' which the click handler then ignores for type 20.
+                    ' which the click handler then ignores for type DELIVERY.
                     PictureBox13.Enabled = False
                     PictureBox14.Image = My.Resources.N_BalanceDue
                 Else
@@ -446,7 +446,7 @@ Public Class MenuForm
                     PictureBox22.Image = My.Resources.BatchRec
                     PictureBox23.Image = My.Resources.BatchIng
                 End If
-                If SystemRecord.ReadAliasEquipmentType = 20 Then
+                If SystemRecord.ReadAliasEquipmentType = Database.DELIVERY Then
                     PictureBox24.Image = My.Resources.AutoLoad
                 Else
                     PictureBox24.Image = My.Resources.AdjustAuto

@@ -416,13 +416,13 @@ Public Class PacketProcessor
                 Dim CsDropHistoryRecord As New DropHistoryTNX
                 PacketParser.ParseDropHistoryPacket(CsDropHistoryRecord)
                 Dim CsFeedDropped As New FeedDropped
-                If SystemRecord.ReadAliasEquipmentType() = 21 AndAlso CsDropHistoryRecord.ActualEquipmentType <> 20 And CsDropHistoryRecord.FeedingKey <> 0 Then
+                If SystemRecord.ReadAliasEquipmentType() = Database.STATIONARY AndAlso CsDropHistoryRecord.ActualEquipmentType <> Database.DELIVERY And CsDropHistoryRecord.FeedingKey <> 0 Then
                     If SystemRecord.ReadClosedLoopFeeding Then
                         CsFeedDropped.CreditScriptingDrop(CsDropHistoryRecord.FeedingKey, CsDropHistoryRecord.ActualAmountAF, CsDropHistoryRecord.CompanyKey, CsDropHistoryRecord.StartTime, CsDropHistoryRecord.ActualPctDM)
                     Else
                         CsFeedDropped.CreditScriptingDrop(CsDropHistoryRecord.FeedingKey, CsDropHistoryRecord.AdjustedAmountAF, CsDropHistoryRecord.CompanyKey, CsDropHistoryRecord.StartTime, CsDropHistoryRecord.ActualPctDM)
                     End If
-                ElseIf SystemRecord.ReadAliasEquipmentType() = 22 AndAlso CsDropHistoryRecord.ActualEquipmentType <> 21 And CsDropHistoryRecord.FeedingKey <> 0 Then
+                ElseIf SystemRecord.ReadAliasEquipmentType() = Database.MOBILE AndAlso CsDropHistoryRecord.ActualEquipmentType <> Database.STATIONARY And CsDropHistoryRecord.FeedingKey <> 0 Then
                     If SystemRecord.ReadClosedLoopFeeding Then
                         CsFeedDropped.CreditScriptingDrop(CsDropHistoryRecord.FeedingKey, CsDropHistoryRecord.ActualAmountAF, CsDropHistoryRecord.CompanyKey, CsDropHistoryRecord.StartTime, CsDropHistoryRecord.ActualPctDM)
                     Else

@@ -106,7 +106,7 @@ Public Class ScaleOnlyForm
 
 
         DateTimeLabel.Text = SystemRecord.SystemDateTimeWithoutMessaging(Now)
-        Database.LogOutTimer = 900
+        Database.LogOutTimer = Database.LogOutResetTime
         If MyThumbDriveStatus <> SystemRecord.ReadThumbDriveStatus Then                     'Write the new thumb drive status to the screen
             MyThumbDriveStatus = SystemRecord.ReadThumbDriveStatus                          '  if it has changed.
             ShowThumbDriveIcon()

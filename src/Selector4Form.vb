@@ -65,7 +65,7 @@ Public Class Selector4Form
         End If
         ' For as long as this file exists, the logout timer is reset on every tick, which holds
         ' off logout.
-        If IO.File.Exists(Database.DatabasePath & "\CurrentLoad.xml") Then Database.LogOutTimer = 900
+        If IO.File.Exists(Database.DatabasePath & "\CurrentLoad.xml") Then Database.LogOutTimer = Database.LogOutResetTime
     End Sub
 
     Private Sub Selector4Form_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
@@ -179,7 +179,7 @@ Public Class Selector4Form
             RightArrowPanel.Refresh()
         End If
         ' Any press on a button counts as activity and resets the logout timer.
-        Database.LogOutTimer = 900
+        Database.LogOutTimer = Database.LogOutResetTime
     End Sub
 
     Private Sub PictureBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.Click, _

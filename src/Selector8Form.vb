@@ -252,8 +252,8 @@ Public Class Selector8Form
             RightArrowPanel.Refresh()
         End If
 
-        ' Any icon or arrow press sets LogOutTimer back to 900.
-        LogOutTimer = 900
+        ' Any icon or arrow press sets LogOutTimer back to LogOutResetTime.
+        LogOutTimer = LogOutResetTime
     End Sub
 
     Private Sub PictureBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -387,10 +387,10 @@ Public Class Selector8Form
             MyThumbDriveStatus = SystemRecord.ReadThumbDriveStatus
             ShowThumbDriveIcon()
         End If
-        ' While this file exists, LogOutTimer is set back to 900 on every tick, so it cannot run
+        ' While this file exists, LogOutTimer is set back to LogOutResetTime on every tick, so it cannot run
         ' down.
         If IO.File.Exists("\ALNEREX_DRV3\VAS\FWData\CurrentLoad.xml") Then
-            LogOutTimer = 900
+            LogOutTimer = LogOutResetTime
         End If
         If LoadRequestDelivered Then
             ' The flag is cleared before the action runs, so one delivered request starts the
@@ -401,13 +401,12 @@ Public Class Selector8Form
     End Sub
 
     Private Sub Selector8Form_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        ' 112, 113 and 114 are the key codes for F1, F2 and F3. An action code of 0 means that key
-        ' does nothing.
-        If e.KeyValue = 112 And Not (F1KeyAction = 0) Then
+        ' An action code of 0 means that key does nothing.
+        If e.KeyValue = Database.F1Key And Not (F1KeyAction = 0) Then
             FormActions.ProcessAction(F1KeyAction)
-        ElseIf e.KeyValue = 113 And Not (F2KeyAction = 0) Then
+        ElseIf e.KeyValue = Database.F2Key And Not (F2KeyAction = 0) Then
             FormActions.ProcessAction(F2KeyAction)
-        ElseIf e.KeyValue = 114 And Not (F3KeyAction = 0) Then
+        ElseIf e.KeyValue = Database.F3Key And Not (F3KeyAction = 0) Then
             FormActions.ProcessAction(F3KeyAction)
         End If
     End Sub
