@@ -63,7 +63,7 @@ Public Class LoadScripter
         Dim TestFeedScript As New FeedScript
         Dim TestEquipment As New Equipment
         Dim TestFeedDrop As New FeedDropped
-        Dim ApplicableEquipment As Single
+        Dim DroppedDMPerHead As Single
         Dim MixerIsApplicable As Boolean
         Dim TestPen As New Pen
         Dim NewTestScript As TestScript
@@ -113,8 +113,8 @@ Public Class LoadScripter
                 ' as-fed with the DM/AF ratio. DMHD 20, AFHD 40, 100 head and 1000 DM dropped
                 ' leave 10 DM/head at ratio 0.5, so 20 AF/head x 100 = 2000 owed. When nothing is
                 ' left, AmountOwedAF keeps its default 0.
-                ApplicableEquipment = TestFeedDrop.AmountDroppedLbsDM / TestPen.Count
-                Balance = TestFeedScript.DMHD - ApplicableEquipment
+                DroppedDMPerHead = TestFeedDrop.AmountDroppedLbsDM / TestPen.Count
+                Balance = TestFeedScript.DMHD - DroppedDMPerHead
                 If Balance > 0 Then
                     NewTestScript.AmountOwedAF = (Balance / (TestFeedScript.DMHD / TestFeedScript.AFHD)) * TestPen.Count
                 End If
@@ -159,7 +159,7 @@ Public Class LoadScripter
     End Function
     Private Function AmountDuePenAF(ByVal ListIndex As Integer) As Integer
         ' Negative once more is scheduled than owed. CInt rounds to nearest.
-        Return CInt(CInt(TestScriptList(ListIndex).AmountOwedAF - TestScriptList(ListIndex).AmountScheduledAF))
+        Return CInt(TestScriptList(ListIndex).AmountOwedAF - TestScriptList(ListIndex).AmountScheduledAF)
     End Function
     ''' <summary>
     ''' Amount for a pen's next drop, from its Splits setting and FeedingAmount, the amount it is
@@ -182,7 +182,7 @@ Public Class LoadScripter
                     If FeedingAmount < AmountDropsToPen Then
                         TargetAmount = FeedingAmount
                     Else
-                        TargetAmount = CInt(AmountDropsToPen)
+                        TargetAmount = AmountDropsToPen
                     End If
                 Else
                     TargetAmount = FeedingAmount
@@ -227,19 +227,19 @@ Public Class LoadScripter
     End Function
 
     Public Sub BuildScriptedLoadList()
-        Dim ScriptedMax As Integer
+        Dim CandidatePen As Integer
         Dim ScriptedPathOrder As Integer
-        Dim StartScriptTest As Integer
+        Dim StartPen As Integer
         Dim ContinueLoading As Boolean
         Dim Pen1 As Integer
-        Dim AlreadyScripted As Boolean
-        Dim UseStart As Boolean
-        Dim NearScriptIndex As Boolean
-        Dim NearTidyIndex As Integer
+        Dim SameTimePenOwes As Boolean
+        Dim OtherPenCanStart As Boolean
+        Dim PenSkipped As Boolean
+        Dim PathDistance As Integer
         Dim AmountDue As Integer
-        Dim PenComparison As Integer
+        Dim NearestPen As Integer
         Dim LoadTargetAmountAF As Integer
-        Dim EdgeScripted As Boolean
+        Dim PenFound As Boolean
         Dim UseAmountAF As Integer
         Dim LastAmountAF As Integer
         Dim RelativeStartTimeMinutes As Integer
@@ -275,38 +275,38 @@ Public Class LoadScripter
             ' nothing is picked, ContinueLoading stays False and the outer loop ends. Each load
             ' must therefore raise the chosen script's AmountScheduledAF until its due falls to
             ' the allowable balance.
-            For ScriptedMax = 0 To TestScriptList.Count - 1
+            For CandidatePen = 0 To TestScriptList.Count - 1
                 ' find the next entry to start with
-                If (AmountDuePenAF(ScriptedMax) > TestScriptList(ScriptedMax).PenAllowableBalance And PeriodRelativeTime(TestScriptList(ScriptedMax).FeedingStartHHMM) < RelativeStartTimeMinutes) Or _
-                   (AmountDuePenAF(ScriptedMax) > TestScriptList(ScriptedMax).PenAllowableBalance And PeriodRelativeTime(TestScriptList(ScriptedMax).FeedingStartHHMM) = RelativeStartTimeMinutes And ScriptedPathOrder > TestScriptList(ScriptedMax).PathOrder) Then
-                    If TestScriptList(ScriptedMax).AmountScheduledAF = 0 And TestScriptList(ScriptedMax).DropsToPen = 0 Then
-                        RelativeStartTimeMinutes = PeriodRelativeTime(TestScriptList(ScriptedMax).FeedingStartHHMM)
-                        ScriptedPathOrder = TestScriptList(ScriptedMax).PathOrder
-                        StartScriptTest = ScriptedMax
+                If (AmountDuePenAF(CandidatePen) > TestScriptList(CandidatePen).PenAllowableBalance And PeriodRelativeTime(TestScriptList(CandidatePen).FeedingStartHHMM) < RelativeStartTimeMinutes) Or _
+                   (AmountDuePenAF(CandidatePen) > TestScriptList(CandidatePen).PenAllowableBalance And PeriodRelativeTime(TestScriptList(CandidatePen).FeedingStartHHMM) = RelativeStartTimeMinutes And ScriptedPathOrder > TestScriptList(CandidatePen).PathOrder) Then
+                    If TestScriptList(CandidatePen).AmountScheduledAF = 0 And TestScriptList(CandidatePen).DropsToPen = 0 Then
+                        RelativeStartTimeMinutes = PeriodRelativeTime(TestScriptList(CandidatePen).FeedingStartHHMM)
+                        ScriptedPathOrder = TestScriptList(CandidatePen).PathOrder
+                        StartPen = CandidatePen
                         ContinueLoading = True
                     Else
                         ' check for earliest scripts making sure that another pen with scripts is not also very close in start time
-                        UseStart = False
+                        OtherPenCanStart = False
                         Pen1 = 0
                         ' A pen that already has feed is not taken as the start while another pen
                         ' within LoadWindow has the same recipe, mixer and zone, still owes feed,
                         ' could itself start (nothing scheduled, no drops yet) and is not
                         ' SingleLoad.
-                        While (Pen1 < TestScriptList.Count) And Not UseStart
-                            If Pen1 <> ScriptedMax AndAlso DeltaMinutes(TestScriptList(ScriptedMax).FeedingStartHHMM, TestScriptList(Pen1).FeedingStartHHMM) <= LoggedInCompany.LoadWindow AndAlso _
+                        While (Pen1 < TestScriptList.Count) And Not OtherPenCanStart
+                            If Pen1 <> CandidatePen AndAlso DeltaMinutes(TestScriptList(CandidatePen).FeedingStartHHMM, TestScriptList(Pen1).FeedingStartHHMM) <= LoggedInCompany.LoadWindow AndAlso _
                              AmountDuePenAF(Pen1) > TestScriptList(Pen1).PenAllowableBalance AndAlso _
-                             TestScriptList(ScriptedMax).RecipeKey = TestScriptList(Pen1).RecipeKey AndAlso _
-                             TestScriptList(ScriptedMax).MixEquipmentKey = TestScriptList(Pen1).MixEquipmentKey AndAlso _
-                             TestScriptList(ScriptedMax).FeedingZone = TestScriptList(Pen1).FeedingZone AndAlso _
+                             TestScriptList(CandidatePen).RecipeKey = TestScriptList(Pen1).RecipeKey AndAlso _
+                             TestScriptList(CandidatePen).MixEquipmentKey = TestScriptList(Pen1).MixEquipmentKey AndAlso _
+                             TestScriptList(CandidatePen).FeedingZone = TestScriptList(Pen1).FeedingZone AndAlso _
                              TestScriptList(Pen1).AmountScheduledAF = 0 AndAlso TestScriptList(Pen1).DropsToPen = 0 AndAlso TestScriptList(Pen1).SingleLoad = False Then
-                                UseStart = True
+                                OtherPenCanStart = True
                             End If
                             Pen1 += 1
                         End While
-                        If UseStart = False Then
-                            RelativeStartTimeMinutes = PeriodRelativeTime(TestScriptList(ScriptedMax).FeedingStartHHMM)
-                            ScriptedPathOrder = TestScriptList(ScriptedMax).PathOrder
-                            StartScriptTest = ScriptedMax
+                        If OtherPenCanStart = False Then
+                            RelativeStartTimeMinutes = PeriodRelativeTime(TestScriptList(CandidatePen).FeedingStartHHMM)
+                            ScriptedPathOrder = TestScriptList(CandidatePen).PathOrder
+                            StartPen = CandidatePen
                             ContinueLoading = True
                         End If
                     End If
@@ -321,26 +321,26 @@ Public Class LoadScripter
                 TidyPens.Clear()
                 ScriptedLoad = New ScheduledLoad
                 Dim ParentRecipe As New Recipe
-                ParentRecipe = ParentRecipe.ReadRecordByKey(TestScriptList(StartScriptTest).RecipeKey)
-                Dim LoadTargetAmountDM As Integer
+                ParentRecipe = ParentRecipe.ReadRecordByKey(TestScriptList(StartPen).RecipeKey)
+                Dim LoadCapacityAF As Integer
                 ' Load capacity for this recipe, compared against AF amounts from here on.
-                LoadTargetAmountDM = CInt(Database.BaseEquipment.MaximumRecipeLoad * ParentRecipe.DensityFactor)
-                AmountDue = AmountDuePenAF(StartScriptTest)
-                LoadTargetAmountAF = DeriveTargetAmount(StartScriptTest, AmountDue)
-                If LoadTargetAmountAF > LoadTargetAmountDM Then
+                LoadCapacityAF = CInt(Database.BaseEquipment.MaximumRecipeLoad * ParentRecipe.DensityFactor)
+                AmountDue = AmountDuePenAF(StartPen)
+                LoadTargetAmountAF = DeriveTargetAmount(StartPen, AmountDue)
+                If LoadTargetAmountAF > LoadCapacityAF Then
                     ' Splits the pen's whole feeding target into equal loads that each fit. Target
                     ' 5000 with capacity 2000 gives Round(3.0) = 3 loads of 1667. 6000 gives
                     ' Round(3.5) = 4 loads of 1500, since Math.Round sends halves to the even
                     ' number.
-                    LoadTargetAmountAF = CInt(TestScriptList(StartScriptTest).FeedingTargetAF / Math.Round(TestScriptList(StartScriptTest).FeedingTargetAF / LoadTargetAmountDM + 0.5))
+                    LoadTargetAmountAF = CInt(TestScriptList(StartPen).FeedingTargetAF / Math.Round(TestScriptList(StartPen).FeedingTargetAF / LoadCapacityAF + 0.5))
                 End If
-                TestScriptList(StartScriptTest).AmountScheduledAF += LoadTargetAmountAF
-                TestScriptList(StartScriptTest).DropsInPeriod += 1
-                ScriptedPens.Add(StartScriptTest)
+                TestScriptList(StartPen).AmountScheduledAF += LoadTargetAmountAF
+                TestScriptList(StartPen).DropsInPeriod += 1
+                ScriptedPens.Add(StartPen)
                 ScriptedAmountsAF.Add(LoadTargetAmountAF)
                 LastAmountAF = LoadTargetAmountAF
                 ' A SingleLoad start pen gets a load of its own, with no other pens added.
-                If TestScriptList(StartScriptTest).SingleLoad = False Then
+                If TestScriptList(StartPen).SingleLoad = False Then
                     Pen1 = 0
                     While Pen1 < TestScriptList.Count
                         ' SortPath is a working copy of PathOrder, set to 32767 once a pen is
@@ -348,31 +348,31 @@ Public Class LoadScripter
                         TestScriptList(Pen1).SortPath = TestScriptList(Pen1).PathOrder
                         Pen1 += 1
                     End While
-                    EdgeScripted = True
+                    PenFound = True
                     ' Collects pens with the same start time, recipe, mixer, zone and period in
                     ' ascending PathOrder. Each pass takes the lowest unmarked SortPath below
                     ' 32766, then marks it. A PathOrder of 32766 or more is never found. Due is
                     ' checked later, at the tidy step.
-                    While EdgeScripted = True
+                    While PenFound = True
                         ScriptedPathOrder = 32766
                         Pen1 = 0
-                        EdgeScripted = False
+                        PenFound = False
                         While Pen1 < TestScriptList.Count
-                            If Pen1 <> StartScriptTest AndAlso _
-                             TestScriptList(Pen1).FeedingStartHHMM = TestScriptList(StartScriptTest).FeedingStartHHMM AndAlso _
-                             TestScriptList(Pen1).RecipeKey = TestScriptList(StartScriptTest).RecipeKey AndAlso _
-                             TestScriptList(Pen1).MixEquipmentKey = TestScriptList(StartScriptTest).MixEquipmentKey AndAlso _
-                             TestScriptList(Pen1).FeedingZone = TestScriptList(StartScriptTest).FeedingZone AndAlso _
+                            If Pen1 <> StartPen AndAlso _
+                             TestScriptList(Pen1).FeedingStartHHMM = TestScriptList(StartPen).FeedingStartHHMM AndAlso _
+                             TestScriptList(Pen1).RecipeKey = TestScriptList(StartPen).RecipeKey AndAlso _
+                             TestScriptList(Pen1).MixEquipmentKey = TestScriptList(StartPen).MixEquipmentKey AndAlso _
+                             TestScriptList(Pen1).FeedingZone = TestScriptList(StartPen).FeedingZone AndAlso _
                              TestScriptList(Pen1).PeriodKey = ScripterPeriod.Key AndAlso _
                              TestScriptList(Pen1).SingleLoad = False AndAlso _
                              TestScriptList(Pen1).SortPath < ScriptedPathOrder Then
-                                EdgeScripted = True
+                                PenFound = True
                                 ScriptedPathOrder = TestScriptList(Pen1).PathOrder
                                 Pen2 = Pen1
                             End If
                             Pen1 += 1
                         End While
-                        If EdgeScripted = True Then
+                        If PenFound = True Then
                             TidyPens.Add(Pen2)
                             TestScriptList(Pen2).SortPath = 32767  ' marked as tidy pen
                         End If
@@ -388,9 +388,9 @@ Public Class LoadScripter
                             ' balance. Its drop is then cut to the room left. Example: capacity
                             ' 2000, 1400 loaded, pen wants 900, balance 100: the room is 600 >
                             ' 100, so the drop is 600.
-                            If (UseAmountAF + LastAmountAF <= LoadTargetAmountDM) Or Not (Database.SystemTable.FeedMethod OrElse TestScriptList(Pen1).Splits <> 0 OrElse (LoadTargetAmountDM - LastAmountAF <= TestScriptList(Pen1).PenAllowableBalance)) Then
-                                If UseAmountAF + LastAmountAF > LoadTargetAmountDM Then
-                                    UseAmountAF = LoadTargetAmountDM - LastAmountAF
+                            If (UseAmountAF + LastAmountAF <= LoadCapacityAF) Or Not (Database.SystemTable.FeedMethod OrElse TestScriptList(Pen1).Splits <> 0 OrElse (LoadCapacityAF - LastAmountAF <= TestScriptList(Pen1).PenAllowableBalance)) Then
+                                If UseAmountAF + LastAmountAF > LoadCapacityAF Then
+                                    UseAmountAF = LoadCapacityAF - LastAmountAF
                                 End If
                                 ScriptedPens.Add(Pen1)
                                 ScriptedAmountsAF.Add(UseAmountAF)
@@ -401,39 +401,39 @@ Public Class LoadScripter
                         End If
                     Next TidyIndex
                     ' now tidy after others that are not the same start time but have to be in the load in order of closeness
-                    EdgeScripted = True           ' try to tidy as much as can
+                    PenFound = True           ' try to tidy as much as can
                     ' Second stage: pens with other start times within LoadWindow and the same
                     ' recipe, mixer and zone. They are taken nearest first by PathOrder distance
                     ' from the start pen, until the load is full or no candidate remains.
-                    While (LastAmountAF < LoadTargetAmountDM) AndAlso (EdgeScripted)      ' keep tidying until no more room
-                        EdgeScripted = False
+                    While (LastAmountAF < LoadCapacityAF) AndAlso (PenFound)      ' keep tidying until no more room
+                        PenFound = False
                         ScriptedPathOrder = 32767  ' find the closest in path to the original load
                         Pen1 = 0
-                        While (Pen1 < TestScriptList.Count) AndAlso (LastAmountAF < LoadTargetAmountDM)
+                        While (Pen1 < TestScriptList.Count) AndAlso (LastAmountAF < LoadCapacityAF)
                             LoadAlreadyScripted = ScriptedPens.Contains(Pen1)
-                            NearScriptIndex = SkippedPens.Contains(Pen1)
-                            AlreadyScripted = False
+                            PenSkipped = SkippedPens.Contains(Pen1)
+                            SameTimePenOwes = False
                             Pen2 = 0
                             ' A pen is left out while another pen with the same start time and
                             ' recipe still owes more than its allowable balance.
-                            While (Pen2 < TestScriptList.Count) And Not AlreadyScripted
+                            While (Pen2 < TestScriptList.Count) And Not SameTimePenOwes
                                 If Pen2 <> Pen1 AndAlso TestScriptList(Pen2).FeedingStartHHMM = TestScriptList(Pen1).FeedingStartHHMM AndAlso _
                                   TestScriptList(Pen2).RecipeKey = TestScriptList(Pen1).RecipeKey AndAlso AmountDuePenAF(Pen2) > TestScriptList(Pen2).PenAllowableBalance Then
-                                    AlreadyScripted = True
+                                    SameTimePenOwes = True
                                 End If
                                 Pen2 += 1
                             End While
                             If Not LoadAlreadyScripted Then
-                                If Not NearScriptIndex Then
-                                    If Not AlreadyScripted Then
+                                If Not PenSkipped Then
+                                    If Not SameTimePenOwes Then
                                         If AmountDuePenAF(Pen1) > TestScriptList(Pen1).PenAllowableBalance Then
-                                            NearTidyIndex = Math.Abs(TestScriptList(Pen1).PathOrder - TestScriptList(StartScriptTest).PathOrder)
-                                            If (DeltaMinutes(TestScriptList(Pen1).FeedingStartHHMM, TestScriptList(StartScriptTest).FeedingStartHHMM) <= LoggedInCompany.LoadWindow) AndAlso (NearTidyIndex < ScriptedPathOrder) AndAlso _
-                                             (TestScriptList(Pen1).RecipeKey = TestScriptList(StartScriptTest).RecipeKey) AndAlso (TestScriptList(Pen1).MixEquipmentKey = TestScriptList(StartScriptTest).MixEquipmentKey) AndAlso _
-                                             (TestScriptList(Pen1).FeedingZone = TestScriptList(StartScriptTest).FeedingZone) AndAlso (TestScriptList(Pen1).SingleLoad = False) Then
-                                                PenComparison = Pen1
-                                                ScriptedPathOrder = NearTidyIndex
-                                                EdgeScripted = True
+                                            PathDistance = Math.Abs(TestScriptList(Pen1).PathOrder - TestScriptList(StartPen).PathOrder)
+                                            If (DeltaMinutes(TestScriptList(Pen1).FeedingStartHHMM, TestScriptList(StartPen).FeedingStartHHMM) <= LoggedInCompany.LoadWindow) AndAlso (PathDistance < ScriptedPathOrder) AndAlso _
+                                             (TestScriptList(Pen1).RecipeKey = TestScriptList(StartPen).RecipeKey) AndAlso (TestScriptList(Pen1).MixEquipmentKey = TestScriptList(StartPen).MixEquipmentKey) AndAlso _
+                                             (TestScriptList(Pen1).FeedingZone = TestScriptList(StartPen).FeedingZone) AndAlso (TestScriptList(Pen1).SingleLoad = False) Then
+                                                NearestPen = Pen1
+                                                ScriptedPathOrder = PathDistance
+                                                PenFound = True
                                             End If
                                         End If
                                     End If
@@ -441,32 +441,32 @@ Public Class LoadScripter
                             End If
                             Pen1 += 1
                         End While
-                        If EdgeScripted Then
-                            AmountDue = AmountDuePenAF(PenComparison)
-                            UseAmountAF = DeriveTargetAmount(PenComparison, AmountDue)
+                        If PenFound Then
+                            AmountDue = AmountDuePenAF(NearestPen)
+                            UseAmountAF = DeriveTargetAmount(NearestPen, AmountDue)
                             ' Same acceptance rule as for the same-time pens. A rejected pen goes
                             ' to SkippedPens so later passes cannot pick it again. Each pass adds
                             ' one pen to ScriptedPens or SkippedPens, or it ends the loop.
-                            If (UseAmountAF + LastAmountAF <= LoadTargetAmountDM) Or Not (Database.SystemTable.FeedMethod OrElse TestScriptList(PenComparison).Splits <> 0 OrElse (LoadTargetAmountDM - LastAmountAF <= TestScriptList(PenComparison).PenAllowableBalance)) Then
-                                If UseAmountAF + LastAmountAF > LoadTargetAmountDM Then
-                                    UseAmountAF = LoadTargetAmountDM - LastAmountAF
+                            If (UseAmountAF + LastAmountAF <= LoadCapacityAF) Or Not (Database.SystemTable.FeedMethod OrElse TestScriptList(NearestPen).Splits <> 0 OrElse (LoadCapacityAF - LastAmountAF <= TestScriptList(NearestPen).PenAllowableBalance)) Then
+                                If UseAmountAF + LastAmountAF > LoadCapacityAF Then
+                                    UseAmountAF = LoadCapacityAF - LastAmountAF
                                 End If
-                                ScriptedPens.Add(PenComparison)
+                                ScriptedPens.Add(NearestPen)
                                 ScriptedAmountsAF.Add(UseAmountAF)
                                 LastAmountAF += UseAmountAF
-                                TestScriptList(PenComparison).AmountScheduledAF += UseAmountAF
-                                TestScriptList(PenComparison).DropsInPeriod += 1
+                                TestScriptList(NearestPen).AmountScheduledAF += UseAmountAF
+                                TestScriptList(NearestPen).DropsInPeriod += 1
                             Else
-                                SkippedPens.Add(PenComparison)
+                                SkippedPens.Add(NearestPen)
                             End If
                         End If
                     End While
                 End If
-                ScriptedLoad.RecipeKey = TestScriptList(StartScriptTest).RecipeKey
-                ScriptedLoad.PeriodKey = TestScriptList(StartScriptTest).PeriodKey
-                ScriptedLoad.EquipmentKey = TestScriptList(StartScriptTest).MixEquipmentKey
-                ScriptedLoad.ScriptKey = TestScriptList(StartScriptTest).Key
-                ScriptedLoad.StartTime = TestScriptList(StartScriptTest).FeedingStartHHMM
+                ScriptedLoad.RecipeKey = TestScriptList(StartPen).RecipeKey
+                ScriptedLoad.PeriodKey = TestScriptList(StartPen).PeriodKey
+                ScriptedLoad.EquipmentKey = TestScriptList(StartPen).MixEquipmentKey
+                ScriptedLoad.ScriptKey = TestScriptList(StartPen).Key
+                ScriptedLoad.StartTime = TestScriptList(StartPen).FeedingStartHHMM
                 ScriptedLoad.LoadAmountAF = LastAmountAF
                 ScriptedLoad.FirstDropIndex = ScriptedDropList.Count
                 ' Emits drops in ascending PathOrder by selection over two parallel lists. Both
@@ -583,23 +583,23 @@ Public Class LoadScripter
         Next
     End Sub
     Public Sub PopulatePenLoads(ByVal PenKey As Integer)
-        Dim AmExcluded As Boolean
+        Dim LoadHasPen As Boolean
         Dim TestLoad As Integer
         Dim TestDrop As Integer
         Dim PenRecipe As New Recipe
 
         Selector4Form.ClearSelectorLists()
         For TestLoad = 0 To ScriptedLoadList.Count - 1
-            AmExcluded = False
+            LoadHasPen = False
             TestDrop = ScriptedLoadList(TestLoad).FirstDropIndex
             While (TestDrop < ScriptedDropList.Count) AndAlso (ScriptedDropList(TestDrop).LoadListIndex = TestLoad)
                 If ScriptedDropList(TestDrop).PenKey = PenKey Then
                     ' Set when this load holds a drop for PenKey, and only those loads are listed.
-                    AmExcluded = True
+                    LoadHasPen = True
                 End If
                 TestDrop += 1
             End While
-            If AmExcluded Then
+            If LoadHasPen Then
                 Selector4Form.Col1List.Add(ShowHHMM(ScriptedLoadList(TestLoad).StartTime))
                 Selector4Form.Col2List.Add(LoadDropTotal(TestLoad).ToString)
                 Selector4Form.Col3List.Add(BuildPenDropString(TestLoad, 14, False))
@@ -611,25 +611,25 @@ Public Class LoadScripter
         Next
     End Sub
     Public Sub PopulateBalanceDuePenLoads()
-        Dim DropCode As Integer
+        Dim DropIndex As Integer
         Dim TestPen As Pen
-        Dim PenCode As Integer
+        Dim PenIndex As Integer
         Dim TestRecipe As New Recipe
 
         TestPen = New Pen
         Selector4Form.ClearSelectorLists()
-        For PenCode = 0 To Database.PenTable.Count - 1
-            TestPen = Pen.ReadRecordByIndex(PenCode)
-            For DropCode = 0 To ScriptedDropList.Count - 1
+        For PenIndex = 0 To Database.PenTable.Count - 1
+            TestPen = Pen.ReadRecordByIndex(PenIndex)
+            For DropIndex = 0 To ScriptedDropList.Count - 1
                 ' One row per scheduled drop, so a pen with several drops appears several times
                 ' under the same key.
-                If TestPen.Key = ScriptedDropList(DropCode).PenKey Then
+                If TestPen.Key = ScriptedDropList(DropIndex).PenKey Then
                     Selector4Form.Col1List.Add(TestPen.Name)
                     Selector4Form.Col2List.Add(TestPen.Number.ToString)
-                    TestRecipe = TestRecipe.ReadRecordByKey(ScriptedDropList(DropCode).RecipeKey)
+                    TestRecipe = TestRecipe.ReadRecordByKey(ScriptedDropList(DropIndex).RecipeKey)
                     Selector4Form.Col3List.Add(TestRecipe.Name)
-                    Selector4Form.Col4List.Add(ShowHHMM(ScriptedLoadList(ScriptedDropList(DropCode).LoadListIndex).StartTime))
-                    Selector4Form.Col5List.Add(ScriptedDropList(DropCode).DropAmountAF.ToString)
+                    Selector4Form.Col4List.Add(ShowHHMM(ScriptedLoadList(ScriptedDropList(DropIndex).LoadListIndex).StartTime))
+                    Selector4Form.Col5List.Add(ScriptedDropList(DropIndex).DropAmountAF.ToString)
                     Selector4Form.KeyList.Add(TestPen.Key)
                     Selector4Form.SearchList.Add(CType(TestPen.Number, String))
                 End If
