@@ -207,9 +207,9 @@ Public Class ActiveOperation
         Dim ExcludedIngredient As RecipeIngredient
         Dim RecipeTotalAF As Single
         Dim RecipeTotalDM As Single
-        Dim FinishedTest As Boolean
+        Dim MoreOrders As Boolean
         Dim TestMixOrder As Integer
-        Dim CatchNext As Boolean
+        Dim OrderFound As Boolean
 
         ThisActiveLoad = Database.ActiveLoad
         Database.LoadIngredientList.Clear()
@@ -245,19 +245,19 @@ Public Class ActiveOperation
         ThisActiveLoad.IngredientCount = 0
 
         TestMixOrder = 1
-        FinishedTest = True
+        MoreOrders = True
 
         ' Each pass looks for the recipe row with the next MixOrder, starting at 1. The walk
         ' ends at the first MixOrder with no row, so orders must run 1, 2, 3 without gaps; a
         ' row after a gap is never loaded. Only the first row found for a MixOrder is used, so
         ' with a duplicate order number just one of the rows loads.
-        While FinishedTest
+        While MoreOrders
 
             I = 0
-            CatchNext = False
+            OrderFound = False
 
             ' The whole RecipeIngredientTable is scanned once for every mix order.
-            While I < Database.RecipeIngredientTable.Count And Not CatchNext
+            While I < Database.RecipeIngredientTable.Count And Not OrderFound
 
                 TempRecipeIng = RecipeIngredient.ReadRecordByIndex(I)
 
@@ -303,12 +303,12 @@ Public Class ActiveOperation
                     ' does not end the walk early.
                     TestMixOrder += 1
 
-                    CatchNext = True
+                    OrderFound = True
                 End If
                 I += 1
             End While
 
-            FinishedTest = CatchNext
+            MoreOrders = OrderFound
 
         End While
 
@@ -2027,10 +2027,10 @@ Public Class ActiveOperation
 
     Public Shared Sub InitializeStationaryDrop(ByVal DropTruckKey As Integer, ByVal ModemRequest As Boolean)
 
-        Dim PreStationaryDrop As Integer
+        Dim RoomLeftInStationary As Integer
         Dim DropAmount As Integer
         Dim I As Integer
-        Dim Remember As Boolean
+        Dim SplitDone As Boolean
         Dim MaxDropAmount As Integer
         Dim StationaryDrop As New MixDrop
         Dim tempEquip As New Equipment
@@ -2075,19 +2075,19 @@ Public Class ActiveOperation
 
         Else
             DropAmount = 0
-            PreStationaryDrop = MaxDropAmount
-            Remember = False
+            RoomLeftInStationary = MaxDropAmount
+            SplitDone = False
 
             For I = 0 To Database.LoadDropList.Count - 1
                 ' Every flag is cleared before selection, so the percentage pass below and the
                 ' credit posting see only the pens chosen in this call.
                 Database.LoadDropList.Item(I).DropToTruck = False
-                ' PreStationaryDrop is the room still left in the stationary. Pens stop being
+                ' RoomLeftInStationary is the room still left in the stationary. Pens stop being
                 ' added once that room is no more than the minimum the scale detects. Only
                 ' drops that are not completed and still owe more than their completion amount
                 ' qualify, which is the same test CalcDropTargets uses.
-                If PreStationaryDrop > tempEquip.MinimumScaleDetect AndAlso Not Database.LoadDropList.Item(I).Completed AndAlso Database.LoadDropList.Item(I).OwedAmount > Database.LoadDropList.Item(I).CompletionAmount Then
-                    If Not Remember And Database.LoadDropList.Item(I).ScheduledAmount > MaxDropAmount Then
+                If RoomLeftInStationary > tempEquip.MinimumScaleDetect AndAlso Not Database.LoadDropList.Item(I).Completed AndAlso Database.LoadDropList.Item(I).OwedAmount > Database.LoadDropList.Item(I).CompletionAmount Then
+                    If Not SplitDone And Database.LoadDropList.Item(I).ScheduledAmount > MaxDropAmount Then
 
                         'If a pen has a drop feed requirement that is greater than the stationary's feed capacity then
                         'it may fail format detect so, the drop needs to be split one at a time.
@@ -2095,29 +2095,29 @@ Public Class ActiveOperation
                         ' A pen whose scheduled amount is more than the stationary holds gets
                         ' one equal part of its target per trip, using Int(1 + target /
                         ' capacity) parts. A 9000 target with 4000 capacity gives Int(3.25) =
-                        ' 3 parts, so 3000 goes now. Remember allows only one such split per
+                        ' 3 parts, so 3000 goes now. SplitDone allows only one such split per
                         ' call.
                         DropAmount += Database.LoadDropList.Item(I).TargetAmount / Int(1 + (Database.LoadDropList.Item(I).TargetAmount / MaxDropAmount))
                         Database.LoadDropList.Item(I).TruckDropAmount = Database.LoadDropList.Item(I).TargetAmount / Int(1 + (Database.LoadDropList.Item(I).TargetAmount / MaxDropAmount))
-                        PreStationaryDrop -= Database.LoadDropList.Item(I).TruckDropAmount
-                        Remember = True
+                        RoomLeftInStationary -= Database.LoadDropList.Item(I).TruckDropAmount
+                        SplitDone = True
 
-                    ElseIf Database.LoadDropList.Item(I).ScheduledAmount < PreStationaryDrop Then
+                    ElseIf Database.LoadDropList.Item(I).ScheduledAmount < RoomLeftInStationary Then
 
                         Database.LoadDropList.Item(I).DropToTruck = True
                         DropAmount += Database.LoadDropList.Item(I).TargetAmount
                         Database.LoadDropList.Item(I).TruckDropAmount = Database.LoadDropList.Item(I).TargetAmount
-                        PreStationaryDrop -= Database.LoadDropList.Item(I).TargetAmount
+                        RoomLeftInStationary -= Database.LoadDropList.Item(I).TargetAmount
 
                     ElseIf Not SystemRecord.ReadFeedMethod() Then
                         ' With the feed method setting off, a modem request gives this pen
-                        ' whatever room is left. PreStationaryDrop then drops to 0, so no
+                        ' whatever room is left. RoomLeftInStationary then drops to 0, so no
                         ' later pen qualifies.
                         If ModemRequest Then
                             Database.LoadDropList.Item(I).DropToTruck = True
-                            DropAmount += PreStationaryDrop
-                            Database.LoadDropList.Item(I).TruckDropAmount = PreStationaryDrop
-                            PreStationaryDrop = 0
+                            DropAmount += RoomLeftInStationary
+                            Database.LoadDropList.Item(I).TruckDropAmount = RoomLeftInStationary
+                            RoomLeftInStationary = 0
 
                         End If
 

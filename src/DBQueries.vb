@@ -133,7 +133,7 @@ Public Class DBQueries
 
     Public Shared Sub PeriodAdjustSelector(ByVal PeriodKey As Integer)
 
-        Dim DB As String
+        Dim AmountText As String
         Dim InLoop As Integer
         Dim NewPen As New Pen
         Dim NewRecipe As New Recipe
@@ -158,15 +158,15 @@ Public Class DBQueries
                 ' head with one decimal. Any other method shows the pen total, AFHD times head
                 ' count, truncated by Int. Example: 12.37 * 150 = 1855.5 shows as 1855.
                 If LoggedInUser.AdjustmentMethod = AdjustmentMethods.AsFed Then
-                    DB = Format(NewScriptLine.AFHD, "####0.0")
+                    AmountText = Format(NewScriptLine.AFHD, "####0.0")
                 ElseIf LoggedInUser.AdjustmentMethod = AdjustmentMethods.DryMatter Then
-                    DB = Format(NewScriptLine.DMHD, "####0.0")
+                    AmountText = Format(NewScriptLine.DMHD, "####0.0")
                 Else
-                    DB = Int(CDbl(NewScriptLine.AFHD.ToString) * NewPen.Count).ToString
+                    AmountText = Int(CDbl(NewScriptLine.AFHD.ToString) * NewPen.Count).ToString
                 End If
                 ' Lines with a Split of 100 or more show the amount in parentheses. KeyList holds
                 ' the script line key, not the pen key.
-                If NewScriptLine.Split < 100 Then Selector4Form.Col5List.Add(DB) Else Selector4Form.Col5List.Add("(" & DB & ")")
+                If NewScriptLine.Split < 100 Then Selector4Form.Col5List.Add(AmountText) Else Selector4Form.Col5List.Add("(" & AmountText & ")")
                 Selector4Form.KeyList.Add(NewScriptLine.Key)
                 Selector4Form.SearchList.Add(NewPen.Number.ToString)
             End If
@@ -186,7 +186,7 @@ Public Class DBQueries
 
         Dim InLoop As Integer
         Dim ListLoop As Integer
-        Dim AdjMth As Single = 0
+        Dim DailyAmount As Single = 0
         Dim LoopPen As New Pen
         Dim LoopScriptLine As New FeedScript
 
@@ -197,29 +197,29 @@ Public Class DBQueries
             If LoopPen.CompanyKey = 0 OrElse LoopPen.CompanyKey = LoggedInCompany.Key Then
 
                 ' The total must restart for each pen. Otherwise amounts carry into the next pen.
-                AdjMth = 0
+                DailyAmount = 0
                 For ListLoop = 0 To FeedScriptTable.Count - 1
                     LoopScriptLine = FeedScript.ReadRecordByIndex(ListLoop)
                     If LoopScriptLine.PenKey = LoopPen.Key Then
                         Select Case LoggedInUser.AdjustmentMethod
                             Case DBConstants.AdjustmentMethods.DryMatter
-                                AdjMth += LoopScriptLine.DMHD
+                                DailyAmount += LoopScriptLine.DMHD
                             Case DBConstants.AdjustmentMethods.AsFed
-                                AdjMth += LoopScriptLine.AFHD
+                                DailyAmount += LoopScriptLine.AFHD
                             Case DBConstants.AdjustmentMethods.Total
-                                AdjMth += LoopScriptLine.AFHD * LoopPen.Count
+                                DailyAmount += LoopScriptLine.AFHD * LoopPen.Count
                         End Select
                     End If
                 Next
-                If AdjMth > 0 Then
+                If DailyAmount > 0 Then
                     Selector4Form.Col1List.Add(LoopPen.Name)
                     Selector4Form.Col3List.Add(LoopPen.Number.ToString)
                     ' The Total method shows a whole number truncated by Int. The per-head methods
                     ' show one decimal.
                     If LoggedInUser.AdjustmentMethod = DBConstants.AdjustmentMethods.Total Then
-                        Selector4Form.Col5List.Add(Int(AdjMth).ToString)
+                        Selector4Form.Col5List.Add(Int(DailyAmount).ToString)
                     Else
-                        Selector4Form.Col5List.Add(Format(AdjMth, "####0.0"))
+                        Selector4Form.Col5List.Add(Format(DailyAmount, "####0.0"))
                     End If
                     Selector4Form.KeyList.Add(LoopPen.Key)
                     Selector4Form.SearchList.Add(LoopPen.Number.ToString)
@@ -346,10 +346,10 @@ Public Class DBQueries
     ''' </summary>
     Public Shared Sub PenBatchPenSelector()
 
-        Dim AFF As Single
-        Dim DropFrac As Single
-        Dim DS As String
-        Dim IC As Integer
+        Dim AFOwed As Single
+        Dim DMOwedPerHead As Single
+        Dim AmountText As String
+        Dim SuggestedAmount As Integer
         Dim InLoop As Integer
         Dim NewPen As New Pen
         Dim PenDrop As New FeedDropped
@@ -376,42 +376,42 @@ Public Class DBQueries
                         ' This is the dry matter per head still owed today. Example: TargetDMI 20,
                         ' 1500 lbs DM already dropped, 100 head gives 20 - 1500/100 = 5. With
                         ' nothing dropped yet, the full TargetDMI is owed.
-                        DropFrac = NewPen.TargetDMI - PenDrop.AmountDroppedLbsDM / NewPen.Count
+                        DMOwedPerHead = NewPen.TargetDMI - PenDrop.AmountDroppedLbsDM / NewPen.Count
                     Else
-                        DropFrac = NewPen.TargetDMI
+                        DMOwedPerHead = NewPen.TargetDMI
                     End If
                     ' Dividing by the recipe's dry matter fraction turns dry matter into as-fed
                     ' weight for the whole pen. Example: 5 per head / 0.5 * 100 head = 1000 lbs as
                     ' fed.
-                    AFF = ((DropFrac / RecipeIngredient.RecipePctDM(ActiveLoad.RecipeKey)) * NewPen.Count)
+                    AFOwed = ((DMOwedPerHead / RecipeIngredient.RecipePctDM(ActiveLoad.RecipeKey)) * NewPen.Count)
                     ' The remaining as-fed amount is spread over the feedings not yet made.
                     ' Example: 1000 lbs, 3 feedings per day and 1 drop made gives 1000 / 2 = 500.
                     ' Once drops reach the feedings per day, the whole remainder is offered in one
-                    ' drop. Assigning the Single to the Integer IC rounds it to a whole pound.
+                    ' drop. Assigning the Single to the Integer SuggestedAmount rounds it to a whole pound.
                     If PenDrop.DropCount = 0 Then
-                        IC = AFF / NewPen.FeedingsPerDay
+                        SuggestedAmount = AFOwed / NewPen.FeedingsPerDay
                     Else
                         If NewPen.FeedingsPerDay - PenDrop.DropCount > 0 Then
-                            IC = AFF / (NewPen.FeedingsPerDay - PenDrop.DropCount)
+                            SuggestedAmount = AFOwed / (NewPen.FeedingsPerDay - PenDrop.DropCount)
                         Else
-                            IC = AFF
+                            SuggestedAmount = AFOwed
                         End If
                     End If
                     ' The suggestion never exceeds the load's free capacity. A capped value is
                     ' shown with a trailing "*".
-                    If IC > ActiveLoad.FreeCapacity Then
-                        IC = ActiveLoad.FreeCapacity : DS = Str(IC) & "*"
+                    If SuggestedAmount > ActiveLoad.FreeCapacity Then
+                        SuggestedAmount = ActiveLoad.FreeCapacity : AmountText = Str(SuggestedAmount) & "*"
                     Else
-                        DS = Str(IC)
+                        AmountText = Str(SuggestedAmount)
                     End If
                     ' A pen appears only when the suggestion is larger than its FeedCompleteLbsAF.
                     ' Str puts a leading space before a non-negative number, so the row reads
                     ' "Name [1] / 500".
-                    If IC > NewPen.FeedCompleteLbsAF Then
-                        Selector8Form.StringList.Add(NewPen.Name & " [" & PenDrop.DropCount.ToString & "] /" & DS)
+                    If SuggestedAmount > NewPen.FeedCompleteLbsAF Then
+                        Selector8Form.StringList.Add(NewPen.Name & " [" & PenDrop.DropCount.ToString & "] /" & AmountText)
                         Selector8Form.KeyList.Add(NewPen.Key)
                         Selector8Form.SearchList.Add(NewPen.Number.ToString)
-                        Selector8Form.ValueList.Add(IC)
+                        Selector8Form.ValueList.Add(SuggestedAmount)
                     End If
                 End If
             Next
@@ -578,7 +578,7 @@ Public Class DBQueries
     ''' </summary>
     Public Shared Sub RecipeIngredientOrderSelector(ByVal RecipeKey As Integer) 'list2 rack order
         Dim InLoop As Integer
-        Dim LoopIndex As Boolean
+        Dim OrderFound As Boolean
         Dim ListNumber As Integer
         Dim NewBatchIngredient As New RecipeIngredient
         Dim NewLocation As New Location
@@ -587,14 +587,14 @@ Public Class DBQueries
         ListNumber = 1
         Do
             InLoop = 0
-            LoopIndex = False
-            ' LoopIndex ends the scan at the first match for ListNumber. It also keeps the outer
+            OrderFound = False
+            ' OrderFound ends the scan at the first match for ListNumber. It also keeps the outer
             ' loop going for the next number.
-            Do Until InLoop >= RecipeIngredientTable.Count OrElse LoopIndex = True 'Order all batch items by IngredientOrder to set search order
+            Do Until InLoop >= RecipeIngredientTable.Count OrElse OrderFound = True 'Order all batch items by IngredientOrder to set search order
                 NewBatchIngredient = RecipeIngredient.ReadRecordByIndex(InLoop)
                 If RecipeKey = NewBatchIngredient.RecipeKey Then
                     If ListNumber = NewBatchIngredient.MixOrder Then
-                        LoopIndex = True
+                        OrderFound = True
                         NewIngredient = NewIngredient.ReadRecordByKey(NewBatchIngredient.IngredientKey)
                         NewLocation = NewLocation.ReadRecordByKey(NewIngredient.LocationKey)
                         Selector4Form.Col1List.Add(NewIngredient.Name)
@@ -606,7 +606,7 @@ Public Class DBQueries
                 InLoop += 1
             Loop
             ListNumber += 1
-        Loop While LoopIndex
+        Loop While OrderFound
     End Sub
 
 #End Region
