@@ -203,9 +203,9 @@ Public Class PacketParser
         CommSystemRecord.ClosedLoopFeeding = DataParser.ParseBooleanData
         CommSystemRecord.PremixDropUpdateDM = DataParser.ParseBooleanData
         CommSystemRecord.PenCountLimit = DataParser.ParseLongData
-        ' This flag is read only to advance past its position, and SystemRecord does not receive
-        ' it.
-        Dim bTmpBigDM = DataParser.ParseBooleanData
+        ' The big-DM flag is read only to advance past its position, and SystemRecord does not
+        ' receive it.
+        DataParser.ParseBooleanData()
         CommSystemRecord.DateFormat = DataParser.ParseLongData
         CommSystemRecord.UnitText = DataParser.ParseStringData
         CommSystemRecord.ScriptingDisable = DataParser.ParseBooleanData
@@ -260,7 +260,7 @@ Public Class PacketParser
         CommRecipeIngredient.RecipeKey = DataParser.ParseLongData
         CommRecipeIngredient.IngredientKey = DataParser.ParseLongData
         ' The first byte is read only to reach the mix order byte that follows it.
-        Dim btmp As Byte = DataParser.ParseByteData
+        DataParser.ParseByteData()
         CommRecipeIngredient.MixOrder = DataParser.ParseByteData
         CommRecipeIngredient.LastMixOrderChange = DataParser.ParseYMDHMSdata
     End Sub
@@ -305,15 +305,15 @@ Public Class PacketParser
 #Enable Warning BC42016 ' Implicit conversion from 'System.DateTime?' to 'String'.
         ' The completion time, the used flag, the mixer key and the batch key are read only to
         ' stay aligned with the packet, and none of them is stored.
-        Dim dTmpCompleteTime As DateTime? = DataParser.ParseYMDHMSdata
+        DataParser.ParseYMDHMSdata()
         DropHistory.TargetAmountAF = DataParser.ParseLongData
         DropHistory.AdjustedAmountAF = DataParser.ParseLongData
         DropHistory.ActualAmountAF = DataParser.ParseLongData
         DropHistory.ActualPctDM = DataParser.ParseDecimalData
-        Dim bTmpUsed As Boolean = DataParser.ParseBooleanData
-        Dim iTmpMixerKey As Int64 = DataParser.ParseBigIntData
+        DataParser.ParseBooleanData()
+        DataParser.ParseBigIntData()
         DropHistory.DropToEquipmentKey = DataParser.ParseLongData
-        Dim iTmpBatchKey As Int64 = DataParser.ParseBigIntData
+        DataParser.ParseBigIntData()
         DropHistory.DropSequenceNumber = DataParser.ParseWordData
         DropHistory.ActualEquipmentType = DataParser.ParseLongData
     End Sub
