@@ -1211,7 +1211,6 @@ Public Class DBQueries
 
     Public Shared Sub MixerLoadSelector()
         Dim InLoop As Integer
-        Dim ListLoop As Integer
         Dim NewEquipment As New Equipment
         Selector8Form.ClearSelectorLists()
         Do Until InLoop >= EquipmentTable.Count

@@ -1,4 +1,4 @@
-Imports M3060SDK
+Imports M3060
 Imports System.IO
 Imports System.Xml.Serialization
 ''' <summary>

@@ -18,8 +18,6 @@ Public Class ScaleOnlyForm
     End Sub
     Private Sub ScaleDisplayUpdate(ByVal sender As Object, ByVal e As M3060.Weighing.ScaleDevice.UpdateEventArgs)
         Dim WeightValue As Double
-        Dim ActiveVType As M3060.Weighing.ScaleDevice.VALUE_TYPE
-        Dim StableVType As M3060.Weighing.ScaleDevice.VALUE_TYPE
 
         If Me.InvokeRequired Then
             Me.Invoke(New M3060.Weighing.ScaleDevice.UpdateDelegate(AddressOf ScaleDisplayUpdate), sender, e)
@@ -101,7 +99,7 @@ Public Class ScaleOnlyForm
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim tmp As Integer
+        Dim ShownWeight As Integer
         Dim TrioletByte As Integer
 
 
@@ -113,20 +111,20 @@ Public Class ScaleOnlyForm
         End If
 
         SyncLock WeightDisplayControl1          'move the info from the weight display control into
-            tmp = CInt(Val(WeightDisplayControl1.WeightString)) 'For the progress bar
+            ShownWeight = CInt(Val(WeightDisplayControl1.WeightString)) 'For the progress bar
             GTNchar = Mid(WeightDisplayControl1.GTN, 1, 1)
 
         End SyncLock
-        If tmp <> ProgressBar1.Value OrElse GTNchar <> LastGTNchar Then       'if the weight has changed, write it to 4 lines
+        If ShownWeight <> ProgressBar1.Value OrElse GTNchar <> LastGTNchar Then       'if the weight has changed, write it to 4 lines
             LastGTNchar = GTNchar
-            If tmp > ProgressBar1.Maximum Then
+            If ShownWeight > ProgressBar1.Maximum Then
                 ProgressBar1.Value = ProgressBar1.Maximum
-            ElseIf tmp < ProgressBar1.Minimum Then
+            ElseIf ShownWeight < ProgressBar1.Minimum Then
                 ProgressBar1.Value = 0
             Else
-                ProgressBar1.Value = tmp
+                ProgressBar1.Value = ShownWeight
             End If
-            Comm.LedComm.ShowScaleOnlyWeight(GTNchar & Str(tmp), CInt(ProgressBar1.Value / ProgressBar1.Maximum * 100))
+            Comm.LedComm.ShowScaleOnlyWeight(GTNchar & Str(ShownWeight), CInt(ProgressBar1.Value / ProgressBar1.Maximum * 100))
         End If
         If GTNchar = "G" Then 'if gross then remove motion symbol
             If WeightDisplayControl1.Motion = True Then
