@@ -1,7 +1,7 @@
 Imports Act = SmartDeviceProject1.Action
 
 ''' <summary>
-''' Jobs 8 to 17: the Adjustments menu, each change written to its table and its history file.
+''' The Adjustments menu, each change written to its table and its history file.
 ''' </summary>
 Public Class AdjustmentTests
 

@@ -1,7 +1,7 @@
 Imports Act = SmartDeviceProject1.Action
 
 ''' <summary>
-''' Jobs 18 to 26: loads started on the start page, weighed in on the load screen ingredient by
+''' Loads started on the start page, weighed in on the load screen ingredient by
 ''' ingredient and dropped, with their history files and feed credits.
 ''' </summary>
 Public Class LoadTests

@@ -1,7 +1,7 @@
 Imports Act = SmartDeviceProject1.Action
 
 ''' <summary>
-''' Job 2: the Start menu, the user list, the masked keypad code and the Home page.
+''' The Start menu, the user list, the masked keypad code and the Home page.
 ''' </summary>
 Public Class LoginTests
 

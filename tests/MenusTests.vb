@@ -1,7 +1,7 @@
 Imports Act = SmartDeviceProject1.Action
 
 ''' <summary>
-''' Jobs 3 to 7, 27 and 34: the admin keypad, the idle logout, scale-only mode, the status screens,
+''' The admin keypad, the idle logout, scale-only mode, the status screens,
 ''' messages from the office, the equipment alias and the daily reset.
 ''' </summary>
 Public Class MenusTests

@@ -2,8 +2,8 @@ Imports System.Threading
 Imports Act = SmartDeviceProject1.Action
 
 ''' <summary>
-''' Jobs 28 to 32 over the radio's serial line: the office (or the other vehicle) talks on ./RADIO
-''' while the program's radio thread runs on ./COM1.
+''' Over the radio's serial line, the office (or the other vehicle) talks on ./RADIO while
+''' the program's radio thread runs on ./COM1.
 ''' </summary>
 Public Class RadioTests
     Implements IDisposable

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 1 and 33: the database arrives on the thumb drive, and the next start loads it back.
+''' The database arrives on the thumb drive, and the next start loads it back.
 ''' </summary>
 Public Class StartTests
 
