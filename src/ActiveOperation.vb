@@ -49,7 +49,7 @@ Public Class ActiveOperation
     ''' <summary>
     ''' Overwrites fileSpec.
     ''' </summary>
-    Public Shared Sub XmlSerializeObjectToFile(ByVal objToSerialize As Object, ByVal GetType_ObjectType As System.Type, ByVal fileSpec As String)
+    Public Shared Sub XmlSerializeObjectToFile(ByVal objToSerialize As Object, ByVal typeOfObject As System.Type, ByVal fileSpec As String)
 
         Dim objectWriter As XmlWriter = Nothing
 
@@ -68,10 +68,10 @@ Public Class ActiveOperation
         xmlNameSpace.Add("", "")
 
         Dim x As System.Xml.Serialization.XmlSerializer = _
-            New System.Xml.Serialization.XmlSerializer(GetType_ObjectType)
+            New System.Xml.Serialization.XmlSerializer(typeOfObject)
 
-        Dim tmpString As System.IO.TextWriter = New System.IO.StreamWriter(fileSpec)
-        objectWriter = XmlWriter.Create(tmpString, xmlSet)
+        Dim fileWriter As System.IO.TextWriter = New System.IO.StreamWriter(fileSpec)
+        objectWriter = XmlWriter.Create(fileWriter, xmlSet)
         x.Serialize(objectWriter, objToSerialize, xmlNameSpace)
         If Not (objectWriter Is Nothing) Then
             objectWriter.Close()
