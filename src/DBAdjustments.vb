@@ -914,37 +914,37 @@ Public Class DBAdjustments
     ''' </summary>
     Public Shared Sub ScalePenMaxLoadProcess(ByVal PenKey As Integer)
 
-        Dim scriptindex As Integer
+        Dim PeriodIndex As Integer
         Dim Pen As New Pen
         Dim Period As New Period
         Dim FeedScript As New FeedScript
         Dim FromFeedScript As FeedScript
-        Dim scriptlist2 As List(Of FeedScript)
+        Dim PenScripts As List(Of FeedScript)
         Dim Recipe As Recipe
         Dim RecipeKey As Integer
         Dim Recipelist As List(Of Integer)
         Dim TransferFeedScript As New FeedScript
-        Dim scriptlist3 As List(Of Integer)
+        Dim FeedingTimes As List(Of Integer)
 
         Recipe = New Recipe
-        scriptlist2 = New List(Of FeedScript)
+        PenScripts = New List(Of FeedScript)
         Recipelist = New List(Of Integer)
-        scriptlist3 = New List(Of Integer)
+        FeedingTimes = New List(Of Integer)
 
         Pen = Pen.ReadRecordByKey(PenKey)
 
-        scriptindex = 0
-        While scriptindex < Database.PeriodTable.Count
-            Period = Period.ReadRecordByIndex(scriptindex)
+        PeriodIndex = 0
+        While PeriodIndex < Database.PeriodTable.Count
+            Period = Period.ReadRecordByIndex(PeriodIndex)
             Dim SplitSetting As Boolean = False
-            scriptlist2.Clear()
+            PenScripts.Clear()
             Recipelist.Clear()
-            Dim feedscriptkey As Integer = 0
-            While feedscriptkey < Database.FeedScriptTable.Count
-                FeedScript = FeedScript.ReadRecordByIndex(feedscriptkey)
+            Dim ScriptIndex As Integer = 0
+            While ScriptIndex < Database.FeedScriptTable.Count
+                FeedScript = FeedScript.ReadRecordByIndex(ScriptIndex)
                 If FeedScript.PeriodKey = Period.Key Then
                     If FeedScript.PenKey = PenKey Then
-                        scriptlist2.Add(FeedScript)
+                        PenScripts.Add(FeedScript)
                         If Not Recipelist.Contains(FeedScript.RecipeKey) Then
                             Recipelist.Add(FeedScript.RecipeKey)
                         End If
@@ -954,22 +954,22 @@ Public Class DBAdjustments
                         End If
                     End If
                 End If
-                feedscriptkey = feedscriptkey + 1
+                ScriptIndex = ScriptIndex + 1
             End While
 
             ' A pen with no capped feeding in this period is left exactly as it is.
             If SplitSetting = True Then
                 For Each RecipeKey In Recipelist
-                    scriptlist3.Clear()
+                    FeedingTimes.Clear()
                     Dim TransferNeeded As Boolean = False
                     Dim AFhd As Single, DMhd As Single
                     AFhd = 0
                     DMhd = 0
-                    For Each FromFeedScript In scriptlist2
+                    For Each FromFeedScript In PenScripts
                         If FromFeedScript.RecipeKey = RecipeKey Then
                             AFhd += FromFeedScript.AFHD
                             DMhd += FromFeedScript.DMHD
-                            scriptlist3.Add(Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")))
+                            FeedingTimes.Add(Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")))
                             If FromFeedScript.Split >= 100 Then
                                 TransferNeeded = True
                             End If
@@ -980,22 +980,22 @@ Public Class DBAdjustments
                         ' Combined DM per as-fed pound across this recipe's feedings in the
                         ' period. For example, 18 DM over 30 AF gives 0.6. With no feed (AFhd
                         ' of zero) it is 0.
-                        Dim Batchtotal As Single = If(AFhd = 0, 0, DMhd / AFhd)
-                        Dim AFDone As Integer
+                        Dim DMPerAF As Single = If(AFhd = 0, 0, DMhd / AFhd)
+                        Dim AFLeft As Integer
                         ' Turns the per-head total into whole-pen pounds and stores it as an
                         ' Integer. Math.Round sends midpoints to the even value, so 2500.5 becomes
                         ' 2500. Each share is divided by Pen.Count again below.
-                        AFDone = Math.Round(Convert.ToSingle(AFhd * Pen.Count))
+                        AFLeft = Math.Round(Convert.ToSingle(AFhd * Pen.Count))
                         ' Times are HHmm integers (06:30 becomes 630, 14:00 becomes 1400). A
                         ' numeric sort therefore gives time-of-day order, and earlier feedings are
                         ' filled first.
-                        scriptlist3.Sort()
-                        Dim indexkey As Integer
-                        For Each indexkey In scriptlist3
+                        FeedingTimes.Sort()
+                        Dim FeedingTime As Integer
+                        For Each FeedingTime In FeedingTimes
                             ' Matches on recipe and time only. If one recipe has two feedings at
                             ' the same minute, the first one found is used both times.
-                            For Each FromFeedScript In scriptlist2
-                                If FromFeedScript.RecipeKey = RecipeKey And Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")) = indexkey Then
+                            For Each FromFeedScript In PenScripts
+                                If FromFeedScript.RecipeKey = RecipeKey And Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")) = FeedingTime Then
                                     TransferFeedScript = FromFeedScript
                                     Exit For
                                 End If
@@ -1005,27 +1005,27 @@ Public Class DBAdjustments
                             ' 0600 feeding with Split 2000 gets 2000 lb (20 per head), which
                             ' leaves 1000 lb for later times.
                             If TransferFeedScript.Split >= 100 Then
-                                If AFDone >= TransferFeedScript.Split Then
+                                If AFLeft >= TransferFeedScript.Split Then
                                     TransferFeedScript.AFHD = TransferFeedScript.Split / Pen.Count
-                                    AFDone -= TransferFeedScript.Split
+                                    AFLeft -= TransferFeedScript.Split
                                 Else
-                                    TransferFeedScript.AFHD = AFDone / Pen.Count
-                                    AFDone = 0
+                                    TransferFeedScript.AFHD = AFLeft / Pen.Count
+                                    AFLeft = 0
                                 End If
                             Else
                                 ' A feeding without a cap takes everything still left.
-                                TransferFeedScript.AFHD = AFDone / Pen.Count
-                                AFDone = 0
+                                TransferFeedScript.AFHD = AFLeft / Pen.Count
+                                AFLeft = 0
                             End If
                             ' Every feeding of the recipe gets the same combined DM-to-AF ratio
                             ' from before the redistribution, so DM follows the new AF split.
-                            TransferFeedScript.DMHD = TransferFeedScript.AFHD * Batchtotal
+                            TransferFeedScript.DMHD = TransferFeedScript.AFHD * DMPerAF
                             TransferFeedScript.ScaleModifyRecord(TransferFeedScript, True)
                         Next
                     End If
                 Next
             End If
-            scriptindex = scriptindex + 1
+            PeriodIndex = PeriodIndex + 1
         End While
 
     End Sub
@@ -1035,37 +1035,37 @@ Public Class DBAdjustments
     ''' </summary>
     Public Shared Sub CommPenMaxLoadProcess(ByVal PenKey As Integer)
 
-        Dim scriptindex As Integer
+        Dim PeriodIndex As Integer
         Dim Pen As New Pen
         Dim Period As New Period
         Dim FeedScript As New FeedScript
         Dim FromFeedScript As FeedScript
-        Dim scriptlist2 As List(Of FeedScript)
+        Dim PenScripts As List(Of FeedScript)
         Dim Recipe As Recipe
         Dim RecipeKey As Integer
         Dim Recipelist As List(Of Integer)
         Dim TransferFeedScript As New FeedScript
-        Dim scriptlist3 As List(Of Integer)
+        Dim FeedingTimes As List(Of Integer)
 
         Recipe = New Recipe
-        scriptlist2 = New List(Of FeedScript)
+        PenScripts = New List(Of FeedScript)
         Recipelist = New List(Of Integer)
-        scriptlist3 = New List(Of Integer)
+        FeedingTimes = New List(Of Integer)
 
         Pen = Pen.ReadRecordByKey(PenKey)
 
-        scriptindex = 0
-        While scriptindex < Database.PeriodTable.Count
-            Period = Period.ReadRecordByIndex(scriptindex)
+        PeriodIndex = 0
+        While PeriodIndex < Database.PeriodTable.Count
+            Period = Period.ReadRecordByIndex(PeriodIndex)
             Dim SplitSetting As Boolean = False
-            scriptlist2.Clear()
+            PenScripts.Clear()
             Recipelist.Clear()
-            Dim feedscriptkey As Integer = 0
-            While feedscriptkey < Database.FeedScriptTable.Count
-                FeedScript = FeedScript.ReadRecordByIndex(feedscriptkey)
+            Dim ScriptIndex As Integer = 0
+            While ScriptIndex < Database.FeedScriptTable.Count
+                FeedScript = FeedScript.ReadRecordByIndex(ScriptIndex)
                 If FeedScript.PeriodKey = Period.Key Then
                     If FeedScript.PenKey = PenKey Then
-                        scriptlist2.Add(FeedScript)
+                        PenScripts.Add(FeedScript)
                         If Not Recipelist.Contains(FeedScript.RecipeKey) Then
                             Recipelist.Add(FeedScript.RecipeKey)
                         End If
@@ -1074,21 +1074,21 @@ Public Class DBAdjustments
                         End If
                     End If
                 End If
-                feedscriptkey = feedscriptkey + 1
+                ScriptIndex = ScriptIndex + 1
             End While
 
             If SplitSetting = True Then
                 For Each RecipeKey In Recipelist
-                    scriptlist3.Clear()
+                    FeedingTimes.Clear()
                     Dim TransferNeeded As Boolean = False
                     Dim AFhd As Single, DMhd As Single
                     AFhd = 0
                     DMhd = 0
-                    For Each FromFeedScript In scriptlist2
+                    For Each FromFeedScript In PenScripts
                         If FromFeedScript.RecipeKey = RecipeKey Then
                             AFhd += FromFeedScript.AFHD
                             DMhd += FromFeedScript.DMHD
-                            scriptlist3.Add(Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")))
+                            FeedingTimes.Add(Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")))
                             If FromFeedScript.Split >= 100 Then
                                 TransferNeeded = True
                             End If
@@ -1096,37 +1096,37 @@ Public Class DBAdjustments
                     Next
 
                     If TransferNeeded = True Then
-                        Dim Batchtotal As Single = If(AFhd = 0, 0, DMhd / AFhd)
-                        Dim AFDone As Integer
-                        AFDone = Math.Round(Convert.ToSingle(AFhd * Pen.Count))
-                        scriptlist3.Sort()
-                        Dim indexkey As Integer
-                        For Each indexkey In scriptlist3
-                            For Each FromFeedScript In scriptlist2
-                                If FromFeedScript.RecipeKey = RecipeKey And Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")) = indexkey Then
+                        Dim DMPerAF As Single = If(AFhd = 0, 0, DMhd / AFhd)
+                        Dim AFLeft As Integer
+                        AFLeft = Math.Round(Convert.ToSingle(AFhd * Pen.Count))
+                        FeedingTimes.Sort()
+                        Dim FeedingTime As Integer
+                        For Each FeedingTime In FeedingTimes
+                            For Each FromFeedScript In PenScripts
+                                If FromFeedScript.RecipeKey = RecipeKey And Convert.ToInt32(FromFeedScript.TargetTime.ToString("HHmm")) = FeedingTime Then
                                     TransferFeedScript = FromFeedScript
                                     Exit For
                                 End If
                             Next
                             If TransferFeedScript.Split >= 100 Then
-                                If AFDone >= TransferFeedScript.Split Then
+                                If AFLeft >= TransferFeedScript.Split Then
                                     TransferFeedScript.AFHD = TransferFeedScript.Split / Pen.Count
-                                    AFDone -= TransferFeedScript.Split
+                                    AFLeft -= TransferFeedScript.Split
                                 Else
-                                    TransferFeedScript.AFHD = AFDone / Pen.Count
-                                    AFDone = 0
+                                    TransferFeedScript.AFHD = AFLeft / Pen.Count
+                                    AFLeft = 0
                                 End If
                             Else
-                                TransferFeedScript.AFHD = AFDone / Pen.Count
-                                AFDone = 0
+                                TransferFeedScript.AFHD = AFLeft / Pen.Count
+                                AFLeft = 0
                             End If
-                            TransferFeedScript.DMHD = TransferFeedScript.AFHD * Batchtotal
+                            TransferFeedScript.DMHD = TransferFeedScript.AFHD * DMPerAF
                             TransferFeedScript.ScaleModifyRecord(TransferFeedScript, True)
                         Next
                     End If
                 Next
             End If
-            scriptindex = scriptindex + 1
+            PeriodIndex = PeriodIndex + 1
         End While
 
     End Sub
