@@ -12,44 +12,44 @@ Public Class DBAdjustments
     Public Shared Sub CommAdjustDM(ByVal IngredientKey As Integer)
 
         Dim Ingredient As Ingredient
-        Dim Recipe As RecipeIngredient
+        Dim RecipeLine As RecipeIngredient
         Dim FeedRecord As FeedScript
-        Dim OldAF As Single
+        Dim NewAF As Single
         Dim ModifyAFDelta As Single
         Dim Factor As Single
         Dim TotalDM As Single
         Dim PenList As List(Of Integer)
-        Dim RecipeList As List(Of Integer)
+        Dim ScriptKeys As List(Of Integer)
 
-        Recipe = New RecipeIngredient
+        RecipeLine = New RecipeIngredient
         Ingredient = New Ingredient
         FeedRecord = New FeedScript
 
         Ingredient = Ingredient.ReadRecordByKey(IngredientKey)
 
-        Dim IngIndexList As List(Of Integer) = SmartDeviceProject1.RecipeIngredient.ListByIngredientKey(IngredientKey)
+        Dim RecipeLineKeys As List(Of Integer) = SmartDeviceProject1.RecipeIngredient.ListByIngredientKey(IngredientKey)
 
-        For Each RecIngIndex As Integer In IngIndexList
-            Recipe = Recipe.ReadRecordByKey(RecIngIndex)
+        For Each RecipeLineKey As Integer In RecipeLineKeys
+            RecipeLine = RecipeLine.ReadRecordByKey(RecipeLineKey)
 
             ' PctDM is a fraction: AF = DM / PctDM, so 10 lb DM at 0.5 gives 20 lb AF. The
             ' ingredient is read as stored, so its new value must be saved before this runs.
-            OldAF = Recipe.AmountDM / Ingredient.PctDM
+            NewAF = RecipeLine.AmountDM / Ingredient.PctDM
             ' Difference between the recomputed and the stored AF for this recipe line. It is
             ' spread over every feeding of the recipe below.
-            ModifyAFDelta = OldAF - Recipe.AmountAF
+            ModifyAFDelta = NewAF - RecipeLine.AmountAF
 
-            Recipe.AmountAF = OldAF
-            Recipe.ScaleModifyRecord(Recipe)
+            RecipeLine.AmountAF = NewAF
+            RecipeLine.ScaleModifyRecord(RecipeLine)
 
-            TotalDM = RecipeIngredient.RecipeTotalDM(Recipe.RecipeKey)
-            RecipeList = FeedScript.ListByRecipeKey(Recipe.RecipeKey)
+            TotalDM = RecipeIngredient.RecipeTotalDM(RecipeLine.RecipeKey)
+            ScriptKeys = FeedScript.ListByRecipeKey(RecipeLine.RecipeKey)
             ' Reset for each recipe line, so a pen fed several recipes that contain the ingredient
             ' is rebalanced once per recipe.
             PenList = New List(Of Integer)
 
-            For Each FeedIndex As Integer In RecipeList
-                FeedRecord = FeedRecord.ReadRecordByKey(FeedIndex)
+            For Each ScriptKey As Integer In ScriptKeys
+                FeedRecord = FeedRecord.ReadRecordByKey(ScriptKey)
                 ' Each feeding takes a share of the change in proportion to its DM against the
                 ' recipe's total DM. Example: DMHD 5, recipe DM 20 and a change of 4 raise AFHD by
                 ' 1.
@@ -61,8 +61,8 @@ Public Class DBAdjustments
                 End If
             Next
 
-            For Each KeyIndex As Integer In PenList
-                CommPenMaxLoadProcess(KeyIndex)
+            For Each PenKey As Integer In PenList
+                CommPenMaxLoadProcess(PenKey)
             Next
         Next
 
@@ -75,19 +75,19 @@ Public Class DBAdjustments
     Public Shared Function ScaleAdjustDM(ByVal IngredientKey As Integer, ByVal DMPercent As Single) As Boolean
 
         Dim Ingredient As Ingredient
-        Dim Recipe As RecipeIngredient
+        Dim RecipeLine As RecipeIngredient
         Dim FeedRecord As FeedScript
-        Dim OldAF As Single
+        Dim NewAF As Single
         Dim ModifyAFDelta As Single
         Dim Factor As Single
         Dim TotalDM As Single
         Dim PenList As List(Of Integer)
-        Dim RecipeList As List(Of Integer)
+        Dim ScriptKeys As List(Of Integer)
         Dim DMChange As New DryMatterChangeTNX
         Dim Lang As New Language
         Dim [Continue] As Boolean
 
-        Recipe = New RecipeIngredient
+        RecipeLine = New RecipeIngredient
         Ingredient = New Ingredient
         FeedRecord = New FeedScript
 
@@ -116,24 +116,24 @@ Public Class DBAdjustments
             DMChange.EmployeeKey = Database.LoggedInUser.Key
             TNXHistory.WriteDryMatterChangeTNX(DMChange)
 
-            Dim IngIndexList As List(Of Integer) = SmartDeviceProject1.RecipeIngredient.ListByIngredientKey(IngredientKey)
+            Dim RecipeLineKeys As List(Of Integer) = SmartDeviceProject1.RecipeIngredient.ListByIngredientKey(IngredientKey)
 
-            For Each RecIngIndex As Integer In IngIndexList
-                Recipe = Recipe.ReadRecordByKey(RecIngIndex)
+            For Each RecipeLineKey As Integer In RecipeLineKeys
+                RecipeLine = RecipeLine.ReadRecordByKey(RecipeLineKey)
 
                 ' Uses the new DMPercent already placed in Ingredient.
-                OldAF = Recipe.AmountDM / Ingredient.PctDM
-                ModifyAFDelta = OldAF - Recipe.AmountAF
+                NewAF = RecipeLine.AmountDM / Ingredient.PctDM
+                ModifyAFDelta = NewAF - RecipeLine.AmountAF
 
-                Recipe.AmountAF = OldAF
-                Recipe.ScaleModifyRecord(Recipe)
+                RecipeLine.AmountAF = NewAF
+                RecipeLine.ScaleModifyRecord(RecipeLine)
 
-                TotalDM = RecipeIngredient.RecipeTotalDM(Recipe.RecipeKey)
-                RecipeList = FeedScript.ListByRecipeKey(Recipe.RecipeKey)
+                TotalDM = RecipeIngredient.RecipeTotalDM(RecipeLine.RecipeKey)
+                ScriptKeys = FeedScript.ListByRecipeKey(RecipeLine.RecipeKey)
                 PenList = New List(Of Integer)
 
-                For Each FeedIndex As Integer In RecipeList
-                    FeedRecord = FeedRecord.ReadRecordByKey(FeedIndex)
+                For Each ScriptKey As Integer In ScriptKeys
+                    FeedRecord = FeedRecord.ReadRecordByKey(ScriptKey)
                     Factor = FeedRecord.DMHD / TotalDM
                     FeedRecord.AFHD = (ModifyAFDelta * Factor) + FeedRecord.AFHD
                     FeedRecord.ScaleModifyRecord(FeedRecord, False)
@@ -142,8 +142,8 @@ Public Class DBAdjustments
                     End If
                 Next
 
-                For Each KeyIndex As Integer In PenList
-                    ScalePenMaxLoadProcess(KeyIndex)
+                For Each PenKey As Integer In PenList
+                    ScalePenMaxLoadProcess(PenKey)
                 Next
             Next
         End If
@@ -587,35 +587,35 @@ Public Class DBAdjustments
     End Sub
 
     Public Shared Sub CommSwapIngredientInAllRecipes(ByVal RecipeIngredientRecord As RecipeIngredient)
-        Dim scriptindex As Integer
+        Dim Index As Integer
         Dim Recipe As New Recipe
         Dim RecipeList As New List(Of Integer)
-        Dim RecipeIngredientRecord2 As New RecipeIngredient
+        Dim StoredRecord As New RecipeIngredient
 
-        scriptindex = 0
-        While scriptindex < Database.RecipeIngredientTable.Count
-            RecipeIngredientRecord2 = RecipeIngredient.ReadRecordByIndex(scriptindex)
+        Index = 0
+        While Index < Database.RecipeIngredientTable.Count
+            StoredRecord = RecipeIngredient.ReadRecordByIndex(Index)
             ' Only lines last changed before the received record are collected, so lines changed
             ' later keep their ingredient.
-            If RecipeIngredientRecord2.IngredientKey = RecipeIngredientRecord.Key And RecipeIngredientRecord.LastIngredientChange > RecipeIngredientRecord2.LastIngredientChange Then
-                If Not RecipeList.Contains(RecipeIngredientRecord2.RecipeKey) Then
-                    RecipeList.Add(RecipeIngredientRecord2.RecipeKey)
+            If StoredRecord.IngredientKey = RecipeIngredientRecord.Key And RecipeIngredientRecord.LastIngredientChange > StoredRecord.LastIngredientChange Then
+                If Not RecipeList.Contains(StoredRecord.RecipeKey) Then
+                    RecipeList.Add(StoredRecord.RecipeKey)
                 End If
             End If
-            scriptindex = scriptindex + 1
+            Index = Index + 1
         End While
 
-        scriptindex = 0
+        Index = 0
         ' Each recipe is handled once, and the per-recipe call replaces every matching line in it.
-        While scriptindex < RecipeList.Count
-            CommSwapIngredientInRecipe(RecipeList(scriptindex), RecipeIngredientRecord.Key, RecipeIngredientRecord.IngredientKey)
-            scriptindex = scriptindex + 1
+        While Index < RecipeList.Count
+            CommSwapIngredientInRecipe(RecipeList(Index), RecipeIngredientRecord.Key, RecipeIngredientRecord.IngredientKey)
+            Index = Index + 1
         End While
 
     End Sub
 
     Public Shared Sub ScaleSwapIngredientInAllRecipes(ByVal OldIngredientKey As Integer, ByVal NewIngredientKey As Integer)
-        Dim scriptindex As Integer
+        Dim Index As Integer
         Dim Recipe As New Recipe
         Dim RecipeList As New List(Of Integer)
         Dim RecipeIngredientRecord As New RecipeIngredient
@@ -632,9 +632,9 @@ Public Class DBAdjustments
         Next
         DBUtilities.LogUserAction("Ingredient swapped for all recipes from " & If(OldIngredient Is Nothing, "UNKNOWN", OldIngredient.Name) & " to " & If(NewIngredient Is Nothing, "UNKNOWN", NewIngredient.Name), OldIngredient)
 
-        scriptindex = 0
-        While scriptindex < Database.RecipeIngredientTable.Count
-            RecipeIngredientRecord = RecipeIngredient.ReadRecordByIndex(scriptindex)
+        Index = 0
+        While Index < Database.RecipeIngredientTable.Count
+            RecipeIngredientRecord = RecipeIngredient.ReadRecordByIndex(Index)
             ' All recipes are collected before any line changes. Each one then goes through
             ' ScaleSwapIngredientInRecipe, which logs and writes its own transactions, and one
             ' overall transaction follows.
@@ -643,13 +643,13 @@ Public Class DBAdjustments
                     RecipeList.Add(RecipeIngredientRecord.RecipeKey)
                 End If
             End If
-            scriptindex = scriptindex + 1
+            Index = Index + 1
         End While
 
-        scriptindex = 0
-        While scriptindex < RecipeList.Count
-            ScaleSwapIngredientInRecipe(RecipeList(scriptindex), OldIngredientKey, NewIngredientKey)
-            scriptindex = scriptindex + 1
+        Index = 0
+        While Index < RecipeList.Count
+            ScaleSwapIngredientInRecipe(RecipeList(Index), OldIngredientKey, NewIngredientKey)
+            Index = Index + 1
         End While
 
         AllIngredientChangeTNX.OldIngredientKey = OldIngredientKey
