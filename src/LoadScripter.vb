@@ -554,18 +554,18 @@ Public Class LoadScripter
         Return DropCount
     End Function
     Public Sub PopulateLoadSelector()
-        Dim CurrentList As Integer
+        Dim LoadIndex As Integer
         Dim LoadRecipe As New Recipe
 
         Selector4Form.ClearSelectorLists()
-        For CurrentList = 0 To ScriptedLoadList.Count - 1
-            Selector4Form.Col1List.Add(ShowHHMM(ScriptedLoadList(CurrentList).StartTime))
-            Selector4Form.Col2List.Add(LoadDropTotal(CurrentList).ToString)
-            Selector4Form.Col3List.Add(BuildPenDropString(CurrentList, 14, False))
-            Selector4Form.Col4List.Add(ScriptedLoadList(CurrentList).LoadAmountAF.ToString)
-            LoadRecipe = LoadRecipe.ReadRecordByKey(ScriptedLoadList(CurrentList).RecipeKey)
+        For LoadIndex = 0 To ScriptedLoadList.Count - 1
+            Selector4Form.Col1List.Add(ShowHHMM(ScriptedLoadList(LoadIndex).StartTime))
+            Selector4Form.Col2List.Add(LoadDropTotal(LoadIndex).ToString)
+            Selector4Form.Col3List.Add(BuildPenDropString(LoadIndex, 14, False))
+            Selector4Form.Col4List.Add(ScriptedLoadList(LoadIndex).LoadAmountAF.ToString)
+            LoadRecipe = LoadRecipe.ReadRecordByKey(ScriptedLoadList(LoadIndex).RecipeKey)
             Selector4Form.Col5List.Add(LoadRecipe.Name)
-            Selector4Form.KeyList.Add(CurrentList)
+            Selector4Form.KeyList.Add(LoadIndex)
         Next
     End Sub
     Public Sub PopulatePenSelectorFromLoads()
