@@ -48,8 +48,8 @@ Module FormActions
             DialogForm.ShowModalInfo(MyLanguage.GetTerm(28, "Database Import is Active / Please Wait"))
         End If
 
-        ' Every dispatched action restarts the logout countdown at 900, so any touch that reaches
-        ' the dispatcher counts as activity.
+        ' Every dispatched action restarts the logout countdown at LogOutResetTime, so any
+        ' touch that reaches the dispatcher counts as activity.
         LogOutTimer = LogOutResetTime
 
         ' Most selector cases follow one pattern. With more than one entry the list is shown. With
@@ -70,8 +70,8 @@ Module FormActions
                 AllEmployees(False)
                 ' With no employees returned, neither branch runs and no login screen appears.
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(4, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 1)
+                    Selector8Form.SetFormActions(Action.EvaluateUserLogIn, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowStartMenu)
                     Selector8Form.SetFormKeyTerms("", "", "Escape")
                     Selector8Form.SetFormLabels("User Log In", "Select your User Name")
                     Selector8Form.SetFormColumns("Name")
@@ -86,8 +86,8 @@ Module FormActions
             Case Action.ShowUsersWithAdminSelector
                 AllEmployees(True)
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(4, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 1)
+                    Selector8Form.SetFormActions(Action.EvaluateUserLogIn, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowStartMenu)
                     Selector8Form.SetFormKeyTerms("", "", "Escape")
                     Selector8Form.SetFormLabels("User Log In", "Select your User Name")
                     Selector8Form.SetFormColumns("Name")
@@ -137,7 +137,7 @@ Module FormActions
             Case Action.ShowCompanySelector
                 EmployeeCompanies()
                 Selector8Form.SetFormActions(Action.LogInToCompany, 0, 0)
-                Selector8Form.SetFormKeyActions(0, 0, 1)
+                Selector8Form.SetFormKeyActions(0, 0, Action.ShowStartMenu)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(41, "User Company Log In"), MyLanguage.GetTerm(42, "Select your User Name"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(7, "Company"))
@@ -180,7 +180,7 @@ Module FormActions
             Case Action.ShowPenOnOffSelector
                 PenEnableDisableSelector()
                 If Selector4Form.KeyList.Count >= 1 Then
-                    Selector4Form.SetFormActions(15, 13, 0)   ' Set Corner Labels
+                    Selector4Form.SetFormActions(Action.PenOnOffToggle, Action.PenSearch4, 0)   ' Set Corner Labels
                     Selector4Form.SetFormKeyActions(0, 0, 0)         ' Set Soft, Rew and ff
                     Selector4Form.SetFormKeyTerms("", "", "")
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(50, "Enable/Disable Pens"), MyLanguage.GetTerm(99, "Touch Pen to Modify"), "")
@@ -229,7 +229,7 @@ Module FormActions
             Case Action.ShowPenCountSelector
                 PenCountChangeSelector()
                 If Selector4Form.KeyList.Count >= 1 Then
-                    Selector4Form.SetFormActions(17, 13, 21)
+                    Selector4Form.SetFormActions(Action.PenCountEntry, Action.PenSearch4, Action.ShowPenCountHistoryPage)
                     Selector4Form.SetFormKeyActions(0, 0, 0)
                     Selector4Form.SetFormKeyTerms("", "", "")
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(52, "Adjust Pen Counts"), MyLanguage.GetTerm(99, "Touch Pen to Modify"), MyLanguage.GetTerm(115, "Touch Pen for History"))
@@ -271,7 +271,7 @@ Module FormActions
             Case Action.ShowPeriodAdjustPeriodSelector
                 PeriodSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(19, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowPeriodAdjustFeedingSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(54, "Adjust Period Amounts"), MyLanguage.GetTerm(112, "Touch Period to Select"))
@@ -287,8 +287,8 @@ Module FormActions
                 ' from MyPeriodUI.Key after each change.
                 MyPeriodUI = MyPeriodUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 PeriodAdjustSelector(MyPeriodUI.Key)
-                Selector4Form.SetFormActions(20, 13, 22)
-                Selector4Form.SetFormKeyActions(0, 0, 18)   ' Set Soft, Rew and ff
+                Selector4Form.SetFormActions(Action.PeriodAmountEntry, Action.PenSearch4, Action.ShowPenPeriodHistoryPage)
+                Selector4Form.SetFormKeyActions(0, 0, Action.ShowPeriodAdjustPeriodSelector)   ' Set Soft, Rew and ff
                 Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector4Form.SetFormLabels(MyPeriodUI.Name, MyLanguage.GetTerm(99, "Touch Pen to Modify"), MyLanguage.GetTerm(115, "Touch Pen for History"))
                 Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), MyLanguage.GetTerm(101, "Pen ID"), MyLanguage.GetTerm(113, "Recipe"), MyLanguage.GetTerm(119, "Time"), UserAdjustmentTerm())
@@ -369,7 +369,7 @@ Module FormActions
             Case Action.ShowDailyAdjustFeedingSelector
                 DailyAdjustSelector()
                 If Selector4Form.KeyList.Count >= 1 Then
-                    Selector4Form.SetFormActions(25, 13, 26)         ' Set Corner Labels
+                    Selector4Form.SetFormActions(Action.DailyAmountEntry, Action.PenSearch4, Action.ShowPenDailyHistoryPage)         ' Set Corner Labels
                     Selector4Form.SetFormKeyActions(0, 0, 0)         ' Set Soft, Rew and ff
                     Selector4Form.SetFormKeyTerms("", "", "")
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(56, "Adjust Daily Feed Amount"), MyLanguage.GetTerm(99, "Touch Pen to Modify"), MyLanguage.GetTerm(115, "Touch Pen for History"))
@@ -424,7 +424,7 @@ Module FormActions
             Case Action.ShowDryMatterAdjustSelector
                 DryMatterAdjustSelector()
                 If Selector4Form.KeyList.Count >= 1 Then
-                    Selector4Form.SetFormActions(28, 0, 29)
+                    Selector4Form.SetFormActions(Action.DryMatterEntry, 0, Action.ShowDryMatterHistoryPage)
                     Selector4Form.SetFormKeyActions(0, 0, 0)
                     Selector4Form.SetFormKeyTerms("", "", "")
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(66, "Adjust Dry Matter%"), MyLanguage.GetTerm(124, "Touch Ingredient to Modify"), MyLanguage.GetTerm(125, "Touch Ingredient for History"))
@@ -472,7 +472,7 @@ Module FormActions
             Case Action.ShowSingleRecipeAdjustSelector
                 SingleRecipeChangeSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(31, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowSingleRecipeIngredientSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(58, "Recipe Ingredient Swap"), MyLanguage.GetTerm(143, "Touch Recipe to Modify"))
@@ -489,8 +489,8 @@ Module FormActions
                 MyRecipeUI = MyRecipeUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 SingleRecipeIngredientSelector(MyRecipeUI.Key)
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(32, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 30)
+                    Selector8Form.SetFormActions(Action.ShowSingleRecipeIngredientSwapSelector, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowSingleRecipeAdjustSelector)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyRecipeUI.Name & " · " & MyLanguage.GetTerm(144, "Ingredient Swap"), MyLanguage.GetTerm(124, "Touch Ingredient to Modify"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(48, "Ingredient"))
@@ -505,8 +505,8 @@ Module FormActions
                 ' candidates for it.
                 MyIngredientUI = MyIngredientUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 RecipeIngredientSwapSelector(MyIngredientUI.Key)
-                Selector4Form.SetFormActions(33, 0, 0)
-                Selector4Form.SetFormKeyActions(0, 0, 30)
+                Selector4Form.SetFormActions(Action.SwapSingleRecipeIngredient, 0, 0)
+                Selector4Form.SetFormKeyActions(0, 0, Action.ShowSingleRecipeAdjustSelector)
                 Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector4Form.SetFormLabels(MyRecipeUI.Name & " · " & MyLanguage.GetTerm(144, "Ingredient Swap"), MyLanguage.GetTerm(124, "Touch Ingredient to Modify"), "")
                 Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), "", MyLanguage.GetTerm(126, "Location"), "", MyLanguage.GetTerm(145, "Assigned"))
@@ -521,7 +521,7 @@ Module FormActions
             Case Action.SwapIngredientForAllRecipeSelector
                 AllRecipeSwapIngredients()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(35, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowAllRecipeIngredientSwapSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(60, "Swap Ingredient for All Recipes"), MyLanguage.GetTerm(124, "Touch Ingredient to Modify"))
@@ -535,8 +535,8 @@ Module FormActions
             Case Action.ShowAllRecipeIngredientSwapSelector
                 MyIngredientUI = MyIngredientUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 RecipeIngredientSwapSelector(MyIngredientUI.Key)
-                Selector4Form.SetFormActions(36, 0, 0)
-                Selector4Form.SetFormKeyActions(0, 0, 34)
+                Selector4Form.SetFormActions(Action.SwapAllRecipeIngredients, 0, 0)
+                Selector4Form.SetFormKeyActions(0, 0, Action.SwapIngredientForAllRecipeSelector)
                 Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector4Form.SetFormLabels(MyLanguage.GetTerm(60, "Swap Ingredient for All Recipes"), MyLanguage.GetTerm(124, "Touch Ingredient to Modify"), "")
                 Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), "", MyLanguage.GetTerm(126, "Location"), "", MyLanguage.GetTerm(146, "Selected"))
@@ -553,7 +553,7 @@ Module FormActions
             Case Action.ShowIngredientOrderRecipeSelector
                 IngredientOrderRecipeSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(38, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowRecipeIngredientOrderSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(62, "Change Recipe Ingredient Order"), MyLanguage.GetTerm(143, "Touch Recipe to Modify"))
@@ -570,8 +570,8 @@ Module FormActions
                 ' that point.
                 MyRecipeUI = MyRecipeUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 RecipeIngredientOrderSelector(MyRecipeUI.Key)
-                Selector4Form.SetFormActions(39, 0, 0)
-                Selector4Form.SetFormKeyActions(0, 0, 37)
+                Selector4Form.SetFormActions(Action.IngredientOrderEntry, 0, 0)
+                Selector4Form.SetFormKeyActions(0, 0, Action.ShowIngredientOrderRecipeSelector)
                 Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector4Form.SetFormLabels(MyRecipeUI.Name & " · " & MyLanguage.GetTerm(74, "Ingredient Order Swap"), MyLanguage.GetTerm(124, "Touch Ingredient to Modify"), "")
                 Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), "", MyLanguage.GetTerm(126, "Location"), "", MyLanguage.GetTerm(147, "Order"))
@@ -595,7 +595,7 @@ Module FormActions
 
             Case Action.ShowAlternateRecipeSelector
                 AlternateRecipeSelector()
-                Selector8Form.SetFormActions(41, 0, 0)
+                Selector8Form.SetFormActions(Action.ShowAlternateRecipeSwapSelector, 0, 0)
                 Selector8Form.SetFormKeyActions(0, 0, 0)
                 Selector8Form.SetFormKeyTerms("", "", "")
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(64, "Alternate Recipes"), MyLanguage.GetTerm(143, "Touch Recipe to Modify"))
@@ -605,8 +605,8 @@ Module FormActions
             Case Action.ShowAlternateRecipeSwapSelector
                 MyRecipeUI = MyRecipeUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 RecipeAlternateSwapSelector(MyRecipeUI.Key)
-                Selector4Form.SetFormActions(42, 0, 0)
-                Selector4Form.SetFormKeyActions(0, 0, 40)
+                Selector4Form.SetFormActions(Action.SwapAlternateRecipe, 0, 0)
+                Selector4Form.SetFormKeyActions(0, 0, Action.ShowAlternateRecipeSelector)
                 Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector4Form.SetFormLabels(MyRecipeUI.Name & " · " & MyLanguage.GetTerm(75, "Recipe Alternate"), MyLanguage.GetTerm(130, "Touch Recipe to Select"), "")
                 Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), "", MyLanguage.GetTerm(145, "Assigned"), "", "")
@@ -624,7 +624,7 @@ Module FormActions
                 ResetBatonData()
                 BatchPremixSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(50, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowPremixStartPage, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(57, "Batch Premix Load"), MyLanguage.GetTerm(130, "Touch Recipe to Select"))
@@ -638,7 +638,7 @@ Module FormActions
             Case Action.ShowBatchRecipeSelector
                 ResetBatonData()
                 BatchRecipeSelector()
-                Selector8Form.SetFormActions(51, 45, 0)
+                Selector8Form.SetFormActions(Action.ShowBatchRecipeStartPage, Action.ShowBatchIngredientSelector, 0)
                 Selector8Form.SetFormKeyActions(0, 0, 0)
                 Selector8Form.SetFormKeyTerms("", "", "")
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(59, "Batch Load by Recipe"), MyLanguage.GetTerm(130, "Touch Recipe to Select"))
@@ -648,7 +648,7 @@ Module FormActions
             Case Action.ShowBatchIngredientSelector
                 ResetBatonData()
                 BatchIngredientSelector(True)
-                Selector8Form.SetFormActions(52, 44, 0)
+                Selector8Form.SetFormActions(Action.ShowBatchIngredientStartPage, Action.ShowBatchRecipeSelector, 0)
                 Selector8Form.SetFormKeyActions(0, 0, 0)
                 Selector8Form.SetFormKeyTerms("", "", "")
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(61, "Ingredient Batch Load"), MyLanguage.GetTerm(162, "Touch Ingredient to Load"))
@@ -678,7 +678,7 @@ Module FormActions
                 ActiveLoad.MaxBatchSize = CInt(BaseEquipment.MaximumRecipeLoad * MyRecipeUI.DensityFactor)
                 MixStartForm.SetFormLabels(MyLanguage.GetTerm(57, "Batch Premix Load"), MyLanguage.GetTerm(138, "Confirm Batch Load"))
                 MixStartForm.SetLoadDetailLabels(MyRecipeUI.Name, ActiveLoad.TargetAF.ToString, "", "")
-                MixStartForm.SetFormActions(8, 58, 55)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartBatchPremixLoad, Action.AdjustBatchSize)
                 MixStartForm.ShowStartForm(4)
 
             Case Action.ShowBatchRecipeStartPage
@@ -695,7 +695,7 @@ Module FormActions
                 ActiveLoad.MaxBatchSize = CInt(BaseEquipment.MaximumRecipeLoad * MyRecipeUI.DensityFactor)
                 MixStartForm.SetFormLabels(MyLanguage.GetTerm(59, "Batch Load by Recipe"), MyLanguage.GetTerm(138, "Confirm Batch Load"))
                 MixStartForm.SetLoadDetailLabels(MyRecipeUI.Name, ActiveLoad.TargetAF.ToString, "", "")
-                MixStartForm.SetFormActions(8, 59, 55)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartBatchRecipeLoad, Action.AdjustBatchSize)
                 MixStartForm.ShowStartForm(5)
 
             Case Action.ShowBatchIngredientStartPage
@@ -710,7 +710,7 @@ Module FormActions
                 ActiveLoad.MaxBatchSize = BaseEquipment.MaximumRecipeLoad
                 MixStartForm.SetFormLabels(MyLanguage.GetTerm(61, "Ingredient Batch Load"), MyLanguage.GetTerm(138, "Confirm Batch Load"))
                 MixStartForm.SetLoadDetailLabels(MyIngredientUI.Name, ActiveLoad.TargetAF.ToString, "", "")
-                MixStartForm.SetFormActions(8, 60, 55)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartBatchIngredientLoad, Action.AdjustBatchSize)
                 MixStartForm.ShowStartForm(6)
 
             Case Action.ShowBatchAutoSizeStartPage
@@ -724,7 +724,7 @@ Module FormActions
                 ActiveLoad.MaxBatchSize = CInt(BaseEquipment.MaximumRecipeLoad * MyRecipeUI.DensityFactor)
                 MixStartForm.SetFormLabels(MyLanguage.GetTerm(63, "Auto Sizing Batch Load"), MyLanguage.GetTerm(138, "Confirm Batch Load"))
                 MixStartForm.SetLoadDetailLabels(MyRecipeUI.Name, ActiveLoad.TargetAF.ToString, "", "")
-                MixStartForm.SetFormActions(8, 61, 55)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartBatchAutoSizeLoad, Action.AdjustBatchSize)
                 MixStartForm.ShowStartForm(5)
 
             Case Action.ShowBatchByPenListStartPage
@@ -733,7 +733,7 @@ Module FormActions
                 ' on its first pass. FreeCapacity and the pen list show what is left and what is
                 ' chosen.
                 MixStartForm.SetLoadDetailLabels(MyRecipeUI.Name, ActiveLoad.TargetAF.ToString, ActiveLoad.FreeCapacity.ToString, BatchPenListString())
-                MixStartForm.SetFormActions(8, 62, 49)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartBatchByPenListLoad, Action.ShowBatchByPenListPenSelector)
                 MixStartForm.ShowStartForm(7)
 
             Case Action.AdjustBatchSize
@@ -777,7 +777,7 @@ Module FormActions
                 End If
                 AutoBatchIngredientSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(47, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowBatchAutoSizeRecipeSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     If ActiveLoad.LoadingOperation = LoadingOperationType.AutoSizeBalanceLoad Then
@@ -801,8 +801,8 @@ Module FormActions
                 ActiveLoad.IngredientName = MyIngredientUI.Name
                 AutoBatchRecipeSelector(MyIngredientUI.Key)
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(53, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 46)
+                    Selector8Form.SetFormActions(Action.ShowBatchAutoSizeStartPage, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowBatchAutoSizeIngredientSelector)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(63, "Auto Sizing Batch Load"), MyLanguage.GetTerm(130, "Touch Recipe to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"))
@@ -818,8 +818,8 @@ Module FormActions
                 ActiveLoad.RecipeKey = 0
                 PenBatchRecipeSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(49, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 8)
+                    Selector8Form.SetFormActions(Action.ShowBatchByPenListPenSelector, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowMixMenu)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(165, "Batch by Pen List"), MyLanguage.GetTerm(130, "Touch Recipe to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"))
@@ -849,8 +849,8 @@ Module FormActions
                 ' When no pens remain to be listed, the flow reports all loads complete and leaves
                 ' for the mix menu.
                 If Selector8Form.KeyList.Count > 0 Then
-                    Selector8Form.SetFormActions(56, 57, 54)
-                    Selector8Form.SetFormKeyActions(0, 0, 48)
+                    Selector8Form.SetFormActions(Action.BatchByPenListTogglePen, Action.PenSearch8, Action.ShowBatchByPenListStartPage)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowBatchByPenListRecipeSelector)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     If PenLoadList.Count > 0 Then
                         Selector8Form.SetFormLabels(MyLanguage.GetTerm(165, "Batch by Pen List"), MyLanguage.GetTerm(135, "Pens") & ":" & BatchPenListString())
@@ -949,7 +949,7 @@ Module FormActions
                     ' SingleDropLocation records whether the operator chose from a list or the
                     ' selector was skipped, and later drop handling reads it.
                     ActiveLoad.SingleDropLocation = False
-                    Selector8Form.SetFormActions(64, 0, 0)
+                    Selector8Form.SetFormActions(Action.SetPremixDropLocation, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(173, "Batch Premix Drop"), MyLanguage.GetTerm(172, "Touch Location to Select"))
@@ -971,7 +971,7 @@ Module FormActions
                 PenDropLocations()
                 If Selector8Form.KeyList.Count > 1 Then
                     ActiveLoad.SingleDropLocation = False
-                    Selector8Form.SetFormActions(66, 57, 0)
+                    Selector8Form.SetFormActions(Action.SetPenDropLocation, Action.PenSearch8, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(174, "Batch Pen Drop"), MyLanguage.GetTerm(172, "Touch Location to Select"))
@@ -1025,10 +1025,10 @@ Module FormActions
                     ' When the alias equipment is a mobile drop, choosing a period leads into the
                     ' delivery truck flow instead of the automatic script start.
                     If ReadAliasEquipmentType() = EquipmentType.MobileDrop Then
-                        Selector8Form.SetFormActions(123, 0, 0)
+                        Selector8Form.SetFormActions(Action.SetDeliveryPeriod, 0, 0)
                         Selector8Form.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(112, "Touch Period to Select"))
                     Else
-                        Selector8Form.SetFormActions(78, 0, 0)
+                        Selector8Form.SetFormActions(Action.ShowAutoScriptStartPage, 0, 0)
                         Selector8Form.SetFormLabels(MyLanguage.GetTerm(49, "Automatic Load"), MyLanguage.GetTerm(112, "Touch Period to Select"))
                     End If
                     Selector8Form.SetFormKeyActions(0, 0, 0)
@@ -1047,7 +1047,7 @@ Module FormActions
             Case Action.ManualScriptPeriodSelector
                 PeriodSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(75, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowManualLoadSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(112, "Touch Period to Select"))
@@ -1061,7 +1061,7 @@ Module FormActions
             Case Action.ScriptByPenPeriodSelector
                 PeriodSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(76, 0, 0)
+                    Selector8Form.SetFormActions(Action.ShowPenLoadPenSelector, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(53, "Load By Pen"), MyLanguage.GetTerm(112, "Touch Period to Select"))
@@ -1075,7 +1075,7 @@ Module FormActions
             Case Action.BalanceDuePeriodSelector
                 PeriodSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(74, 0, 0)
+                    Selector8Form.SetFormActions(Action.BalanceDuePenPage, 0, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(167, "Amount Due") & " / " & MyLanguage.GetTerm(186, "Periods"), MyLanguage.GetTerm(112, "Touch Period to Select"))
@@ -1095,8 +1095,8 @@ Module FormActions
                 MyLoadScripter.BuildScriptedLoadList()
                 MyLoadScripter.PopulateBalanceDuePenLoads()
                 If Selector4Form.KeyList.Count >= 1 Then
-                    Selector4Form.SetFormActions(0, 13, 0)   ' Set Corner Labels
-                    Selector4Form.SetFormKeyActions(0, 0, 73)         ' Set Soft, Rew and ff
+                    Selector4Form.SetFormActions(0, Action.PenSearch4, 0)   ' Set Corner Labels
+                    Selector4Form.SetFormKeyActions(0, 0, Action.BalanceDuePeriodSelector)         ' Set Soft, Rew and ff
                     Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(167, "Amount Due") & " / " & MyLanguage.GetTerm(135, "Pens"), MyPeriodUI.Name, "")
                     Selector4Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"), MyLanguage.GetTerm(101, "Pen ID"), MyLanguage.GetTerm(113, "Recipe"), MyLanguage.GetTerm(119, "Time"), MyLanguage.GetTerm(120, "Period Amount"))
@@ -1116,8 +1116,8 @@ Module FormActions
                 MyLoadScripter.BuildScriptedLoadList()
                 MyLoadScripter.PopulateLoadSelector()
                 If Selector4Form.KeyList.Count > 1 Then
-                    Selector4Form.SetFormActions(79, 75, 0)
-                    Selector4Form.SetFormKeyActions(0, 0, 71)   ' Set Soft, Rew and ff
+                    Selector4Form.SetFormActions(Action.ShowManualScriptStartPage, Action.ShowManualLoadSelector, 0)
+                    Selector4Form.SetFormKeyActions(0, 0, Action.ManualScriptPeriodSelector)   ' Set Soft, Rew and ff
                     Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(141, "Touch Load to Select"), "")
                     Selector4Form.SetFormColumns(MyLanguage.GetTerm(119, "Time"), MyLanguage.GetTerm(148, "Drops"), MyLanguage.GetTerm(135, "Pens"), MyLanguage.GetTerm(134, "Size"), MyLanguage.GetTerm(113, "Recipe"))
@@ -1139,8 +1139,8 @@ Module FormActions
                 MyLoadScripter.BuildScriptedLoadList()
                 MyLoadScripter.PopulatePenSelectorFromLoads()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(77, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 72)
+                    Selector8Form.SetFormActions(Action.ShowPenLoadSelector, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ScriptByPenPeriodSelector)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(53, "Load By Pen"), MyLanguage.GetTerm(84, "Touch Pen to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(101, "Pen ID"))
@@ -1157,8 +1157,8 @@ Module FormActions
                 MyPenUI = MyPenUI.ReadRecordByKey(Selector8Form.KeyList(Selector8Form.ListIndex))
                 MyLoadScripter.PopulatePenLoads(MyPenUI.Key)
                 If Selector4Form.KeyList.Count > 1 Then
-                    Selector4Form.SetFormActions(80, 0, 0)
-                    Selector4Form.SetFormKeyActions(0, 0, 76)   ' Set Soft, Rew and ff
+                    Selector4Form.SetFormActions(Action.ShowPenLoadScriptStartPage, 0, 0)
+                    Selector4Form.SetFormKeyActions(0, 0, Action.ShowPenLoadPenSelector)   ' Set Soft, Rew and ff
                     Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector4Form.SetFormLabels(MyLanguage.GetTerm(53, "Load By Pen"), MyLanguage.GetTerm(141, "Touch Load to Select"), "")
                     Selector4Form.SetFormColumns(MyLanguage.GetTerm(119, "Time"), MyLanguage.GetTerm(148, "Drops"), MyLanguage.GetTerm(135, "Pens"), MyLanguage.GetTerm(134, "Size"), MyLanguage.GetTerm(113, "Recipe"))
@@ -1181,7 +1181,7 @@ Module FormActions
                     ' Automatic loading always offers the first row of the built list rather than
                     ' an operator choice.
                     MixStartForm.SetLoadDetailLabels(Selector4Form.Col5List(0), Selector4Form.Col4List(0), Selector4Form.Col1List(0), MyLoadScripter.BuildPenDropString(Selector4Form.KeyList(0), 30, False))
-                    MixStartForm.SetFormActions(8, 81, 0)
+                    MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartAutoScriptLoad, 0)
                     ' The second argument is the action to return to after this load. Automatic
                     ' mode comes back here to offer the next load.
                     InitializeScriptedLoad(0, Action.ShowAutoScriptStartPage)
@@ -1195,7 +1195,7 @@ Module FormActions
                 MixStartForm.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(142, "Confirm Script Load"))
                 MixStartForm.SetLoadDetailLabels(Selector4Form.Col5List(Selector4Form.ListIndex), Selector4Form.Col4List(Selector4Form.ListIndex), _
                                                   Selector4Form.Col1List(Selector4Form.ListIndex), MyLoadScripter.BuildPenDropString(Selector4Form.KeyList(Selector4Form.ListIndex), 30, False))
-                MixStartForm.SetFormActions(8, 82, 0)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartManualLoad, 0)
                 ' Manual loads return to the manual load list. Pen loads below return to the pen
                 ' list.
                 InitializeScriptedLoad(Selector4Form.KeyList(Selector4Form.ListIndex), Action.ShowManualLoadSelector)
@@ -1205,7 +1205,7 @@ Module FormActions
                 MixStartForm.SetFormLabels(MyLanguage.GetTerm(53, "Load By Pen"), MyLanguage.GetTerm(142, "Confirm Script Load"))
                 MixStartForm.SetLoadDetailLabels(Selector4Form.Col5List(Selector4Form.ListIndex), Selector4Form.Col4List(Selector4Form.ListIndex), _
                                                   Selector4Form.Col1List(Selector4Form.ListIndex), MyLoadScripter.BuildPenDropString(Selector4Form.KeyList(Selector4Form.ListIndex), 30, False))
-                MixStartForm.SetFormActions(8, 83, 0)
+                MixStartForm.SetFormActions(Action.ShowMixMenu, Action.StartByPenLoad, 0)
                 InitializeScriptedLoad(Selector4Form.KeyList(Selector4Form.ListIndex), Action.ShowPenLoadPenSelector)
                 MixStartForm.ShowStartForm(3)
 
@@ -1232,9 +1232,9 @@ Module FormActions
             Case Action.ShowCleanupPenIngredientSelector
                 CleanupIngredientSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(91, 0, 0)
+                    Selector8Form.SetFormActions(Action.SetCleanupPenIngredient, 0, 0)
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(65, "Cleanup By Pen"), MyLanguage.GetTerm(162, "Touch Ingredient to Load"))
-                    Selector8Form.SetFormKeyActions(0, 0, 8)   ' Set Soft, Rew and ff
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowMixMenu)   ' Set Soft, Rew and ff
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(48, "Ingredient"))
                     Selector8Form.ShowSelector(True)
@@ -1246,9 +1246,9 @@ Module FormActions
             Case Action.ShowCleanupPenListIngredientSelector
                 CleanupIngredientSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(92, 0, 0)
+                    Selector8Form.SetFormActions(Action.SetCleanupPenListIngredient, 0, 0)
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(67, "Cleanup By Pen List"), MyLanguage.GetTerm(162, "Touch Ingredient to Load"))
-                    Selector8Form.SetFormKeyActions(0, 0, 8)   ' Set Soft, Rew and ff
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowMixMenu)   ' Set Soft, Rew and ff
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(48, "Ingredient"))
                     Selector8Form.ShowSelector(True)
@@ -1268,8 +1268,8 @@ Module FormActions
                 PenDropLocations()
                 If Selector8Form.KeyList.Count > 1 Then
                     ActiveLoad.SingleDropLocation = False
-                    Selector8Form.SetFormActions(96, 57, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 87)   ' Set Soft, Rew and ff
+                    Selector8Form.SetFormActions(Action.StartPenCleanup, Action.PenSearch8, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowCleanupPenIngredientSelector)   ' Set Soft, Rew and ff
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(65, "Cleanup By Pen"), MyLanguage.GetTerm(172, "Touch Location to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(126, "Location"))
@@ -1292,8 +1292,8 @@ Module FormActions
                 ' The pen-list cleanup always shows the selector, even with one location, because
                 ' the operator builds a list from it.
                 ActiveLoad.SingleDropLocation = False
-                Selector8Form.SetFormActions(93, 57, 0)
-                Selector8Form.SetFormKeyActions(0, 0, 88)   ' Set Soft, Rew and ff
+                Selector8Form.SetFormActions(Action.AddCleanupPenListLocation, Action.PenSearch8, 0)
+                Selector8Form.SetFormKeyActions(0, 0, Action.ShowCleanupPenListIngredientSelector)   ' Set Soft, Rew and ff
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(67, "Cleanup By Pen List"), MyLanguage.GetTerm(172, "Touch Location to Select"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(126, "Location"))
@@ -1315,11 +1315,11 @@ Module FormActions
                 LoadListLocations()
                 ' The third action is offered only when PenLoadList holds at least one location.
                 If PenLoadList.Count > 0 Then
-                    Selector8Form.SetFormActions(94, 0, 97)
+                    Selector8Form.SetFormActions(Action.RemoveCleanupPenListLocation, 0, Action.StartPenListCleanup)
                 Else
-                    Selector8Form.SetFormActions(94, 0, 0)
+                    Selector8Form.SetFormActions(Action.RemoveCleanupPenListLocation, 0, 0)
                 End If
-                Selector8Form.SetFormKeyActions(0, 0, 90)   ' Set Soft, Rew and ff
+                Selector8Form.SetFormKeyActions(0, 0, Action.ShowCleanupPenListSelector)   ' Set Soft, Rew and ff
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(168, "Add Another Pen"))
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(67, "Cleanup By Pen List"), MyLanguage.GetTerm(201, "Touch Location to Remove"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(126, "Location"))
@@ -1351,8 +1351,8 @@ Module FormActions
                 PenDropLocations()
                 If Selector8Form.KeyList.Count > 1 Then
                     ActiveLoad.SingleDropLocation = False
-                    Selector8Form.SetFormActions(99, 57, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 8)   ' Set Soft, Rew and ff
+                    Selector8Form.SetFormActions(Action.StartNextPenCleanup, Action.PenSearch8, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowMixMenu)   ' Set Soft, Rew and ff
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(65, "Cleanup By Pen"), MyLanguage.GetTerm(172, "Touch Location to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(126, "Location"))
@@ -1382,8 +1382,8 @@ Module FormActions
             Case Action.ShowCleanupPeriodSelector
                 CleanupRecipePeriodSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(102, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 103)   ' Set Soft, Rew and ff
+                    Selector8Form.SetFormActions(Action.ShowPeriodCleanupScriptSelector, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.CleanupResumeLoad)   ' Set Soft, Rew and ff
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(155, "Resume Load"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(155, "Recipe using Cleanup"), MyLanguage.GetTerm(112, "Touch Period to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(186, "Periods"))
@@ -1398,8 +1398,8 @@ Module FormActions
                 ActiveLoad.PeriodKey = Selector8Form.KeyList(Selector8Form.ListIndex)
                 MyLoadScripter.BuildScriptedLoadList()
                 MyLoadScripter.PopulateScriptedCleanupLoads()
-                Selector4Form.SetFormActions(104, 0, 0)
-                Selector4Form.SetFormKeyActions(0, 0, 103)   ' Set Soft, Rew and ff
+                Selector4Form.SetFormActions(Action.StartScriptedCleanupRecipe, 0, 0)
+                Selector4Form.SetFormKeyActions(0, 0, Action.CleanupResumeLoad)   ' Set Soft, Rew and ff
                 Selector4Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(155, "Resume Load"))
                 Selector4Form.SetFormLabels(MyLanguage.GetTerm(155, "Recipes using Cleanup"), MyLanguage.GetTerm(141, "Touch Load to Select"), "")
                 Selector4Form.SetFormColumns(MyLanguage.GetTerm(119, "Time"), MyLanguage.GetTerm(148, "Drops"), MyLanguage.GetTerm(135, "Pens"), MyLanguage.GetTerm(134, "Size"), MyLanguage.GetTerm(113, "Recipe"))
@@ -1442,7 +1442,7 @@ Module FormActions
                 CleanupDropLocations()
                 If Selector8Form.KeyList.Count > 1 Then
                     ActiveLoad.SingleDropLocation = False
-                    Selector8Form.SetFormActions(109, 57, 0)
+                    Selector8Form.SetFormActions(Action.SetCleanupDropLocation, Action.PenSearch8, 0)
                     Selector8Form.SetFormKeyActions(0, 0, 0)
                     Selector8Form.SetFormKeyTerms("", "", "")
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(45, "Cleanup"), MyLanguage.GetTerm(172, "Touch Location to Select"))
@@ -1468,7 +1468,7 @@ Module FormActions
                 LoadIngredientPreview()
                 Selector8Form.SetFormActions(0, 0, 0)
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(5, "Load Preview"), MyLanguage.GetTerm(184, "Ingredient Preview"))
-                Selector8Form.SetFormKeyActions(0, 0, 110)
+                Selector8Form.SetFormKeyActions(0, 0, Action.MixStartFormReshow)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(48, "Ingredient"))
                 Selector8Form.HideNavIcons()
@@ -1478,7 +1478,7 @@ Module FormActions
                 LoadDropPreview()
                 Selector8Form.SetFormActions(0, 0, 0)
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(5, "Load Preview"), MyLanguage.GetTerm(185, "Pen Drop Preview"))
-                Selector8Form.SetFormKeyActions(0, 0, 110)
+                Selector8Form.SetFormKeyActions(0, 0, Action.MixStartFormReshow)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(148, "Drops"))
                 Selector8Form.HideNavIcons()
@@ -1494,9 +1494,9 @@ Module FormActions
                     ProcessAction(Action.ShowAliasIdSelector)
                 Else
                     AliasConfigMenu()
-                    Selector8Form.SetFormActions(118, 0, 0)
+                    Selector8Form.SetFormActions(Action.ProcessAliasConfigChoice, 0, 0)
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(38, "Change Equipment Alias"), MyLanguage.GetTerm(193, "Select an Option"))
-                    Selector8Form.SetFormKeyActions(0, 0, 7)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowHomePage)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetLeftColumn(MyLanguage.GetTerm(194, "Options"))
                     Selector8Form.SetRightColumn(MyLanguage.GetTerm(195, "Current Equipment Setup"))
@@ -1506,14 +1506,14 @@ Module FormActions
 
             Case Action.ShowAliasIdSelector
                 EquipmentAliasIDs()
-                Selector8Form.SetFormActions(119, 0, 0)
+                Selector8Form.SetFormActions(Action.ProcessAliasIDChoice, 0, 0)
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(187, "Select Alias Equipment ID"), MyLanguage.GetTerm(198, "Touch Equipment to Select"))
                 ' On a mixer base with no scales the back key differs, because
                 ' ShowAliasConfigSelector is never shown in that setup.
                 If ReadBaseEquipmentType() = EquipmentType.Mixer AndAlso EquipmentTotal(EquipmentType.Scale) = 0 Then
-                    Selector8Form.SetFormKeyActions(0, 0, 7)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowHomePage)
                 Else
-                    Selector8Form.SetFormKeyActions(0, 0, 113)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.ShowAliasConfigSelector)
                 End If
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(9, "Equipment"))
@@ -1521,9 +1521,9 @@ Module FormActions
 
             Case Action.ShowAliasTypeSelector
                 EquipmentAliasTypes()
-                Selector8Form.SetFormActions(120, 0, 0)
+                Selector8Form.SetFormActions(Action.ProcessAliasTypeChoice, 0, 0)
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(188, "Select Alias Equipment Type"), MyLanguage.GetTerm(199, "Touch Type to Select"))
-                Selector8Form.SetFormKeyActions(0, 0, 113)
+                Selector8Form.SetFormKeyActions(0, 0, Action.ShowAliasConfigSelector)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(10, "Equip Type"))
                 Selector8Form.ShowSelector(True)
@@ -1584,7 +1584,7 @@ Module FormActions
                     LoadRequestDelivered = False
                 End If
                 TruckDropSelector()
-                Selector8Form.SetFormActions(122, 0, 0)
+                Selector8Form.SetFormActions(Action.SetStationaryDrop, 0, 0)
                 Selector8Form.SetFormKeyActions(0, 0, 0)
                 Selector8Form.SetFormKeyTerms("", "", "")
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(154, "Select Drop"), MyLanguage.GetTerm(198, "Touch Equipment to Select"))
@@ -1605,8 +1605,8 @@ Module FormActions
                 MixerLoadSelector()
                 If Selector8Form.KeyList.Count > 1 Then
                     ActiveLoad.SingleDropLocation = False
-                    Selector8Form.SetFormActions(125, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 70)
+                    Selector8Form.SetFormActions(Action.SetDeliveryMixer, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.AutoScriptPeriodSelector)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(198, "Touch Equipment to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(9, "Equipment"))
@@ -1630,8 +1630,8 @@ Module FormActions
                 ActiveLoad.RecipeKey = 0
                 DeliveryRecipeSelector()
                 If Selector8Form.KeyList.Count > 1 Then
-                    Selector8Form.SetFormActions(128, 0, 0)
-                    Selector8Form.SetFormKeyActions(0, 0, 70)
+                    Selector8Form.SetFormActions(Action.ShowDeliveryPenSelector, 0, 0)
+                    Selector8Form.SetFormKeyActions(0, 0, Action.AutoScriptPeriodSelector)
                     Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                     Selector8Form.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(130, "Touch Recipe to Select"))
                     Selector8Form.SetFormColumns(MyLanguage.GetTerm(100, "Name"))
@@ -1651,8 +1651,8 @@ Module FormActions
                     ActiveLoad.RecipeKey = Selector8Form.KeyList(Selector8Form.ListIndex)
                 End If
                 DeliveryPenLoadSelector()
-                Selector8Form.SetFormActions(129, 57, 130)
-                Selector8Form.SetFormKeyActions(0, 0, 126)
+                Selector8Form.SetFormActions(Action.DeliveryPenListTogglePenDrop, Action.PenSearch8, Action.StartManualDeliveryLoad)
+                Selector8Form.SetFormKeyActions(0, 0, Action.ShowDeliveryRecipeSelector)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(51, "Manual Load"), MyLanguage.GetTerm(84, "Touch Pen to Select"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(119, "Time") & " / " & MyLanguage.GetTerm(101, "Pen ID"))
@@ -1673,8 +1673,8 @@ Module FormActions
 
             Case Action.ShowStationaryRequestSelector
                 MixerLoadSelector()
-                Selector8Form.SetFormActions(131, 0, 0)
-                Selector8Form.SetFormKeyActions(0, 0, 8)
+                Selector8Form.SetFormActions(Action.StartStationaryRequest, 0, 0)
+                Selector8Form.SetFormKeyActions(0, 0, Action.ShowMixMenu)
                 Selector8Form.SetFormKeyTerms("", "", MyLanguage.GetTerm(6, "Escape"))
                 Selector8Form.SetFormLabels(MyLanguage.GetTerm(209, "Load Data Request"), MyLanguage.GetTerm(198, "Touch Equipment to Select"))
                 Selector8Form.SetFormColumns(MyLanguage.GetTerm(9, "Equipment"))

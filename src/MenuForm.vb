@@ -362,16 +362,16 @@ Public Class MenuForm
         ' before opening it.
         If e.KeyValue = Keys.F1 Then
             If MenuType = MixMenu Then
-                StatusForm.SetFormAction(8)
+                StatusForm.SetFormAction(Action.ShowMixMenu)
             Else
-                StatusForm.SetFormAction(9)
+                StatusForm.SetFormAction(Action.ShowAdjustmentMenu)
             End If
             FormActions.ProcessAction(Action.ShowUserStatus)    'user status
         ElseIf e.KeyValue = Keys.F2 Then
             If MenuType = MixMenu Then
-                StatusForm.SetFormAction(8)
+                StatusForm.SetFormAction(Action.ShowMixMenu)
             Else
-                StatusForm.SetFormAction(9)
+                StatusForm.SetFormAction(Action.ShowAdjustmentMenu)
             End If
             FormActions.ProcessAction(Action.ShowEquipmentStatus)    'equipment status
         End If

@@ -154,9 +154,8 @@ Public Class Selector4Form
         ElseIf sender.Equals(PictureBox4) Then
             PicturePanel4.BackColor = Color.Navy
             PicturePanel4.Refresh()
-            ' Action codes 75 and 77 are labelled as refresh. Every other code is labelled as a
-            ' search.
-            If FindAction = 75 Or FindAction = 77 Then
+            ' The two load selectors are labelled as refresh. Every other code is labelled as a search.
+            If FindAction = Action.ShowManualLoadSelector Or FindAction = Action.ShowPenLoadSelector Then
                 InfoLabel.Text = MyLanguageRecord.GetTerm(215, "Refresh Page")
             Else
                 InfoLabel.Text = MyLanguageRecord.GetTerm(103, "Search For Pen")
@@ -481,12 +480,12 @@ Public Class Selector4Form
 
     Public Sub ShowSelector()
         DisplayIndex = 0
-        ' A FindAction of 0 hides the search button. Codes 75 and 77 get the refresh icon, as
+        ' A FindAction of 0 hides the search button. The two load selectors get the refresh icon, as
         ' their label says, and every other code gets the find icon.
         If FindAction = 0 Then
             PictureBox4.Visible = False
             PicturePanel4.Visible = False
-        ElseIf FindAction = 75 Or FindAction = 77 Then
+        ElseIf FindAction = Action.ShowManualLoadSelector Or FindAction = Action.ShowPenLoadSelector Then
             PictureBox4.Visible = True
             PicturePanel4.Visible = True
             PictureBox4.Image = My.Resources.Refresh
