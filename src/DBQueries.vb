@@ -387,7 +387,8 @@ Public Class DBQueries
                     ' The remaining as-fed amount is spread over the feedings not yet made.
                     ' Example: 1000 lbs, 3 feedings per day and 1 drop made gives 1000 / 2 = 500.
                     ' Once drops reach the feedings per day, the whole remainder is offered in one
-                    ' drop. Assigning the Single to the Integer SuggestedAmount rounds it to a whole pound.
+                    ' drop. Assigning the Single to the Integer SuggestedAmount rounds it to a
+                    ' whole pound.
                     If PenDrop.DropCount = 0 Then
                         SuggestedAmount = AFOwed / NewPen.FeedingsPerDay
                     Else

@@ -300,8 +300,8 @@ Module FormActions
                 KeypadForm.ShowDialog()
                 If KeypadString <> "" Then
                     ScaleAdjustPeriodAmount(Selector4Form.KeyList(Selector4Form.ListIndex), KeypadValue)
-                    ' For adjustment method AF_TOTAL_ADJUST the typed text is shown unchanged. The other
-                    ' methods show one decimal: 12.345 becomes "12.3".
+                    ' For adjustment method AF_TOTAL_ADJUST the typed text is shown unchanged.
+                    ' The other methods show one decimal: 12.345 becomes "12.3".
                     If LoggedInUser.AdjustmentMethod = Database.AF_TOTAL_ADJUST Then
                         Selector4Form.Col5List(Selector4Form.ListIndex) = KeypadString
                     Else
@@ -342,9 +342,10 @@ Module FormActions
                 ' record and the page row.
                 For ListIndex = 0 To 2
                     MyPenPeriodHistoryUI = MyPenPeriodHistoryUI.ReadRecord(MyFeedScriptUI.Key, ListIndex)
-                    ' DM_HEAD_ADJUST shows dry matter per head, AF_HEAD_ADJUST as-fed per head, and AF_TOTAL_ADJUST the whole
-                    ' as-fed amount truncated. For example, AmountAF 2500 over Count 100 shows
-                    ' "25.0" under AF_HEAD_ADJUST, and AmountAF 2500.8 shows "2500" under AF_TOTAL_ADJUST.
+                    ' DM_HEAD_ADJUST shows dry matter per head, AF_HEAD_ADJUST as-fed per head,
+                    ' and AF_TOTAL_ADJUST the whole as-fed amount truncated. For example,
+                    ' AmountAF 2500 over Count 100 shows "25.0" under AF_HEAD_ADJUST, and
+                    ' AmountAF 2500.8 shows "2500" under AF_TOTAL_ADJUST.
                     Select Case LoggedInUser.AdjustmentMethod
                         Case Database.DM_HEAD_ADJUST
                             DisplayString = Format(CDbl(MyPenPeriodHistoryUI.AmountDM) / CDbl(MyPenPeriodHistoryUI.Count), "####0.0")

@@ -154,7 +154,8 @@ Public Class Selector4Form
         ElseIf sender.Equals(PictureBox4) Then
             PicturePanel4.BackColor = Color.Navy
             PicturePanel4.Refresh()
-            ' The two load selectors are labelled as refresh. Every other code is labelled as a search.
+            ' The two load selectors are labelled as refresh. Every other code is labelled as a
+            ' search.
             If FindAction = Action.ShowManualLoadSelector Or FindAction = Action.ShowPenLoadSelector Then
                 InfoLabel.Text = MyLanguageRecord.GetTerm(215, "Refresh Page")
             Else

@@ -387,8 +387,8 @@ Public Class Selector8Form
             MyThumbDriveStatus = SystemRecord.ReadThumbDriveStatus
             ShowThumbDriveIcon()
         End If
-        ' While this file exists, LogOutTimer is set back to LogOutResetTime on every tick, so it cannot run
-        ' down.
+        ' While this file exists, LogOutTimer is set back to LogOutResetTime on every tick, so it
+        ' cannot run down.
         If IO.File.Exists("\ALNEREX_DRV3\VAS\FWData\CurrentLoad.xml") Then
             LogOutTimer = LogOutResetTime
         End If
