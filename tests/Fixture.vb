@@ -50,6 +50,9 @@ Module Fixture
         File.Copy(Path.Combine("data", "FeedForemanData.xml"), ThumbDrivePath & "\FeedForemanData.xml")
         RunMonitor(AddressOf FeedForemanData.ThumbDriveMonitor, Function() Not File.Exists(ThumbDrivePath & "\FeedForemanData.xml"))
         Directory.Delete(ThumbDrivePath, True)
+        ' The drive is out, as the drive watch shows it a second later, so a busy status left by
+        ' the import's last pass does not hold off the daily reset.
+        SystemRecord.ModifyThumbDriveStatus(SystemRecord.ThumbDriveStatus.NoDrive)
     End Sub
 
     ''' <summary>
