@@ -1175,23 +1175,23 @@ Public Class ActiveOperation
 
             Database.LoadIngredientList.Clear()
             Database.LoadDropList.Clear()
-            Dim TempMixer As New MixIngredient
-            TempMixer.TargetAmount = .TargetAF
-            TempMixer.LoadTargetPercent = 1
-            TempMixer.IngredientKey = .IngredientKey
-            TempMixer.MixMinutes = 0
-            TempMixer.AllowAdvance = True
+            Dim TempMixIng As New MixIngredient
+            TempMixIng.TargetAmount = .TargetAF
+            TempMixIng.LoadTargetPercent = 1
+            TempMixIng.IngredientKey = .IngredientKey
+            TempMixIng.MixMinutes = 0
+            TempMixIng.AllowAdvance = True
             TempIng = New Ingredient
             TempIng = TempIng.ReadRecordByKey(.IngredientKey)
-            TempMixer.PercentDM = TempIng.PctDM
-            TempMixer.ToleranceAmount = TempIng.LoadTolerance
-            TempMixer.Name = TempIng.Name
-            TempMixer.MicroIngrName = "0"
+            TempMixIng.PercentDM = TempIng.PctDM
+            TempMixIng.ToleranceAmount = TempIng.LoadTolerance
+            TempMixIng.Name = TempIng.Name
+            TempMixIng.MicroIngrName = "0"
             TempLoc = New Location
             TempLoc = TempLoc.ReadRecordByKey(TempIng.LocationKey)
-            TempMixer.LocationKey = TempIng.LocationKey
-            TempMixer.LocationName = TempLoc.Name
-            Database.LoadIngredientList.Add(TempMixer)
+            TempMixIng.LocationKey = TempIng.LocationKey
+            TempMixIng.LocationName = TempLoc.Name
+            Database.LoadIngredientList.Add(TempMixIng)
             .IngredientCount = 1
             .IngredientIndex = 0
         End With
@@ -1293,8 +1293,8 @@ Public Class ActiveOperation
 
     Public Shared Sub InitializeBatchByPenListLoad()
 
-        Dim IngredientWTIncrement As Single
-        Dim DMIIncrement As Single
+        Dim AFOwed As Single
+        Dim DMOwedPerHead As Single
         Dim DesiredAmount As Integer
         Dim RoomLeftInBox As Integer
         Dim I As Integer
@@ -1348,21 +1348,21 @@ Public Class ActiveOperation
 
                 ' Dry matter each head still needs today: target 20 minus 1500 DM already
                 ' dropped over 100 head leaves 5.
-                DMIIncrement = CurrentPen.TargetDMI - (CurrentDrop.AmountDroppedLbsDM / CurrentPen.Count)
+                DMOwedPerHead = CurrentPen.TargetDMI - (CurrentDrop.AmountDroppedLbsDM / CurrentPen.Count)
                 ' Converted to as-fed for the whole pen: 5 at 0.5 DM is 10 per head, times 100
                 ' head gives 1000.
-                IngredientWTIncrement = (DMIIncrement / (RecipeIngredient.RecipePctDM(Database.ActiveLoad.RecipeKey))) * CurrentPen.Count
+                AFOwed = (DMOwedPerHead / (RecipeIngredient.RecipePctDM(Database.ActiveLoad.RecipeKey))) * CurrentPen.Count
 
                 ' The rest is split over the feedings left: 1000 with 3 feedings a day and 1
                 ' done gives 500. With no feedings left, the whole rest is used.
                 If CurrentDrop.DropCount = 0 Then
-                    DesiredAmount = IngredientWTIncrement / CSng(CurrentPen.FeedingsPerDay)
+                    DesiredAmount = AFOwed / CSng(CurrentPen.FeedingsPerDay)
 
                 ElseIf (CurrentPen.FeedingsPerDay - CurrentDrop.DropCount) > 0 Then
-                    DesiredAmount = IngredientWTIncrement / CSng(CurrentPen.FeedingsPerDay - CurrentDrop.DropCount)
+                    DesiredAmount = AFOwed / CSng(CurrentPen.FeedingsPerDay - CurrentDrop.DropCount)
 
                 Else
-                    DesiredAmount = IngredientWTIncrement
+                    DesiredAmount = AFOwed
 
                 End If
 
