@@ -387,9 +387,9 @@ Public Class PacketProcessor
 
             Case 21
 
-                Dim RecIngrecord As New RecipeIngredient
-                PacketParser.ParseRecipeIngredientPacket(RecIngrecord)
-                RecIngrecord.Add(RecIngrecord, False)
+                Dim RecipeIngredientRecord As New RecipeIngredient
+                PacketParser.ParseRecipeIngredientPacket(RecipeIngredientRecord)
+                RecipeIngredientRecord.Add(RecipeIngredientRecord, False)
 
             Case 22
 

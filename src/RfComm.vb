@@ -398,12 +398,12 @@ Public Class RfComm
             Try
                 System.Threading.Thread.Sleep(1000)
                 Dim ActivePath As String = "\Hard Disk"
-                Dim DriveInfo As DirectoryInfo
+                Dim ErrorFolder As DirectoryInfo
                 If Directory.Exists(ActivePath) = False Then
                     SystemRecord.ModifyThumbDriveStatus(SystemRecord.ThumbDriveStatus.NoDrive)
                 Else
-                    DriveInfo = New DirectoryInfo("\ALNEREX_DRV3\VAS\FWXmlErrors")
-                    If DriveInfo.GetFiles("*.xml").Length > 0 Then
+                    ErrorFolder = New DirectoryInfo("\ALNEREX_DRV3\VAS\FWXmlErrors")
+                    If ErrorFolder.GetFiles("*.xml").Length > 0 Then
                         SystemRecord.ModifyThumbDriveStatus(SystemRecord.ThumbDriveStatus.DriveBusy)
                     Else
                         SystemRecord.ModifyThumbDriveStatus(SystemRecord.ThumbDriveStatus.DriveSafe)
