@@ -15,13 +15,13 @@ Public Class StationaryDelivery
 
   Public Shared Sub AcknowledgeStationaryLoadData()
 
-    Dim NackPacket As New List(Of Byte)
-    NackPacket.Add(Asc("V"))
-    NackPacket.Add(Comm.RequestEqNumber)
-    NackPacket.Add(0)
-    NackPacket.Add(5)
-    RfComm.AppendChecksum(NackPacket)
-    Comm.RfPort.Write(NackPacket.ToArray, 0, NackPacket.Count)
+    Dim AckPacket As New List(Of Byte)
+    AckPacket.Add(Asc("V"))
+    AckPacket.Add(Comm.RequestEqNumber)
+    AckPacket.Add(0)
+    AckPacket.Add(5)
+    RfComm.AppendChecksum(AckPacket)
+    Comm.RfPort.Write(AckPacket.ToArray, 0, AckPacket.Count)
     ' The handshake lines are lowered only after the acknowledgement has been passed to Write.
     Comm.RfPort.DtrEnable = False
     Comm.RfPort.RtsEnable = False
