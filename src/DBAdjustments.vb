@@ -61,8 +61,8 @@ Public Class DBAdjustments
                 End If
             Next
 
-            For Each PenKey As Integer In PenList
-                CommPenMaxLoadProcess(PenKey)
+            For Each PenKeyIndex As Integer In PenList
+                CommPenMaxLoadProcess(PenKeyIndex)
             Next
         Next
 
@@ -142,8 +142,8 @@ Public Class DBAdjustments
                     End If
                 Next
 
-                For Each PenKey As Integer In PenList
-                    ScalePenMaxLoadProcess(PenKey)
+                For Each PenKeyIndex As Integer In PenList
+                    ScalePenMaxLoadProcess(PenKeyIndex)
                 Next
             Next
         End If
