@@ -65,7 +65,8 @@ Public Class SystemRecord
 
     ''' <summary>
     ''' Formatting a date here also shows one pending user message and one queued exception as modal
-    ''' dialogs, so the call can block until the user dismisses them.
+    ''' dialogs, so the call can block until the user dismisses them. While the dialog is already
+    ''' shown, both wait for a later call.
     ''' </summary>
     Public Shared Function SystemDateTime(ByVal DateValue As Date) As String
 
@@ -95,7 +96,7 @@ Public Class SystemRecord
 
         ' VB string comparison treats Nothing as empty, so both a missing text and an empty text
         ' skip the dialog.
-        If MyMessage.Text <> Nothing Then
+        If MyMessage.Text <> Nothing AndAlso Not DialogForm.Visible Then
 
             MyLanguage = New Language
 
@@ -117,7 +118,7 @@ Public Class SystemRecord
 
 
         ' Only the oldest exception is shown per call. The rest wait for later calls.
-        If Database.ExceptionList.Count > 0 Then
+        If Database.ExceptionList.Count > 0 AndAlso Not DialogForm.Visible Then
 
             DialogForm.ShowModalFWMessage("FW Exception", Database.ExceptionList(0))
 

@@ -94,6 +94,22 @@ Public Class MenusTests
     End Sub
 
     <Fact>
+    Public Sub AnErrorQueuedWhileTheDialogIsShownWaitsForItToClose()
+        LogIn(2)
+        Dim Thrown As Exception = Nothing
+        WithDialogs(Sub() Forms.DialogForm.ShowModalFWMessage("FW Exception", "Open"),
+                    Sub()
+                        ExceptionList.Add("Queued")
+                        Thrown = Record.Exception(Sub() SystemDateTime(Now))
+                    End Sub, Answer(True))
+        Assert.Null(Thrown)
+        Assert.Equal(1, ExceptionList.Count)
+        WithDialogs(Sub() SystemDateTime(Now), Answer(True))
+        Assert.Equal("Queued", Forms.DialogForm.ListBox1.Text)
+        Assert.Equal(0, ExceptionList.Count)
+    End Sub
+
+    <Fact>
     Public Sub TheAliasIsChosenFromTheHomePage()
         LogIn(1)
         ProcessAction(Act.ShowHomePage)
